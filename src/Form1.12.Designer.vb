@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label49 As Label
+    Friend WithEvents SqlDatabaseComboBox As ComboBox
+    Friend WithEvents chl_uprawnienia As CheckedListBox
+    Friend WithEvents bt_dodajusr As Button
+    Friend WithEvents Label50 As Label
+    Friend WithEvents grid_db_roles As DataGridView
+    Friend WithEvents bt_haslozmiana As Button
+    Friend WithEvents bt_usunusr As Button
+    Friend WithEvents grid_zoom As Button
+    Friend WithEvents bt_grid_zoom As Button
+    Friend WithEvents bt_zmiany As Button
+    Friend WithEvents Label51 As Label
+    Friend WithEvents bt_usunmapowanie As Button
+    Friend WithEvents Label52 As Label
+    Friend WithEvents tx_SqlSrv As TextBox
+    Friend WithEvents bt_mapuser As Button
+    Friend WithEvents TabInneOperacje As TabPage
+    Friend WithEvents lb_OperacjeSerwisowe As Label
+    Friend WithEvents tbc2 As TabControl
+    Friend WithEvents TabTerminator As TabPage
+    Friend WithEvents ch_term_rem As CheckBox
+    Friend WithEvents ch_term_nal As CheckBox
+    Friend WithEvents ch_term_FirmySGT As CheckBox
+    Friend WithEvents ch_term_TowarySGT As CheckBox
+    Friend WithEvents ch_term_DokSGT As CheckBox
+    Friend WithEvents bt_terminator_powieksz As Button
+    Friend WithEvents grid_terminator As DataGridView
+    Friend WithEvents Label56 As Label
+    Friend WithEvents Label58 As Label
+    Friend WithEvents cmb_pdm6_terminator As ComboBox
+    Friend WithEvents TabSkrypty As TabPage
+    Friend WithEvents lb_Gestor As Label
+    Friend WithEvents lb_RewGT As Label
+    Friend WithEvents lb_GratGT As Label
+    Friend WithEvents lb_RachGT As Label
+    Friend WithEvents lb_SubGT As Label
+    Friend WithEvents dt_term_DataRem As DateTimePicker
+    Friend WithEvents lb_Data As Label
+    Friend WithEvents tx_terminator_przegladaj As Button
+    Friend WithEvents tx_term_Folder As TextBox
+    Friend WithEvents lb_term_path As Label
+    Friend WithEvents bt_terminator_wykonaj As Button
+    Friend WithEvents ch_term_gestor_szanse As CheckBox
+    Friend WithEvents lb_DodawanieSkryptowOpis As Label
+    Friend WithEvents grid_sql_wlasne As DataGridView
+    Friend WithEvents bt_przyworc_skrypt As Button
+    Friend WithEvents bt_dodaj_skrypt As Button
+    Friend WithEvents Label59 As Label
+    Friend WithEvents Label57 As Label
+    Friend WithEvents cmb_skrypt As ComboBox
+    Friend WithEvents TabWzorceKopiowanie As TabPage
+    Friend WithEvents _templateSourceComboBox As ComboBox
+End Class

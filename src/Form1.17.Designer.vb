@@ -1,0 +1,54 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lb_cpy_pdm_dst_wybr As Windows.Forms.Label
+    Friend WithEvents chl_cpy_pdm_dst_ContextMenuStrip As Windows.Forms.ContextMenuStrip
+    Friend WithEvents CopySelectAllMenuItem As Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyDeselectAllMenuItem As Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tx_cpy_st_sql As Windows.Forms.TextBox
+    Friend WithEvents lb_cpy_st_status As Windows.Forms.Label
+    Friend WithEvents cmb_cpy_st_status As Windows.Forms.ComboBox
+    Friend WithEvents CopyStatusCategoryCheckBox As Windows.Forms.CheckBox
+    Friend WithEvents ch_cpy_st_wnip As Windows.Forms.CheckBox
+    Friend WithEvents CopyStatusStateCheckBox As Windows.Forms.CheckBox
+    Friend WithEvents ch_cpy_st_all As Windows.Forms.CheckBox
+    Friend WithEvents CopyStatusCheckBox As Windows.Forms.CheckBox
+    Friend WithEvents ch_cpy_st_sql As Windows.Forms.CheckBox
+    Friend WithEvents CopyStatusCategoryNameComboBox As Windows.Forms.ComboBox
+    Friend WithEvents CopyStatusFromLabel As Windows.Forms.Label
+    Friend WithEvents CopyStatusFromComboBox As Windows.Forms.ComboBox
+    Friend WithEvents CopyStatusDatePicker As Windows.Forms.DateTimePicker
+    Friend WithEvents CopyStatusDateLabel As Windows.Forms.Label
+    Friend WithEvents CopyButton As Windows.Forms.Button
+    Friend WithEvents pnl_UsunKopie3 As Windows.Forms.Panel
+    Friend WithEvents pnl_UsunKopie1 As Windows.Forms.Panel
+    Friend WithEvents tbc7_Panel2 As Windows.Forms.Panel
+    Friend WithEvents tbc7_Panel1 As Windows.Forms.Panel
+    Friend WithEvents chl_UK_WszystkieBazy As Windows.Forms.CheckBox
+    Friend WithEvents tx_UK_sql_F8_filtr As Windows.Forms.TextBox
+    Friend WithEvents lb_UK_zaznacz_bazy As Windows.Forms.Label
+    Friend WithEvents bt_UK_sql_F8_zamknij As Windows.Forms.Button
+    Friend WithEvents bt_UK_sql_F8_wybierz As Windows.Forms.Button
+    Friend WithEvents pnl_gridsql As Windows.Forms.Panel
+    Friend WithEvents pnl_UsunKopieF8 As Windows.Forms.Panel
+    Friend WithEvents CMnuGridSQL As Windows.Forms.ContextMenuStrip
+    Friend WithEvents ZaznaczWybraneToolStripMenuItem As Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZaznaczAutomatemToolStripMenuItem As Windows.Forms.ToolStripMenuItem
+    Friend WithEvents plus_UK_wszystkie_bazy As Windows.Forms.PictureBox
+    Friend WithEvents ToolStripSeparator3 As Windows.Forms.ToolStripSeparator
+    Friend WithEvents OdznaczWszystkieToolStripMenuItem As Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LicenseCountLabel As Windows.Forms.Label
+    Friend WithEvents ikt_Panel1 As Windows.Forms.Panel
+    Friend WithEvents ch_ikt_PoprawIstniejaceRekordy As Windows.Forms.CheckBox
+    Friend WithEvents lk_ikt_SprawdzWarunek As Windows.Forms.LinkLabel
+    Friend WithEvents lk_ikt_PrzykladWarunku As Windows.Forms.LinkLabel
+    Friend WithEvents tx_ikt_warunek As Windows.Forms.TextBox
+    Friend WithEvents lb_ikt_warunek As Windows.Forms.Label
+    Friend WithEvents ClearMappingsButton As Windows.Forms.Button
+    Friend WithEvents bt_ikt_Zatwierdz As Windows.Forms.Button
+    Friend WithEvents cmb_ikt_PoleDB As Windows.Forms.ComboBox
+    Friend WithEvents lb_ikt_PoleDB As Windows.Forms.Label
+    Friend WithEvents cmb_ikt_PoleGT As Windows.Forms.ComboBox
+    Friend WithEvents lb_ikt_PoleGT As Windows.Forms.Label
+    Friend WithEvents bt_ikt_usun As Windows.Forms.Button
+End Class

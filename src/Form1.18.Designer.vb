@@ -1,0 +1,50 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents bt_ikt_nowy As System.Windows.Forms.Button
+    Friend WithEvents MappingGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents plus_importKart As System.Windows.Forms.PictureBox
+    Friend WithEvents lb_ikt_nagl1 As System.Windows.Forms.Label
+    Friend WithEvents ch_bo_KasujRozrachunkiZastane As CheckBox
+    Friend WithEvents lb_bo_PodmienKonta2 As Label
+    Friend WithEvents tx_bo_PodmienKonta2 As TextBox
+    Friend WithEvents lb_bo_PodmienKonta1 As Label
+    Friend WithEvents tx_bo_PodmienKonta1 As TextBox
+    Friend WithEvents ch_bo_PodmienKonta As CheckBox
+    Friend WithEvents lk_bo_PodmienKonta_Pokaz As LinkLabel
+    Friend WithEvents pb_bo_kasuj_rozrachunki As PictureBox
+    Friend WithEvents pb_bo_zamien_konta As PictureBox
+    Friend WithEvents ch_term_GGT_Slowniki As CheckBox
+    Friend WithEvents ch_cpy_Kategorie_Dopisz As CheckBox
+    Friend WithEvents ch_cpy_Kategorie As CheckBox
+    Friend WithEvents lk_cpy_st_kat As LinkLabel
+    Friend WithEvents lb_cpy_info As Label
+    Friend WithEvents pic_cpy_info As PictureBox
+    Friend WithEvents lk_UK_ZaznaczDok As LinkLabel
+    Friend WithEvents CMnu_Zaznacz As ContextMenuStrip
+    Friend WithEvents CMenu_ZaznaczPoz As ToolStripMenuItem
+    Friend WithEvents CMenu_ZaznaczOd As ToolStripMenuItem
+    Friend WithEvents lk_lic_prg As LinkLabel
+    Friend WithEvents bt_lic_zaznacz As Button
+    Friend WithEvents lk_lic_dopasowanie As LinkLabel
+    Friend WithEvents lk_lic_odznacz_wszystkie As LinkLabel
+    Friend WithEvents pic_SqlPasswordShow As PictureBox
+    Friend WithEvents lb_db_bak_info As Label
+    Friend WithEvents cmb_ikt_Magazyn As ComboBox
+    Friend WithEvents ikt_Panel2 As SplitContainer
+    Friend WithEvents tx_ikt_csv As TextBox
+    Friend WithEvents lb_ikt_csv As Label
+    Friend WithEvents bt_ikt_ZapiszMapowania As Button
+    Friend WithEvents bt_ikt_WczytajMapowania As Button
+    Friend WithEvents plus_pb_sql_restore As PictureBox
+    Friend WithEvents plus_pb_sql_Backup As PictureBox
+    Friend WithEvents plus_pb_sql_attach As PictureBox
+    Friend WithEvents AbortButton As Button
+    Friend WithEvents ch_db_compress As CheckBox
+    Friend WithEvents grid_aa As DataGridView
+    Friend WithEvents lb_ikt_info As Label
+    Friend WithEvents pic_ikt_info As PictureBox
+    Friend WithEvents dt_ikt_DataPw As DateTimePicker
+    Friend WithEvents lb_ikt_DataPw As Label
+    Friend WithEvents lb_cpy_Rew_SchemImpSynch2 As Label
+End Class

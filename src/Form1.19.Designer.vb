@@ -1,0 +1,62 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lb_cpy_Rew_SchemImpSynch1 As System.Windows.Forms.Label
+    Friend WithEvents ch_db_7zip As System.Windows.Forms.CheckBox
+    Friend WithEvents TabSkutekMag As System.Windows.Forms.TabPage
+    Friend WithEvents tx_sm_info As System.Windows.Forms.TextBox
+    Friend WithEvents grid_sm As System.Windows.Forms.DataGridView
+    Friend WithEvents cmb_sm_pdm As System.Windows.Forms.ComboBox
+    Friend WithEvents lb_sm_pdm As System.Windows.Forms.Label
+    Friend WithEvents cmb_pdm4_eppExport As System.Windows.Forms.ComboBox
+    Friend WithEvents lb_sm_Dokum As System.Windows.Forms.Label
+    Friend WithEvents bt_sm_Dokum As System.Windows.Forms.Button
+    Friend WithEvents bt_sm_wywolaj As System.Windows.Forms.Button
+    Friend WithEvents bt_sm_odloz As System.Windows.Forms.Button
+    Friend WithEvents lb_sm_uwaga As System.Windows.Forms.Label
+    Friend WithEvents plus_skutekMag As System.Windows.Forms.PictureBox
+    Friend WithEvents CMnuSkutekMag As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents sm_KopiujWynikToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ch_term_NumStart As System.Windows.Forms.CheckBox
+    Friend WithEvents lk_term_NumStart As System.Windows.Forms.LinkLabel
+    Friend WithEvents lb_db_RecoveryModel As System.Windows.Forms.Label
+    Friend WithEvents bt_db_RecoveyModel As System.Windows.Forms.Button
+    Friend WithEvents lk_db_RecoveyModel As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_db_AutoClose As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_db_CompatLevel As System.Windows.Forms.LinkLabel
+    Friend WithEvents bt_db_CompatLevel As System.Windows.Forms.Button
+    Friend WithEvents db_panel_top As System.Windows.Forms.Panel
+    Friend WithEvents db_panel_db_info As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents lb_db_CompLevel As System.Windows.Forms.Label
+    Friend WithEvents ch_ins_telemetria As System.Windows.Forms.CheckBox
+    Friend WithEvents ch_ikt_PominKhNIP As System.Windows.Forms.CheckBox
+    Friend WithEvents lk_cpy_sch_im As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_cpy_Rew_AnalKh2 As System.Windows.Forms.Label
+    Friend WithEvents lk_cpy_piecz As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_cpy_piecz_wyb As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_cpy_sch_im_wyb As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_cpy_Kategorie As System.Windows.Forms.LinkLabel
+    Friend WithEvents bt_db_backup_SQLUsers As System.Windows.Forms.Button
+    Friend WithEvents lk_db_backup_DIR As System.Windows.Forms.LinkLabel
+    Friend WithEvents TabGTExtProp As System.Windows.Forms.TabPage
+    Friend WithEvents lb_ExtProp_Pdm As System.Windows.Forms.Label
+    Friend WithEvents lb_ExtProp_Info As System.Windows.Forms.Label
+    Friend WithEvents cmb_pdm10_extProp As System.Windows.Forms.ComboBox
+    Friend WithEvents tx_ExtProp_Nazwa As System.Windows.Forms.TextBox
+    Friend WithEvents lb_ExtProp_Nazwa As System.Windows.Forms.Label
+    Friend WithEvents tx_ExtProp_wer As System.Windows.Forms.TextBox
+    Friend WithEvents lb_ExtProp_wer As System.Windows.Forms.Label
+    Friend WithEvents tx_ExtProp_nwer As System.Windows.Forms.TextBox
+    Friend WithEvents lb_ExtProp_nwer As System.Windows.Forms.Label
+    Friend WithEvents bt_ExtProp_GTWer As System.Windows.Forms.Button
+    Friend WithEvents lb_ExtProp_navireo As System.Windows.Forms.Label
+    Friend WithEvents bt_ExtProp_Wgraj As System.Windows.Forms.Button
+    Friend WithEvents ch_term_centrala As System.Windows.Forms.CheckBox
+    Friend WithEvents ch_epp_centrala As System.Windows.Forms.CheckBox
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents st_mag As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tx_ExtProp_Baza As System.Windows.Forms.TextBox
+    Friend WithEvents lb_ExtProp_Baza As System.Windows.Forms.Label
+    Friend WithEvents CMen_Skrypt_Zaznacz As System.Windows.Forms.ContextMenuStrip
+
+End Class

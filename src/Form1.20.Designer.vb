@@ -1,0 +1,50 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuItemSkrypt_Zaznacz As ToolStripMenuItem
+    Friend WithEvents MenuItemSkrypt_Odznacz As ToolStripMenuItem
+    Friend WithEvents ch_skrypt_WszystkieBazy As CheckBox
+    Friend WithEvents pic_skrypt_plus As PictureBox
+    Friend WithEvents ch_sm_wywolaj_kontynuuj As CheckBox
+    Friend WithEvents TabWzroceWydruku As TabPage
+    Friend WithEvents lb_WzorceWydruku As Label
+    Friend WithEvents tbc8 As TabControl
+    Friend WithEvents TabWzorcePoprawa As TabPage
+    Friend WithEvents TabWzorceDomyslne As TabPage
+    Friend WithEvents lb_DomyslneWzorceOpis As Label
+    Friend WithEvents bt_wzpopraw As Button
+    Friend WithEvents bt_wzdodaj As Button
+    Friend WithEvents bt_wzusun As Button
+    Friend WithEvents grid_WzorceDomyslne As DataGridView
+    Friend WithEvents cmb_pdm7 As ComboBox
+    Friend WithEvents Label54 As Label
+    Friend WithEvents cb_wzdomyslne As CheckBox
+    Friend WithEvents TabWzorceNaglowki As TabPage
+    Friend WithEvents lb_NaglStopka_PDM As Label
+    Friend WithEvents lb_NaglStopka_Info As Label
+    Friend WithEvents bt_NaglStopka_Powiel As Button
+    Friend WithEvents grid_NaglStopka As DataGridView
+    Friend WithEvents cmb_pdm9 As ComboBox
+    Friend WithEvents CMnu_AA_Zaznacz As ContextMenuStrip
+    Friend WithEvents MenuItemAA_Zaznacz As ToolStripMenuItem
+    Friend WithEvents MenuItemAA_Odznacz As ToolStripMenuItem
+    Friend WithEvents CMnu_InsMail_Zaznacz As ContextMenuStrip
+    Friend WithEvents MenuItemInsMail_Zaznacz As ToolStripMenuItem
+    Friend WithEvents MenuItemInsMail_Odznacz As ToolStripMenuItem
+    Friend WithEvents CMnu_CpWz_Zaznacz As ContextMenuStrip
+    Friend WithEvents MenuItemInsCpWz_Zaznacz As ToolStripMenuItem
+    Friend WithEvents MenuItemCpWz_Odznacz As ToolStripMenuItem
+    Friend WithEvents bt_NaglStopka_Usun As Button
+    Friend WithEvents bt_NaglStopka_Popraw As Button
+    Friend WithEvents lk_crx_zaznacz_wzorce As LinkLabel
+    Friend WithEvents grid_crx_popraw As DataGridView
+    Friend WithEvents cmb_pdm11_crx As ComboBox
+    Friend WithEvents lb_crx_pdm As Label
+    Friend WithEvents lk_crx_TypWzorcow As LinkLabel
+    Friend WithEvents lk_crx_ZrodloWzorce As LinkLabel
+    Friend WithEvents pnl_crx_top As FlowLayoutPanel
+    Friend WithEvents lb_crx_TypWzorcow As Label
+    Friend WithEvents lb_crx_ZrodloWzorce As Label
+    Friend WithEvents bt_crx_kopia_przegladaj As Button
+    Friend WithEvents tx_crx_kopia_katalog As TextBox
+End Class

@@ -1,0 +1,57 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lk_cpy_Rew_AnalCpy As System.Windows.Forms.LinkLabel
+    Friend WithEvents ch_cpy_Rew_SchemImpOff As System.Windows.Forms.CheckBox
+    Friend WithEvents lk_cpy_Grat_Tresci_Poz As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_cpy_Grat_SkladPlac2 As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_cpy_Grat_SkladPlac As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_cpy_Grat_Tresci As System.Windows.Forms.LinkLabel
+    Friend WithEvents bt_lic_CzyscLicencje As System.Windows.Forms.Button
+    Friend WithEvents bt_ikt_warunek As System.Windows.Forms.Button
+    Friend WithEvents tab_crx_JPKVAT As System.Windows.Forms.TabPage
+    Friend WithEvents bt_CRX_JPKVAT_cofnij As System.Windows.Forms.Button
+    Friend WithEvents bt_CRX_JPKVAT_przerob As System.Windows.Forms.Button
+    Friend WithEvents lb_crx_JPKVAT_info As System.Windows.Forms.Label
+    Friend WithEvents lk_CRX_JPKVAT_towary As System.Windows.Forms.LinkLabel
+    Friend WithEvents ch_CRX_JPKVAT_towary As System.Windows.Forms.CheckBox
+    Friend WithEvents ch_CRX_JPKVAT_podsumowanie As System.Windows.Forms.CheckBox
+    Friend WithEvents lk_ikt_SynchroTwRozKh As System.Windows.Forms.LinkLabel
+    Friend WithEvents spc_ResetLic As System.Windows.Forms.SplitContainer
+    Friend WithEvents lk_sql_overwrite As System.Windows.Forms.LinkLabel
+    Friend WithEvents bt_lic_Load As System.Windows.Forms.Button
+    Friend WithEvents bt_lic_Save As System.Windows.Forms.Button
+    Friend WithEvents lk_sql_sposobBackup As System.Windows.Forms.LinkLabel
+    Friend WithEvents bt_db_sqlsrv As System.Windows.Forms.Button
+    Friend WithEvents ch_term_DeklaracjeKsg As System.Windows.Forms.CheckBox
+    Friend WithEvents plus_pb_deklksg As System.Windows.Forms.PictureBox
+    Friend WithEvents lk_term_DeklaracjeKsg As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_ikt_RodzajImportu As System.Windows.Forms.LinkLabel
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ListaBazSchowekToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMnuKillSQL As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents KopiujWynikToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RozlaczPolaczenieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ch_term_FirmySGT_Pozostaw As System.Windows.Forms.CheckBox
+    Friend WithEvents lb_term_FirmySGT_Pozostaw As System.Windows.Forms.Label
+    Friend WithEvents lk_term_FirmySGT_PozostawUsnPoz As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_term_FirmySGT_PozostawGCWybierz As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_term_FirmySGT_PozostawGrupCech As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_term_TowarySGT_PozostawGCWybierz As System.Windows.Forms.LinkLabel
+    Friend WithEvents lk_term_TowarySGT_PozostawGrupCech As System.Windows.Forms.LinkLabel
+    Friend WithEvents ch_term_TowarySGT_Pozostaw As System.Windows.Forms.CheckBox
+    Friend WithEvents ch_pdm_Lic_OdlaczKontoInsert As System.Windows.Forms.CheckBox
+    Friend WithEvents tab_crx_KSefQR As System.Windows.Forms.TabPage
+    Friend WithEvents lb_crx_qr_info2 As System.Windows.Forms.Label
+    Friend WithEvents lb_crx_qr_info As System.Windows.Forms.Label
+    Friend WithEvents bt_crx_qr_wykonaj As System.Windows.Forms.Button
+    Friend WithEvents ch_term_KompaktujWtrakcie As System.Windows.Forms.CheckBox
+    Friend WithEvents plus_pb_term_komaktuj As System.Windows.Forms.PictureBox
+    Friend WithEvents lb_term_TowarySGT_Pozostaw As System.Windows.Forms.Label
+    Friend WithEvents lk_term_TowarySGT_PozostawUsunPoz As System.Windows.Forms.LinkLabel
+    Friend WithEvents cmb_ExtProp_GTWer As System.Windows.Forms.ComboBox
+    Friend WithEvents ch_term_PominInstynkt As System.Windows.Forms.CheckBox
+    Friend WithEvents ch_crx_qr_male As System.Windows.Forms.CheckBox
+    Friend WithEvents ch_crx_NrNipOdbiorca As System.Windows.Forms.CheckBox
+End Class
