@@ -142,7 +142,7 @@ Partial Public Class Form1
     Private WithEvents bgwLogResult As System.ComponentModel.BackgroundWorker
     Private bgwLogResult_work As Boolean = False
 
-    Private NowaWersja As New UpdateProgramVersion("", "", -1)
+    Private NowaWersja As New UpdateProgramVersion(Reg_Proj_Update_Url, Reg_Proj_XML, -1)
 
     ''' <summary>
     ''' Shared, so every Form1 instance in the process reads and writes the same SQL version values.
