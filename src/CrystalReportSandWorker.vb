@@ -678,7 +678,7 @@ Public Class CrystalReportSandWorker
                     End If
 
                     If UCase(crx_TableNeww.Name) = UCase("adr_HistoriaOdbRALSAZA") Then
-                        bAdrEwidctraFound = True
+                        bAdrHistoriFound = True
                     End If
 
                 Next i
@@ -1531,7 +1531,7 @@ pdsfs:
             crx_DoKsefTableKOR = crx_SubrMain.Database.Tables.Item(GetTableByName(crx_SubrMain, "wy_NumerKSeF"))
             crx_DoKsefdokField = crx_DoKsefTableKOR.Fields.Item(GetFieldByName(crx_DoKsefTableKOR, "wydk_DokId"))
 
-            For i As Integer = 1 To crx_SubrMain.ParameterFields.Count
+            For i As Integer = crx_SubrMain.ParameterFields.Count To 1 Step -1
                 crx_SubrMain.RecordSelectionFormula = ""
                 crx_SubrMain.ParameterFields.Delete(i)
             Next
@@ -1541,14 +1541,14 @@ pdsfs:
             crx_SubR.Links.Add(crx_TblNaglowek_Id, crx_DoKsefdokField)
 
             crx_MainSec = crx_SubrMain.Areas("RH").Sections
-            For iWSekdKS As Integer = 1 To crx_MainSec.Count
+            For iWSekdKS As Integer = crx_MainSec.Count To 1 Step -1
                 If iWSekdKS > 1 Then
                     crx_MainSec.Delete(iWSekdKS)
                 End If
             Next
             System.Runtime.InteropServices.Marshal.FinalReleaseComObject(crx_MainSec)
             crx_MainSec = crx_SubrMain.Areas("RF").Sections
-            For iWSekdKS As Integer = 1 To crx_MainSec.Count
+            For iWSekdKS As Integer = crx_MainSec.Count To 1 Step -1
                 If iWSekdKS > 1 Then
                     crx_MainSec.Delete(iWSekdKS)
                 End If

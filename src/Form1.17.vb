@@ -290,7 +290,7 @@ Partial Public Class Form1
         mass = mass + "FROM master.dbo.sysprocesses INNER JOIN sys.dm_exec_connections ON spid=session_id LEFT JOIN [" + BazaSQL.Replace("]", "]]") + "].dbo.pd_sesja ON (spid=ss_spid and LTRIM (RTRIM (program_name))='InsERT GT' and LTRIM (RTRIM (hostname))=LTRIM(RTRIM(ss_hid)) AND DATEDIFF(second, ss_data, login_time)<30) " + NewLine(1)
         ' A hostproces above zero excludes that client process. The caller here passes -1, which
         ' keeps every process.
-        mass = mass + "WHERE dbid=db_id(" + str2sqlQuot(BazaSQL, False) + ") " + If(hostproces > 0, "AND hostprocess<>" + hostproces.ToString, "") + " AND NOT (LTRIM(RTRIM(hostname))='HOST01.example' AND ss_uid=NULL) GROUP BY hostprocess, ss_hid, ss_uid, ss_apid, client_net_address, loginame, LTRIM (RTRIM (hostname)), LTRIM (RTRIM (program_name)) " + NewLine(1)
+        mass = mass + "WHERE dbid=db_id(" + str2sqlQuot(BazaSQL, False) + ") " + If(hostproces > 0, "AND hostprocess<>" + hostproces.ToString, "") + " AND NOT (LTRIM(RTRIM(hostname))='HOST01.example' AND ss_uid IS NULL) GROUP BY hostprocess, ss_hid, ss_uid, ss_apid, client_net_address, loginame, LTRIM (RTRIM (hostname)), LTRIM (RTRIM (program_name)) " + NewLine(1)
         ' A group is dropped when it has no session match but its host process already has a
         ' matched session, so extra connections of one program fold into its identified row.
         ' Groups with no ss_hid whose program is not 'InsERT GT' are always kept.
@@ -424,10 +424,10 @@ Partial Public Class Form1
             SqlCmd.ExecuteNonQuery()
 
             If drr Is Nothing Then
-                SqlCmd.CommandText = "CREATE USER [" + SqlUserComboBox.Text.Trim.Replace("]", "]]") + "] FOR LOGIN [" + SqlUserComboBox.Text.Trim.Replace("]", "]]") + "]"
+                SqlCmd.CommandText = "CREATE USER [" + DTsqlUsers.Rows(SqlUserComboBox.SelectedIndex).Item("Name").ToString.Trim.Replace("]", "]]") + "] FOR LOGIN [" + DTsqlUsers.Rows(SqlUserComboBox.SelectedIndex).Item("Name").ToString.Trim.Replace("]", "]]") + "]"
                 SqlCmd.ExecuteNonQuery()
 
-                str1 = SqlUserComboBox.Text.Trim
+                str1 = DTsqlUsers.Rows(SqlUserComboBox.SelectedIndex).Item("Name").ToString.Trim
             Else
                 ' An existing mapping keeps its own user name, which role calls must use instead
                 ' of the login name.

@@ -57,7 +57,7 @@ Partial Public Class Form1
             End If
             ' Licznik counts rows already passed. It drives the percentage shown before each row
             ' is processed.
-            Licznik = 0 : LicznikMax = SubjectScripts.Rows.Count
+            Licznik = 0 : LicznikMax = pdm_ins.Rows.Count
             ProgressBar.Visible = Me.Enabled : ProgressBar.Value = 0
             Me.Refresh()
             Application.DoEvents()

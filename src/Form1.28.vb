@@ -544,7 +544,7 @@ Partial Public Class Form1
 
                                                         If TypRozrachunku = InsERT.DokFinTypEnum.gtaDokFinTypNal Or TypRozrachunku = InsERT.DokFinTypEnum.gtaDokFinTypZob Then
                                                             ' Ważność do
-                                                            If Not IsDBNull(TerminPlatnosci) Then FinDok.TerminPlatnosci = TerminPlatnosci
+                                                            If TerminPlatnosci > #1/1/1910# Then FinDok.TerminPlatnosci = TerminPlatnosci
                                                         End If
 
                                                         If TypRozrachunku = InsERT.DokFinTypEnum.gtaDokFinTypNal Or TypRozrachunku = InsERT.DokFinTypEnum.gtaDokFinTypZob Then

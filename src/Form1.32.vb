@@ -337,7 +337,7 @@ Partial Public Class Form1
                             If (oDekretPozycja.Rozrachunek.Typ = DokFinTypEnum.gtaDokFinTypNal Or oDekretPozycja.Rozrachunek.Typ = DokFinTypEnum.gtaDokFinTypZob) AndAlso _
                                 (TypRozr_dkr_inv = DokFinTypEnum.gtaDokFinTypNal Or TypRozr_dkr_inv = DokFinTypEnum.gtaDokFinTypZob) Then
 
-                                If Not IsDBNull(dtTerminPlat) Then
+                                If dtTerminPlat > #1/1/1910# Then
                                     oDekretPozycja.Rozrachunek.TerminPlatnosci = dtTerminPlat
                                 End If
                             End If

@@ -575,6 +575,7 @@ Partial Public Class Form1
                         Next
 
                         cmd += TmpSql & " " & NewLine(1) & "  FROM [" & PodmiotDst & "].dbo.sl_TypEwidVAT DR INNER JOIN [" & PodmiotSrc & "].dbo.sl_TypEwidVAT SR ON DR.te_Id=SR.te_Id"
+                        mycmd.CommandText = cmd : mycmd.ExecuteNonQuery()
 
                     End If
 
@@ -635,6 +636,7 @@ Partial Public Class Form1
                                 Next
 
                                 cmd += TmpSql & " " & NewLine(1) & "  FROM [" & PodmiotDst & "].dbo.sl_EwidVatOss DR INNER JOIN [" & PodmiotSrc & "].dbo.sl_EwidVatOss SR ON DR.evo_Id=SR.evo_Id"
+                                mycmd.CommandText = cmd : mycmd.ExecuteNonQuery()
 
                             End If
 
@@ -1627,6 +1629,7 @@ Partial Public Class Form1
                             Next
 
                             cmd += TmpSql & " " & NewLine(1) & "  FROM [" & PodmiotDst & "].dbo.sl_FormatNumeracji DR INNER JOIN [" & PodmiotSrc & "].dbo.sl_FormatNumeracji SR ON DR.fn_Id=SR.fn_Id"
+                            mycmd.CommandText = cmd : mycmd.ExecuteNonQuery()
                         End If
 
                         ' Formats missing in the destination are inserted with their ids.

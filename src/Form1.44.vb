@@ -13,14 +13,14 @@ Partial Public Class Form1
 
 
     ''' <summary>
-    ''' Returns True when any mapping row has IdPolaGT 3000 or 3001; an empty mapping table gives
+    ''' Returns True when any mapping row has IdPolaGT 3001 or 3002; an empty mapping table gives
     ''' False. The loop does not stop at the first match.
     ''' </summary>
     Private Function SprawdzCzySaZdjecia() As Boolean
         Dim re As Boolean = False
         Dim row As DataRow
         For Each row In DtIktMapowania.Rows
-            If row.Item("IdPolaGT") = 3000 Or row.Item("IdPolaGT") = 3001 Then
+            If row.Item("IdPolaGT") = 3001 Or row.Item("IdPolaGT") = 3002 Then
                 re = True
             End If
         Next row
@@ -133,7 +133,7 @@ Partial Public Class Form1
                     Exit Sub
                 End If
             End If
-            ' With updating enabled, mapping ids 3000 or 3001 trigger a warning that these entries
+            ' With updating enabled, mapping ids 3001 or 3002 trigger a warning that these entries
             ' are always added, never checked for existing ones.
             If Sfera AndAlso ch_ikt_PoprawIstniejaceRekordy.Checked Then
                 If SprawdzCzySaZdjecia() Then
@@ -291,12 +291,12 @@ Partial Public Class Form1
                     DtIkt1 = DtIktDane.Copy
                 End If
                 'najpierw upewniamy sie czy tabela zawiera dane do synchro - jak nie to twozrymy i synchro zalatwimy w nastepnyn kroku
-                If Not IKT_CzyJestPoleDT(DtIkt1, "IdGETITPlk") = True Then
-                    DtIkt1.Columns.Add("IdGETITPlk", Type.GetType("System.Int32"))
+                If Not IKT_CzyJestPoleDT(DtIkt1, "IdRALSAZAPlk") = True Then
+                    DtIkt1.Columns.Add("IdRALSAZAPlk", Type.GetType("System.Int32"))
                 End If
                 Dim i As Integer
                 For i = 1 To DtIkt1.Rows.Count
-                    DtIkt1.Rows.Item(i - 1).Item("IdGETITPlk") = i
+                    DtIkt1.Rows.Item(i - 1).Item("IdRALSAZAPlk") = i
                 Next i
 
 

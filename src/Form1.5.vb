@@ -129,7 +129,7 @@ Partial Public Class Form1
                                         ' Example: productversion "14.0.1000.169" gives major 14
                                         ' and minor 0, so WersjaSQL is 14. WersjaSQL stays -1 when
                                         ' parsing fails or the major is below 9.
-                                        WersjaSQL = Numer_SQL_L + (Numer_SQL_S / 10)
+                                        WersjaSQL = Numer_SQL_L + Numer_SQL_S / 10 ^ WersjaMinor.Length
                                         ' Major times ten selects the server's own level, e.g. 15
                                         ' selects 150 ("2019"). Only majors 9 to 17 have a
                                         ' matching entry in the list.
@@ -186,6 +186,7 @@ Partial Public Class Form1
                         SqlConnection.ClearAllPools()
                     Catch ex As Exception
                     End Try
+                    Return False
                 End If
 
                 ' Past the date limit, the list is refused only for demo mode or for the NIP given

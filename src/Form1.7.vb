@@ -190,7 +190,8 @@ Partial Public Class Form1
                         'Wpisz pod spodem komunikaty błędów
                         For Each dr2 As Object In SqlResultTable.Rows
                             dr = dt.NewRow
-                            dr.Item("Wiadomość") = "   " + dr.Item("Wiadomość")
+                            dr.Item("Wiadomość") = "   " + dr2.Item("Wiadomość")
+                            dt.Rows.Add(dr)
                         Next
                     End If
                     OdswiezDaneBazySQL(bazaSQL, False)

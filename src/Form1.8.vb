@@ -91,6 +91,7 @@ Partial Public Class Form1
                 cntrl_total = 0
                 operacja_ok = 0
             Else
+                cntrl_total = 1 : operacja_ok = 1
                 If zbiorcza = True Then
 
                     ' In batch mode the summary goes into the grid's bound table, column 0, not

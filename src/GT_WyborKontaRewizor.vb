@@ -265,7 +265,7 @@ Public Class GT_WyborKontaRewizor
 
             ' With nothing checked, the multi-select dialog falls back to the current row, as in
             ' single selection.
-            If Not Wybrano Then
+            If Not Wybrano AndAlso _bindingSource.Current IsNot Nothing Then
                 Dim NewRec As DataRow = WybraneKonta.NewRow
                 Dim drv As DataRowView = _bindingSource.Current
                 NewRec("ko_id") = drv("ko_id")
@@ -285,7 +285,7 @@ Public Class GT_WyborKontaRewizor
 
                 WybraneKonta.Rows.Add(NewRec)
             End If
-        Else
+        ElseIf _bindingSource.Current IsNot Nothing Then
             Dim NewRec As DataRow = WybraneKonta.NewRow
             Dim drv As DataRowView = _bindingSource.Current
             NewRec("ko_id") = drv("ko_id")

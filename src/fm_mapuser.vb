@@ -34,7 +34,7 @@ Public Class fm_mapuser
         l = Form1.DTsqlUsers.Rows(cmb_sqlusr.SelectedIndex).Item("Name").ToString.Trim
 
         ' A negative result means the login's kind could not be read. Otherwise it is compared
-        ' with k below: 2 for a Windows group or user, 0 for anything else.
+        ' with k below: 2 for a Windows group, 1 for a Windows user, 0 otherwise.
         t = Form1.spr_user_rodzaj(myconn, l)
         If t < 0 Then
             tipshow(bt_ok, "Błąd odczytu")
@@ -51,7 +51,7 @@ Public Class fm_mapuser
                     Dim k As Int16
                     k = 0
                     If r.Cells("NTGroup").Value Then k = 2
-                    If r.Cells("NTUser").Value Then k = 2
+                    If r.Cells("NTUser").Value Then k = 1
                     ' Only a user of the same kind as the login is remapped; a mismatch is
                     ' reported and the row skipped.
                     If t = k Then

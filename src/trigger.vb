@@ -184,7 +184,7 @@ Public Class trigger
                 For Each ndRow In DTDane.Rows
                     ' Rows with a NULL or empty name, table or type are left out, so objects whose
                     ' parent is not in sys.tables never reach the file.
-                    If Not IsDBNull(ndRow.Item("name")) AndAlso Not IsDBNull(ndRow.Item("nazwa")) AndAlso Not IsDBNull(ndRow.Item("xtype")) _
+                    If ndRow.RowState <> DataRowState.Deleted AndAlso Not IsDBNull(ndRow.Item("name")) AndAlso Not IsDBNull(ndRow.Item("nazwa")) AndAlso Not IsDBNull(ndRow.Item("xtype")) _
                     AndAlso Not String.IsNullOrEmpty(ndRow.Item("name")) AndAlso Not String.IsNullOrEmpty(ndRow.Item("nazwa")) AndAlso Not String.IsNullOrEmpty(ndRow.Item("xtype")) Then
                         spl = ndRow.Item("xtype").ToString.ToUpper.Trim
                         Select Case spl
