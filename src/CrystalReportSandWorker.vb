@@ -450,9 +450,9 @@ Public Class CrystalReportSandWorker
 
         If bch_crx_NagStop_Naglowek Then 'Jeżeli zmiana wysokości nagłówka
             bZmiana = False : parWartMin = -1 : parWartAkt = -1 : parSekcja = -1
-            ' The new height arrives as whole centimetres (Integer), so only full-cm steps are
-            ' possible. For example, 3 cm gives Int(1700.78) = 1700 twips.
-            bNaglZm = CrxCmToTwip(inum_crx_NagStop_NagNowa)
+            ' The new height arrives in hundredths of a centimetre. For example, 300 (3 cm) gives
+            ' Int(1700.78) = 1700 twips.
+            bNaglZm = CrxCmToTwip(inum_crx_NagStop_NagNowa / 100)
             If CrxAktualneParametryNaglStopka(CrxR, 1, parWartMin, parWartAkt, parSekcja) AndAlso parSekcja > 0 Then
                 If bNaglZm >= parWartMin Then
                     Try
@@ -482,7 +482,7 @@ Public Class CrystalReportSandWorker
         If String.IsNullOrEmpty(sWynik) Then
             If bch_crx_NagStop_Stopka Then 'Jeżeli zmiana wysokości stopki
                 bZmiana = False : parWartMin = -1 : parWartAkt = -1 : parSekcja = -1
-                bNaglZm = CrxCmToTwip(inum_crx_NagStop_StoNowa)
+                bNaglZm = CrxCmToTwip(inum_crx_NagStop_StoNowa / 100)
                 If CrxAktualneParametryNaglStopka(CrxR, 2, parWartMin, parWartAkt, parSekcja) AndAlso parSekcja > 0 Then
                     If bNaglZm >= parWartMin Then
                         Try

@@ -52,7 +52,7 @@ Partial Public Class Form1
 
         If BatchModeCheckBox.Checked Then
             If bWersjaPlus = False Then
-                TipShowUni(bt_db_backup, ToolTip1, "Opcja wymaga CynoZa PLUS", True, 1.5D)
+                TipShowUni(bt_db_restore, ToolTip1, "Opcja wymaga CynoZa PLUS", True, 1.5D)
                 Exit Sub
             End If
             If String.IsNullOrEmpty(tx_db_backup.Text) OrElse IO.Directory.Exists(tx_db_backup.Text) = False Then

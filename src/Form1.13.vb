@@ -700,7 +700,7 @@ Partial Public Class Form1
                                 End Try
                                 Exit Sub
                             End If
-                            If blokada_db < New DateTime(1980, 1, 1) Then blokada_db = New DateTime(2099, 12, 31)
+                            If blokada_db < New DateTime(1980, 1, 1) Then blokada_db = New DateTime(1900, 1, 1)
                         End If
                     Else   ' Nie Sferowa
 
@@ -1187,19 +1187,19 @@ Partial Public Class Form1
                                 If rr_jednorazowy = 0 Then
                                     ' The lookup is repeated per row because the pre-check
                                     ' only recorded whether a match existed, not the kh_id.
-                                    tzz = rr_nip.Replace("-", "").Replace(" ", "")
+                                    tzz = rr_nip.Replace("-", "").Replace(" ", "").Replace("PL", "")
                                     Select Case cmb_epp_uzganianie.SelectedIndex
                                         Case 0 ' uzgadnianie po symbolu kontrahenta
                                             tmpStrD = "kh_symbol=" & str2sqlQuot(rr_symbol, True)
                                         Case 1 ' uzgadniając po NIPie, a w przypadku jego braku z nazwą kontrahenta
                                             If Not String.IsNullOrEmpty(tzz) Then
-                                                tmpStrD = "kh_Jednorazowy=0 AND REPLACE (REPLACE (adr_NIP,' ',''),'-','')=" & str2sqlQuot(tzz, True)
+                                                tmpStrD = "kh_Jednorazowy=0 AND REPLACE (REPLACE (REPLACE (adr_NIP,' ',''),'-',''),'PL','')=" & str2sqlQuot(tzz, True)
                                             Else
                                                 tmpStrD = "kh_Jednorazowy=0 AND adr_Nazwa=" & str2sqlQuot(rr_nazwa, True)
                                             End If
                                         Case 2 'uzgadnianie po symbolu kontrahentów i potwierdzenie przez porównanie NIPu
                                             If Not String.IsNullOrEmpty(tzz) Then
-                                                tmpStrD = "kh_symbol=" & str2sqlQuot(rr_symbol, True) & " AND REPLACE (REPLACE (adr_NIP,' ',''),'-','')=" & str2sqlQuot(tzz, True)
+                                                tmpStrD = "kh_symbol=" & str2sqlQuot(rr_symbol, True) & " AND REPLACE (REPLACE (REPLACE (adr_NIP,' ',''),'-',''),'PL','')=" & str2sqlQuot(tzz, True)
                                             Else 'brak NIPu
                                                 tmpStrD = "kh_symbol=" & str2sqlQuot(rr_symbol, True)
                                             End If
@@ -1238,7 +1238,7 @@ Partial Public Class Form1
                                     ' wstawianie płatności i ewentualnego kontrahenta
                                     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
-                                    If use_sfera AndAlso actual_data_sys > blokada_db Then
+                                    If use_sfera AndAlso actual_data_sys <= blokada_db Then
                                         _eppTypRozrachunku = -1
                                         LogResult("BŁĄD: Pominięto rozrachunek (data z okresu blokady) dla dokumentu: " & rr_dokument & " kontrahent: " & rr_nazwa & " (" & rr_symbol & ")" & txx & NewLine(1))
                                     End If

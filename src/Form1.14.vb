@@ -151,13 +151,13 @@ Partial Public Class Form1
                 End If
                 ' The separator checks assume this order: Nal, then Zob, then SZob, then SNal.
                 ' Reordering these blocks means the comma conditions must change too.
-                InsertSQL = InsertSQL & "42, 17, 19"
+                InsertSQL = InsertSQL & "42, 18, 20"
             End If
             If SNal Then
                 If Nal Or Zob Or SZob Then
                     InsertSQL = InsertSQL & ", "
                 End If
-                InsertSQL = InsertSQL & "41, 18, 20"
+                InsertSQL = InsertSQL & "41, 17, 19"
             End If
             ' Only contractor entries (nzf_TypObiektu=1) that still have an unpaid amount are
             ' read, and types 17 to 20 are kept only when nzf_Zaliczka is not zero.

@@ -21,7 +21,7 @@ Partial Public Class Form1
         Dim tmptxt1 As String
         ' A new run is refused while the previous run's log worker is still working.
         If bgwLogResult_work Then
-            tipshowtbc(bt_lic_PodmienLic, "Trwa inna" & NewLine(1) & "operacja", True)
+            tipshowtbc2(bt_dodaj_skrypt, "Trwa inna" & NewLine(1) & "operacja", True)
             Exit Sub
         End If
 

@@ -35,7 +35,7 @@ Partial Public Class Form1
 
         ' Only one operation at a time. The flag is set before the log worker starts.
         If bgwLogResult_work Then
-            tipshowtbc(bt_lic_PodmienLic, "Trwa inna" & NewLine(1) & "operacja", True) : Exit Sub
+            tipshowtbc2(bt_CpWz_kopiuj_wzorce, "Trwa inna" & NewLine(1) & "operacja", True) : Exit Sub
         End If
 
         If (Not bZalogowano) Then tipshowtbc2(bt_CpWz_kopiuj_wzorce, "Nie zalogowano" & NewLine(1) & "do SQLa", True) : Exit Sub

@@ -96,14 +96,14 @@ Partial Public Class Form1
         iil_55 = 0
 
         If Not bZalogowano Then
-            tipshowtbc(bt_kto_polaczony_gt, "Nie zalogowano" & NewLine(1) & "do SQLa", True)
+            tipshowtbc(bt_lic_sgt, "Nie zalogowano" & NewLine(1) & "do SQLa", True)
             Exit Sub
         End If
 
 
         ' A company must be selected, because its row in podmioty supplies the database name.
         If cmb_pdm5_TestDane.SelectedIndex = -1 Then
-            tipshowtbc(bt_kto_polaczony_gt, "Nie jest" & NewLine(1) & "wybrany" & NewLine(1) & "podmiot", True)
+            tipshowtbc(bt_lic_sgt, "Nie jest" & NewLine(1) & "wybrany" & NewLine(1) & "podmiot", True)
             Exit Sub
         End If
 
@@ -131,7 +131,7 @@ Partial Public Class Form1
         QStr = QStr & "FROM (SELECT spid, login_time, last_batch, LTRIM (RTRIM (hostname)) as hostname, client_net_address, program_name, loginame, SUBSTRING (LTRIM (RTRIM (hostname)), CHARINDEX ('%',LTRIM (RTRIM (hostname)))+1,10) as prgid FROM master.dbo.sysprocesses INNER JOIN sys.dm_exec_connections ON spid=session_id WHERE dbid=db_id(" + str2sqlQuot(nm_bazy, False) + ") ) AS ss " + NewLine(1)
         ' pd_Sesja is joined only for hosts not ending in a Sfera code, so Sfera rows keep a NULL
         ' ss_apid. SQLQueryGTProgram then names them from the hostname suffix instead.
-        QStr = QStr & "LEFT JOIN [" + nm_ident & "].dbo.pd_Sesja ON (spid=ss_spid AND RIGHT (RTRIM (hostname),3) NOT IN ('%31','%55','%32','%34')) LEFT JOIN [" + nm_ident & "].dbo.pd_Uzytkownik ON ss_uid=uz_id WHERE (RIGHT (RTRIM (hostname),2)='%8' OR RIGHT (RTRIM (hostname),3) IN ('%31','%55','%32','%34') AND LEN (LTRIM (RTRIM (hostname)))>40) " + NewLine(1)
+        QStr = QStr & "LEFT JOIN [" + nm_ident & "].dbo.pd_Sesja ON (spid=ss_spid AND RIGHT (RTRIM (hostname),3) NOT IN ('%31','%55','%32','%34')) LEFT JOIN [" + nm_ident & "].dbo.pd_Uzytkownik ON ss_uid=uz_id WHERE (RIGHT (RTRIM (hostname),2)='%8' OR RIGHT (RTRIM (hostname),3)='%50' OR RIGHT (RTRIM (hostname),3) IN ('%31','%55','%32','%34') AND LEN (LTRIM (RTRIM (hostname)))>40) " + NewLine(1)
         QStr = QStr & "GROUP BY RTRIM (ISNULL (ss_hid,SUBSTRING (LTRIM (RTRIM (hostname)), CHARINDEX ('@',LTRIM (RTRIM (hostname)))+1,CHARINDEX ('#',LTRIM (RTRIM (hostname)))-CHARINDEX ('@',LTRIM (RTRIM (hostname)))-1))), hostname, prgid, ss_apid, RTRIM (client_net_address), RTRIM (program_name), RTRIM (loginame), RTRIM (uz_Nazwisko+' '+uz_Imie) " + NewLine(1)
         QStr = QStr & "ORDER BY RTRIM (ISNULL (ss_hid,SUBSTRING (LTRIM (RTRIM (hostname)), CHARINDEX ('@',LTRIM (RTRIM (hostname)))+1,CHARINDEX ('#',LTRIM (RTRIM (hostname)))-CHARINDEX ('@',LTRIM (RTRIM (hostname)))-1)))"
 
@@ -216,7 +216,7 @@ Partial Public Class Form1
 
     Private Sub Testy_gt_kopiuj_Click(sender As Object, e As EventArgs) Handles Testy_gt_kopiuj.Click
         If Not (kopiuj_grid_do_schowka(grid_test, True)) Then
-            tipshowtbc2(grid_sql, "Błąd kopiowania do schowka", True)
+            tipshowtbc(grid_test, "Błąd kopiowania do schowka", True)
         End If
     End Sub
 

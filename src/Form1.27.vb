@@ -48,7 +48,7 @@ Partial Public Class Form1
 
 
         If bWersjaPlus = False Then
-            tipshowtbc(CopyButton, "Opcja wymaga CynoZa PLUS", True)
+            tipshowtbc3(bt_bo_przenies, "Opcja wymaga CynoZa PLUS", True)
             Exit Sub
         End If
 

@@ -81,7 +81,7 @@ Partial Public Class Form1
             If Not IsDBNull(oKh.GrupaId) Then
                 Dim GrupaNazwa As String = ""
                 Dim GrupaId As Integer = -1
-                If sql_Select_Value(SqlConnNew, True, GrupaNazwa, "SELECT grk_id, grk_nazwa FROM dbo.sl_GrupaKh WHERE grk_id=" & CInt(oKh.GrupaId).ToString, "grk_nazwa", "Błąd sprawdzania Nazwy Grupy Kontrahenta") Then
+                If sql_Select_Value(SqlConnOld, True, GrupaNazwa, "SELECT grk_id, grk_nazwa FROM dbo.sl_GrupaKh WHERE grk_id=" & CInt(oKh.GrupaId).ToString, "grk_nazwa", "Błąd sprawdzania Nazwy Grupy Kontrahenta") Then
                     If GrupaNazwa.Trim.Length > 0 Then GrupaId = PodajKatCh(GrupaNazwa, EnumKatCecha.GrupaKh, SqlConnNew).ID
                     If GrupaId > 0 Then
                         oKhN.GrupaId = GrupaId
@@ -109,7 +109,7 @@ Partial Public Class Form1
                 Dim TerminPlatnosciNazwa As String = ""
                 Dim TerminPlatnosciId As Integer = -1
 
-                If sql_Select_Value(SqlConnNew, True, TerminPlatnosciNazwa, "SELECT fp_id, fp_nazwa FROM dbo.sl_FormaPlatnosci WHERE fp_id=" & CInt(oKh.KredytKupieckiTerminId).ToString, "fp_nazwa", "Błąd sprawdzania Formy Płatności") Then
+                If sql_Select_Value(SqlConnOld, True, TerminPlatnosciNazwa, "SELECT fp_id, fp_nazwa FROM dbo.sl_FormaPlatnosci WHERE fp_id=" & CInt(oKh.KredytKupieckiTerminId).ToString, "fp_nazwa", "Błąd sprawdzania Formy Płatności") Then
                     If TerminPlatnosciNazwa.Trim.Length > 0 Then TerminPlatnosciId = PodajKatCh(TerminPlatnosciNazwa, EnumKatCecha.FormaPlatnosci, SqlConnNew).ID
                     If TerminPlatnosciId > 0 Then
                         oKhN.KredytKupieckiTerminId = TerminPlatnosciId
@@ -151,7 +151,7 @@ Partial Public Class Form1
                 Dim NazwaPersonelu As String = ""
                 Dim PersonelId As Integer = -1
 
-                If sql_Select_Value(SqlConnNew, True, NazwaPersonelu, "SELECT uz_id, LTRIM (RTRIM (uz_Nazwisko+' '+uz_Imie)) as uz_nazwa FROM dbo.pd_Uzytkownik WHERE uz_id=" & CInt(oKh.OpiekunId).ToString, "uz_nazwa", "Błąd sprawdzania Nazwy Użytkownika") Then
+                If sql_Select_Value(SqlConnOld, True, NazwaPersonelu, "SELECT uz_id, LTRIM (RTRIM (uz_Nazwisko+' '+uz_Imie)) as uz_nazwa FROM dbo.pd_Uzytkownik WHERE uz_id=" & CInt(oKh.OpiekunId).ToString, "uz_nazwa", "Błąd sprawdzania Nazwy Użytkownika") Then
                     If NazwaPersonelu.Trim.Length > 0 Then PersonelId = PodajKatCh(NazwaPersonelu, EnumKatCecha.Personel, SqlConnNew).ID
 
                     If PersonelId > 0 Then
@@ -178,7 +178,7 @@ Partial Public Class Form1
                 Dim NazwaKraju As String = ""
                 Dim KrajId As Integer = -1
 
-                If sql_Select_Value(SqlConnNew, True, NazwaKraju, "SELECT pa_id, pa_nazwa FROM dbo.sl_Panstwo WHERE pa_id=" & CInt(oKh.Panstwo).ToString, "pa_nazwa", "Błąd sprawdzania Nazwy Państwa") Then
+                If sql_Select_Value(SqlConnOld, True, NazwaKraju, "SELECT pa_id, pa_nazwa FROM dbo.sl_Panstwo WHERE pa_id=" & CInt(oKh.Panstwo).ToString, "pa_nazwa", "Błąd sprawdzania Nazwy Państwa") Then
                     If NazwaKraju.Trim.Length > 0 Then KrajId = PodajKatCh(NazwaKraju, EnumKatCecha.Panstwo, SqlConnNew).ID
                     If KrajId > 0 Then
                         oKhN.Panstwo = KrajId
@@ -221,7 +221,7 @@ Partial Public Class Form1
                 Dim RabatNazwa As String = ""
                 Dim RabatId As Integer = -1
 
-                If sql_Select_Value(SqlConnNew, True, RabatNazwa, "SELECT rt_id, rt_nazwa FROM dbo.sl_Rabat WHERE rt_id=" & CInt(oKh.RabatPrzySprzedazyId).ToString, "rt_nazwa", "Błąd sprawdzania Nazwy Rabatu") Then
+                If sql_Select_Value(SqlConnOld, True, RabatNazwa, "SELECT rt_id, rt_nazwa FROM dbo.sl_Rabat WHERE rt_id=" & CInt(oKh.RabatPrzySprzedazyId).ToString, "rt_nazwa", "Błąd sprawdzania Nazwy Rabatu") Then
                     If RabatNazwa.Trim.Length > 0 Then RabatId = PodajKatCh(RabatNazwa, EnumKatCecha.Rabat, SqlConnNew).ID
                     If RabatId > 0 Then
                         oKhN.RabatPrzySprzedazyId = RabatId
@@ -271,7 +271,7 @@ Partial Public Class Form1
                 Dim CechaNazwa As String = ""
                 Dim CechaId As Integer = -1
 
-                If sql_Select_Value(SqlConnNew, True, CechaNazwa, "SELECT ckh_id, ckh_nazwa FROM dbo.sl_CechaKh WHERE ckh_id=" & CInt(Cecha.Id).ToString, "ckh_nazwa", "Błąd sprawdzania Nazwy Cechy") Then
+                If sql_Select_Value(SqlConnOld, True, CechaNazwa, "SELECT ckh_id, ckh_nazwa FROM dbo.sl_CechaKh WHERE ckh_id=" & CInt(Cecha.Id).ToString, "ckh_nazwa", "Błąd sprawdzania Nazwy Cechy") Then
                     If CechaNazwa.Trim.Length > 0 Then CechaId = PodajKatCh(CechaNazwa, EnumKatCecha.CechaKh, SqlConnNew).ID
                 End If
                 ' Only a positive id is added. Features that cannot be matched are skipped, and

@@ -227,7 +227,7 @@ Partial Public Class Form1
         Dim DokS As InsERT.SuDokument = Nothing
         Dim _BB As Boolean = False, _kontynuuj As Boolean = False
 
-        If Not SM_StartSfera(bt_sm_odloz, myCon, gg, ss, EE, is2000) Then
+        If Not SM_StartSfera(bt_sm_wywolaj, myCon, gg, ss, EE, is2000) Then
             Exit Sub
         End If
 

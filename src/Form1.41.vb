@@ -358,7 +358,7 @@ Partial Public Class Form1
 
         If ch_crx_NagStop_Naglowek.Checked OrElse ch_crx_NagStop_Stopka.Checked Then
             ' Operation kind 2. bPar1 and bPar2 tell which sections to change, and iPar1 and iPar2
-            ' carry the new heights.
+            ' carry the new heights in 0.01 cm.
             bt_crx_wykonaj_modyfikacje(bt_crx_NagStop_Przerob, 2,
                                       "Zmiana wysokości Nagłówka/Stopki strony:", "Czy na pewno zmienić wysokość nagłówka/Stopki strony wzorca wydruku ?",
                                       New Integer() {}, "",
@@ -367,8 +367,8 @@ Partial Public Class Form1
                                       False,
                                       False,
                                       False,
-                                      num_crx_NagStop_NagNowa.Value,
-                                      num_crx_NagStop_StoNowa.Value
+                                      CInt(num_crx_NagStop_NagNowa.Value * 100),
+                                      CInt(num_crx_NagStop_StoNowa.Value * 100)
                                      )
         Else
 

@@ -63,11 +63,11 @@ Partial Public Class Form1
                     [xOr].AppendChild(xDoc.CreateElement("Wersja")).AppendChild(xDoc.CreateTextNode(wersja.ToString))
                     [xOr].AppendChild(xDoc.CreateElement("PoprawSfera")).AppendChild(xDoc.CreateTextNode(If(ch_ikt_PoprawIstniejaceRekordy.Checked, "1", "0")))
                     ' SynchroWg is written only for types 1 and 4 and PominTenSamNIP only for type
-                    ' 2. The loader reads them back under the same type conditions.
+                    ' 3. The loader reads them back under the same type conditions.
                     If srWarunek = 1 OrElse srWarunek = 4 Then
                         [xOr].AppendChild(xDoc.CreateElement("SynchroWg")).AppendChild(xDoc.CreateTextNode(cmbM_ikt_SynchKhTw.WybraneId.ToString))
                     End If
-                    If srWarunek = 2 Then
+                    If srWarunek = 3 Then
                         [xOr].AppendChild(xDoc.CreateElement("PominTenSamNIP")).AppendChild(xDoc.CreateTextNode(If(ch_ikt_PominKhNIP.Checked, "1", "0")))
                     End If
 
@@ -109,7 +109,7 @@ Partial Public Class Form1
         Dim bLoadOK As Boolean = True
         Dim qSQL As Integer
         'Sprawdzenie warunków
-        srWarunek = SprawdzWarunki(bt_ikt_ZapiszMapowania)
+        srWarunek = SprawdzWarunki(bt_ikt_WczytajMapowania)
         ' -1 means a blocking condition was already reported. 0 means no import type is chosen.
         If srWarunek >= 0 Then
             If srWarunek = 0 Then
@@ -180,7 +180,7 @@ Partial Public Class Form1
                                 ch_ikt_PoprawIstniejaceRekordy.Checked = iDG2 = 1
                             End If
                             iDG2 = -1
-                            If srWarunek = 2 Then
+                            If srWarunek = 3 Then
                                 If FindDataXmlType(xList(0), "PominTenSamNIP", iDG2) = True AndAlso iDG2 > -1 AndAlso iDG2 < 2 Then
                                     ch_ikt_PominKhNIP.Checked = iDG2 = 1
                                 End If
