@@ -55,4 +55,14 @@ Public Class SlipsTests
         Assert.Equal("", Wywolaj(New CrystalReportSandWorker, "CrxDorobOdbiorceWarunek", r, False, 107, "db"))
         Assert.Equal(1, r.Database.Tables.Count)
     End Sub
+
+    ' CrxZmienNaglowekStopka: wysokość przychodzi w 0,01 cm (Form1.41), 250 to 2,5 cm = 1417 twipów
+    <Fact>
+    Public Sub CrxStopka_WysokoscWSetnychCm()
+        Dim r As CRAXDRT.Report = New CRAXDRT.Application().NewReport()
+        Dim s As CRAXDRT.Section = r.Areas("PF").Sections.Add()
+        s.Name = "PageFooter"
+        Assert.Equal("", Wywolaj(New CrystalReportSandWorker, "CrxZmienNaglowekStopka", r, False, True, 0, 250))
+        Assert.Equal(1417, s.Height)
+    End Sub
 End Class
