@@ -274,14 +274,14 @@ Partial Public Class Form1
 #End Region
 
 #Region "Bilans otwarcia"
-    Private Sub rb_bo_BO_CheckedChanged(sender As Object, e As EventArgs) Handles rb_bo_BO.CheckedChanged
+    Private Sub rb_bo_BO_CheckedChanged(sender As Object, e As EventArgs) Handles OpeningBalanceRadioButton.CheckedChanged
         lb_bo_PK_konto.Visible = False : lb_bo_PK_Rejestr.Visible = False : lb_bo_PK_Rodzaj.Visible = False : lb_dt_bo_pk.Visible = False : ch_bo_PK_RozliczRozrachunki.Visible = False
         bt_bo_PK_konto.Visible = False : cmb_bo_PK_Rejestr.Visible = False : PostingTypeComboBox.Visible = False : PostingDatePicker.Visible = False : tx_bo_PK_konto.Visible = False
         ch_bo_KasujRozrachunkiZastane.Visible = True
         pb_bo_kasuj_rozrachunki.Visible = True
     End Sub
 
-    Private Sub rb_bo_PK_CheckedChanged(sender As Object, e As EventArgs) Handles rb_bo_PK.CheckedChanged
+    Private Sub rb_bo_PK_CheckedChanged(sender As Object, e As EventArgs) Handles PostingRadioButton.CheckedChanged
         lb_bo_PK_konto.Visible = True : lb_bo_PK_Rejestr.Visible = True : lb_bo_PK_Rodzaj.Visible = True : lb_dt_bo_pk.Visible = True
         ' Resetting the posting type to 0 keeps the settlement option hidden until another type is
         ' picked.

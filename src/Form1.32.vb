@@ -513,7 +513,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub mnu_cpy_chl_zaznacz_Click(sender As Object, e As EventArgs) Handles mnu_cpy_chl_zaznacz.Click
+    Private Sub mnu_cpy_chl_zaznacz_Click(sender As Object, e As EventArgs) Handles CopySelectAllMenuItem.Click
         Dim i As Integer
         ' Stops at Count - 4, so the last three items are never checked by this menu option. The
         ' uncheck option clears them all.
@@ -522,7 +522,7 @@ Partial Public Class Form1
         Next
     End Sub
 
-    Private Sub mnu_cpy_chl_Odznacz_Click(sender As Object, e As EventArgs) Handles mnu_cpy_chl_Odznacz.Click
+    Private Sub mnu_cpy_chl_Odznacz_Click(sender As Object, e As EventArgs) Handles CopyDeselectAllMenuItem.Click
         Dim i As Integer
         For i = 0 To chl_cpy_pdm_dst.Items.Count - 1
             chl_cpy_pdm_dst.SetItemChecked(i, False)

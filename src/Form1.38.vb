@@ -330,7 +330,7 @@ Partial Public Class Form1
         TipShowUni(bt_db_attach, ToolTip1, "Opcja" & NewLine(1) & "wymaga" & NewLine(1) & "CynoZa" & NewLine(1) & "PLUS", True, 1.5D)
     End Sub
 
-    Private Sub bt_db_przerwij_Click(sender As System.Object, e As System.EventArgs) Handles bt_db_przerwij.Click
+    Private Sub bt_db_przerwij_Click(sender As System.Object, e As System.EventArgs) Handles AbortButton.Click
         ' This only raises the flag. The running operation has to check it to stop, and this
         ' handler never clears it.
         DBPrzerwijProces = True

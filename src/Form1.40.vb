@@ -301,7 +301,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItemInsCrx_Wybrane_Click(sender As Object, e As EventArgs) Handles MenuItemInsCrx_Wybrane.Click
-        grid_UstawWybrane(False, True, grid_crx_popraw, "wzw_id", "Zaznacz")
+        dgv_UstawWybrane(grid_crx_popraw, "wzw_id", "Zaznacz", False, True)
     End Sub
 
     Private Sub tbc_Crx_operacje_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tbc_Crx_operacje.SelectedIndexChanged

@@ -324,7 +324,7 @@ Partial Public Class Form1
                                     ' most 512 bytes, so one GetBytes call of up to 1024 bytes
                                     ' takes the whole row. ln is the byte count actually written.
                                     ln = SdataReader.GetBytes(0, 0, buffer, 0, 1024)
-                                    DestFileStream.Write(buffer, 0, Convert.ToInt32(ln))
+                                    DestFileStream.Write(buffer, 0, System.Convert.ToInt32(ln))
                                     TotalBytesCopied += ln
                                     ' Percent of the size reported by RESTORE HEADERONLY. For
                                     ' example, 512000 of 1024000 bytes gives 50. An unknown size

@@ -1,0 +1,163 @@
+Public Class Form1SqlTests
+
+    Private Shared Sub NaWatkuSTA(akcja As Action)
+        Dim blad As Exception = Nothing
+        Dim t As New Threading.Thread(Sub()
+                                Try
+                                    akcja()
+                                Catch ex As Exception
+                                    blad = ex
+                                End Try
+                            End Sub)
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If blad IsNot Nothing Then Throw blad
+    End Sub
+
+    ' Zamyka komunikaty (MsgBox) otwarte w trakcie akcji, żeby test nie czekał na użytkownika.
+    Private Shared Sub ZamykajOkna(f As Form, akcja As Action)
+        Dim tm As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tm.Tick, Sub()
+                                Dim okna(Application.OpenForms.Count - 1) As Form
+                                CType(Application.OpenForms, Collections.ICollection).CopyTo(okna, 0)
+                                For Each o As Form In okna
+                                    If o IsNot f Then o.Close()
+                                Next
+                            End Sub
+        tm.Start()
+        Try
+            akcja()
+        Finally
+            tm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DtWynikSQLClear_ZKolumnamiDajeWiadomoscIBlad_BezKolumnPusta()
+        Dim f As New Form1
+        f.SqlResultTable.Columns.Add("x")
+        f.SqlResultTable.Rows.Add("a")
+        f.DtWynikSQLClear(True)
+        Assert.Equal(0, f.SqlResultTable.Rows.Count)
+        Assert.Equal(2, f.SqlResultTable.Columns.Count)
+        Assert.Equal(GetType(String), f.SqlResultTable.Columns("Wiadomość").DataType)
+        Assert.Equal(GetType(Integer), f.SqlResultTable.Columns("iBlad").DataType)
+        f.DtWynikSQLClear(False)
+        Assert.Equal(0, f.SqlResultTable.Columns.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CopySqlParameters_KlonujeWTejSamejKolejnosci()
+        Dim src = {New SqlClient.SqlParameter("@P1", 5), New SqlClient.SqlParameter("@P2", "a")}
+        Dim cmd As New SqlClient.SqlCommand, cmd2 As New SqlClient.SqlCommand
+        cmd.Parameters.AddRange(src)
+        Dim dst As SqlClient.SqlParameter() = Nothing
+        Dim f As New Form1
+        f.CopySqlParameters(src, dst)
+        Assert.Equal(2, dst.Length)
+        Assert.Equal("@P2", dst(1).ParameterName)
+        Assert.Equal("a", dst(1).Value)
+        Assert.NotSame(src(0), dst(0))
+        ' Klon nie należy do kolekcji cmd, więc drugie polecenie go przyjmuje.
+        cmd2.Parameters.AddRange(dst)
+    End Sub
+
+    <Fact>
+    Public Sub KopiujGridDoSchowka_WidoczneKolumnyTabulatorem_NaglowekNaZadanie()
+        NaWatkuSTA(Sub()
+                       Dim f As New Form1
+                       Dim dt As New DataTable
+                       dt.Columns.Add("Numer") : dt.Columns.Add("Ukryta") : dt.Columns.Add("Data")
+                       dt.Rows.Add("FS 1", "x", "2024-01-02")
+                       f.grid_test.DataSource = dt
+                       f.grid_test.Columns("Ukryta").Visible = False
+                       Assert.True(f.kopiuj_grid_do_schowka(f.grid_test, True))
+                       Assert.Equal("Numer" & vbTab & "Data" & vbCrLf & "FS 1" & vbTab & "2024-01-02" & vbCrLf, Clipboard.GetText)
+                       Assert.True(f.kopiuj_grid_do_schowka(f.grid_test, False))
+                       Assert.Equal("FS 1" & vbTab & "2024-01-02" & vbCrLf, Clipboard.GetText)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SqlWykonajBaza_BezSerwera_ZbiorczoWpisujeBladDoWyniku()
+        NaWatkuSTA(Sub()
+                       Dim f As New Form1
+                       f.tx_SqlSrv.Text = "127.0.0.1,1"
+                       f.DtWynikSQLClear(True)
+                       Dim ok As Boolean = True
+                       ZamykajOkna(f, Sub() ok = f.sql_wykonaj_baza(Form1.RodzajRaportowaniaZakonczenia.Brak, Form1.RodzajBlokadyBazy.BrakBlokadyBazy, False, f.bt_db_AutoClose, "master", "Firma", "SELECT 1", "", "", True, True, True, True))
+                       Assert.False(ok)
+                       Assert.Equal("Baza SQL: Firma.....BŁĄD", f.SqlResultTable.Rows(0)("Wiadomość"))
+                       Assert.Equal("   Błąd połączenia z serwerem SQL", f.SqlResultTable.Rows(1)("Wiadomość"))
+                       Assert.Equal(1, f.SqlResultTable.Rows(1)("iBlad"))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OdswiezDaneBazySQL_PustaNazwa_ZerujeEtykiety()
+        Dim f As New Form1
+        f.lb_db_Status.Text = "Status bazy: ONLINE"
+        f.OdswiezDaneBazySQL("", True)
+        Assert.Equal("Status bazy:", f.lb_db_Status.Text)
+        Assert.Equal("Rozmiar bazy:", f.lb_db_RozmiarBazy.Text)
+    End Sub
+
+    <Fact>
+    Public Sub UstawInfoAbo_WersjaDemoUkrywaAbonament()
+        Dim f As New Form1
+        f.UstawInfoAbo(Today)
+        Assert.False(f.lb_Abonament.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub TermKhPozostaw_ZaleznyOdFirmISwojegoZnacznika()
+        Dim f As New Form1
+        f.ch_term_FirmySGT.Enabled = True : f.ch_term_FirmySGT.Checked = True
+        f.term_KhPozostawGCZmiana()
+        f.ch_term_FirmySGT_Pozostaw.Checked = True
+        f.term_KhPozostawGCZmiana()
+        Assert.True(f.lk_term_FirmySGT_PozostawGCWybierz.Enabled)
+        f.ch_term_FirmySGT.Checked = False
+        f.term_KhPozostawGCZmiana()
+        Assert.False(f.ch_term_FirmySGT_Pozostaw.Checked)
+        Assert.False(f.lk_term_FirmySGT_PozostawGCWybierz.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub UKZaznacz_KopieZWersjiIWersjaBazy()
+        Dim f As New Form1
+        f.DTGridSQL = New DataTable
+        f.DTGridSQL.Columns.Add("Zaznacz", GetType(Boolean)) : f.DTGridSQL.Columns.Add("Nazwa_Podmiotu") : f.DTGridSQL.Columns.Add("pd_Wersja")
+        f.DTGridSQL.Rows.Add(False, "Firma (kopia z wersji 1.86)", "1.87")
+        f.DTGridSQL.Rows.Add(False, "Firma (kopia z wersji 1.85)", "1.86")
+        f.DTGridSQL.Rows.Add(False, "Firma 1.86", "1.87")
+        f.tx_UK_kopia_z_wersji.Text = "1.86"
+        f.bt_UK_Zaznacz_Click(Nothing, Nothing)
+        Assert.True(CBool(f.DTGridSQL.Rows(0)("Zaznacz")))
+        Assert.False(CBool(f.DTGridSQL.Rows(1)("Zaznacz")) OrElse CBool(f.DTGridSQL.Rows(2)("Zaznacz")))
+        f.tx_UK_kopia_z_wersji.Text = ""
+        f.tx_UK_wersja.Text = "1.86"
+        f.bt_UK_Zaznacz_Click(Nothing, Nothing)
+        Assert.True(CBool(f.DTGridSQL.Rows(1)("Zaznacz")))
+    End Sub
+
+    <Fact>
+    Public Sub Log_PiszeDoOknaResult()
+        NaWatkuSTA(Sub()
+                       Dim f As New Form1
+                       Dim r As New result
+                       r.Show()
+                       Application.DoEvents()
+                       GetType(Form1).GetField("_cancelState", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, r)
+                       f.LogResult("abc ")
+                       f.LogResultRTF("<b>def</b>")
+                       f.LogProcent(40)
+                       Assert.Equal("abc def", r.tx_Opis.Text.Trim)
+                       Assert.Equal(40, r.pg1.Value)
+                       f.LogPrzyciski()
+                       Assert.True(r.bt_zamknij.Visible)
+                       r.Close()
+                   End Sub)
+    End Sub
+End Class
