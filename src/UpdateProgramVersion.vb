@@ -36,7 +36,7 @@ Public Class UpdateProgramVersion
         Return Path.Combine(sFolder, Path.GetFileName(u.LocalPath))
     End Function
 
-    Public Function DownloadUpdateFiles(ByVal user As String, ByVal haslo As String, ByVal pb As ProgressBar) As Boolean
+    Public Function DownloadUpdateFiles(ByVal user As String, ByVal haslo As String, ByVal pb As ToolStripProgressBar) As Boolean
         Try
             Directory.CreateDirectory(sFolder)
             Using wc As New Net.WebClient With {.Credentials = New Net.NetworkCredential(user, haslo)}

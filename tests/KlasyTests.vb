@@ -57,7 +57,7 @@ Public Class KlasyTests
         Assert.True(u.UpdateInfoVersion())
         Assert.Equal({4020, 110}, {u.NewProgramVersion, u.NewProgramVersionRightsRequired})
         Assert.Equal("Poprawki", u.NewProgramVersionDescription)
-        Assert.True(u.DownloadUpdateFiles("u", "p", New ProgressBar))
+        Assert.True(u.DownloadUpdateFiles("u", "p", New ToolStripProgressBar))
         Assert.Equal("N", File.ReadAllText(Path.Combine(Path.GetTempPath(), "CynoZaTest", "nowy.txt")))
         Assert.False(New UpdateProgramVersion(url, "CynoZa2", -1).UpdateInfoVersion())
     End Sub
