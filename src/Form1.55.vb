@@ -688,12 +688,17 @@ Partial Public Class Form1
             lewo2 = """" & Strings.Left(st.Replace(vbCrLf, vbCr & vbCrLf), liczba).Replace("""", """""") & """"
         End If
     End Function
+    Private Function IKT_EPPZapisz_Naglowek(SW As System.IO.StreamWriter, DtOd As Date, DtDo As Date, Optional WersjaEPP As String = "1.05", Optional StronaKodowa As String = "1250", Optional CelEPP As String = "3") As Boolean
+        Return Zapisz_Naglowek_Epp(SW, Nothing, Nothing, DtOd, DtDo, Reg_Proj, WersjaEPP, StronaKodowa, CInt(CelEPP))
+    End Function
     ''' <summary>
-    ''' Writes the [INFO] line followed by a blank line. Values in this line are separated by ", "
-    ''' (comma and space), unlike the section rows. StronaKodowa is only written as text; this
+    ''' Writes the [INFO] line followed by a blank line. The company fields come from rwPodmiot (a
+    ''' podmioty row) and the warehouse fields from rwMagazyn (an sl_Magazyn row); either may be
+    ''' Nothing, and then the CynoZa defaults below are written. Values in this line are separated
+    ''' by ", " (comma and space), unlike the section rows. StronaKodowa is only written as text; this
     ''' method does not set SW's encoding.
     ''' </summary>
-    Private Function IKT_EPPZapisz_Naglowek(SW As System.IO.StreamWriter, DtOd As Date, DtDo As Date, Optional WersjaEPP As String = "1.05", Optional StronaKodowa As String = "1250", Optional CelEPP As String = "3") As Boolean
+    Friend Function Zapisz_Naglowek_Epp(SW As System.IO.StreamWriter, rwPodmiot As DataRow, rwMagazyn As DataRow, DtOd As Date, DtDo As Date, Program As String, WersjaEPP As String, StronaKodowa As String, CelEPP As Integer) As Boolean
         Dim LZap As Boolean = True
 
         Dim wEppCel As String 'Cel jaki ma służyć plik do wymiany danych
@@ -718,9 +723,9 @@ Partial Public Class Form1
         Dim wNazwaSerwisu As String 'varchar(20) — Nazwa serwisu
         Dim wFlaga As Byte
 
-        wEppCel = CelEPP
-        ' Reg_Proj fills both the server and the database fields, cut to 255 and 35 characters.
-        wSerwer = Reg_Proj
+        wEppCel = CelEPP.ToString
+        ' Program fills both the server and the database fields, cut to 255 and 35 characters.
+        wSerwer = Program
         wTyp = "PLIK"
         wFirmaNazwaSkr = "CynoZa Import Danych"
         wFirmaNazwaPelna = "CynoZa Import Danych"
@@ -734,13 +739,27 @@ Partial Public Class Form1
         wAnalityka = ""
         wOkresOD = DtOd
         wOkresDO = DtDo
-        wBazaDanych = Reg_Proj
+        wBazaDanych = Program
         ' The system date is the day of writing, independent of DtOd and DtDo.
         wDataSystemowa = Date.Today
         wKraj = "Polska"
         wKrajISO = "PL"
         wNazwaSerwisu = ""
         wFlaga = 1
+        If rwPodmiot IsNot Nothing Then
+            wFirmaNazwaSkr = rwPodmiot("adr_Nazwa").ToString.Trim
+            wFirmaNazwaPelna = rwPodmiot("adr_NazwaPelna").ToString.Trim
+            wFirmaMiejscowosc = rwPodmiot("adr_Miejscowosc").ToString.Trim
+            wFirmaLokal = rwPodmiot("adr_Kod").ToString.Trim
+            wFirmaUlica = rwPodmiot("adr_Adres").ToString.Trim
+            wFirmaNIP = rwPodmiot("adr_nip").ToString.Trim
+        End If
+        If rwMagazyn IsNot Nothing Then
+            wMagazynSymbol = rwMagazyn("mag_symbol").ToString.Trim
+            wMagazynNazwa = rwMagazyn("mag_nazwa").ToString.Trim
+            wMagazynOpis = rwMagazyn("mag_opis").ToString.Trim
+            wAnalityka = rwMagazyn("mag_analityka").ToString.Trim
+        End If
 
         Try
             SW.WriteLine("[INFO]")
@@ -757,7 +776,7 @@ Partial Public Class Form1
             LZap = False
         End Try
 
-        IKT_EPPZapisz_Naglowek = LZap
+        Zapisz_Naglowek_Epp = LZap
     End Function
     ''' <summary>
     ''' Adds or updates the price with id CenaId on LPoz from column PoleDB. Values that are
