@@ -106,7 +106,7 @@ Partial Public Class Form1
         Dim result As Boolean = True
 
         ' Declining the overwrite returns False, which the caller reports as an error.
-        If System.IO.File.Exists(tx_file.Text.Trim()) Then
+        If System.IO.File.Exists(FileNameEPP) Then
             Dim qp = MsgBox("Podany plik " & FileNameEPP & " istnieje. Czy go nadpisać ?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "Pytanie")
             If qp = MsgBoxResult.No Then
                 dt.Dispose()
