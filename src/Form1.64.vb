@@ -84,6 +84,7 @@ Partial Public Class Form1
             New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = 2, .Nazwa = "Magazyny"},
             New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = 3, .Nazwa = "Kasy gotówkowe"},
             New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = 4, .Nazwa = "Rachunki bankowe podmiotu"}}, False, "")
+        TerminatorInit()
     End Sub
 
     ''' <summary>
