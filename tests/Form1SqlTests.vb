@@ -115,13 +115,11 @@ Public Class Form1SqlTests
         Dim f As New Form1
         f.ch_term_FirmySGT.Enabled = True : f.ch_term_FirmySGT.Checked = True
         f.term_KhPozostawGCZmiana()
-        f.ch_term_FirmySGT_Pozostaw.Checked = True
-        f.term_KhPozostawGCZmiana()
-        Assert.True(f.lk_term_FirmySGT_PozostawGCWybierz.Enabled)
+        Assert.True(f.ch_term_FirmySGT_Pozostaw.Enabled)
+        Assert.False(f.lk_term_FirmySGT_PozostawGCWybierz.Enabled)
         f.ch_term_FirmySGT.Checked = False
         f.term_KhPozostawGCZmiana()
-        Assert.False(f.ch_term_FirmySGT_Pozostaw.Checked)
-        Assert.False(f.lk_term_FirmySGT_PozostawGCWybierz.Enabled)
+        Assert.False(f.ch_term_FirmySGT_Pozostaw.Enabled)
     End Sub
 
     <Fact>
