@@ -226,7 +226,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub KopiujWynikToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KopiujWynikToolStripMenuItem.Click
+    Private Sub KopiujWynikToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KopiujWynikToolStripMenuItem.Click, KopiujWynikToolStripMenuItem1.Click
         If Not (kopiuj_grid_do_schowka(DVgrid_log, False)) Then
             tipshowtbc2(DVgrid_log, "Błąd kopiowania do schowka", True)
         End If

@@ -240,7 +240,7 @@ Partial Public Class Form1
 
 #Region "Licencje"
 
-    Private Sub lk_lic_odznacz_wszystkie_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lk_lic_odznacz_wszystkie.LinkClicked
+    Private Sub lk_lic_odznacz_wszystkie_LinkClicked(sender As Object, e As System.EventArgs) Handles lk_lic_odznacz_wszystkie.LinkClicked, OdznaczWszystkoToolStripMenuItem.Click
         ' Stops seven items before the end, as the matching loop does. With fewer than eight items
         ' nothing is unchecked.
         For i As Integer = 0 To cmb_pdm2_list.Items.Count - 8
