@@ -6,8 +6,9 @@ Partial Public Class Form1
     ''' Start programu: splash, tytuł okna, wersje GT, skrypty SQL, źródło importu i wybory opcji.
     ''' </summary>
     Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        Dim fm_splash As New fm_about With {.SplashTime = 2000}
+        Dim fm_splash As New fm_about
         fm_splash.Show(Me)
+        Application.DoEvents()
 
         Text = Reg_Proj & " " & Reg_Proj_Wersja
         KeyPreview = True
@@ -85,6 +86,7 @@ Partial Public Class Form1
             New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = 3, .Nazwa = "Kasy gotówkowe"},
             New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = 4, .Nazwa = "Rachunki bankowe podmiotu"}}, False, "")
         TerminatorInit()
+        fm_splash.Close()
     End Sub
 
     ''' <summary>
