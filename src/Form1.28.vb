@@ -243,7 +243,7 @@ Partial Public Class Form1
                                         ' and hyphens.
                                         If (IdKtr = -1) AndAlso kh_Src.NIP.ToString.Replace(" ", "").Replace("-", "").Length > 0 Then
                                             Warunek = "SELECT A.adr_IdObiektu as kh_id, replace (replace (adr_NIP,' ',''),'-','') as NIP FROM dbo.adr__Ewid A LEFT JOIN dbo.kh__kontrahent K ON A.adr_IdObiektu=K.kh_id WHERE kh_Jednorazowy=0 AND kh_zablokowany=0 AND adr_TypAdresu=1 AND replace (replace (adr_NIP,' ',''),'-','')="
-                                            If sql_Select_Value(SqlConnDst, True, IdKtr, Warunek & Wspolne_RALSAZA.str2sqlQuot(kh_Src.NIP.ToString.Replace(" ", "").Replace("-", ""), False), "kh_id", "Błąd sprawdzania NIPu", Nothing, 1500, Nothing) = False Then
+                                            If sql_Select_Value(SqlConnDst, True, IdKtr, Warunek & Wspolne_RALSAZA.str2sqlQuot(kh_Src.NIP.ToString.Replace(" ", "").Replace("-", ""), False), "kh_id", "Błąd sprawdzania NIPu", Nothing, 1500, Nothing) = False OrElse IdKtr = -1 Then
                                                 ' If no unblocked contractor has the NIP, the query
                                                 ' is retried with "kh_zablokowany=" rewritten to
                                                 ' "0=", so "kh_zablokowany=0" becomes "0=0" and
