@@ -22,6 +22,9 @@ Namespace JR.Utils.GUI.Forms
                 rtb.BackColor = SystemColors.Control
                 rtb.Dock = DockStyle.Fill
                 rtb.Font = SystemFonts.MessageBoxFont
+                f.Controls.Add(rtb)
+                ' Formatowanie wpisane przed utworzeniem uchwytu ginie pod Mono.
+                Dim uchwyt As IntPtr = rtb.Handle
                 Wpisz(rtb, text)
                 pnl.Dock = DockStyle.Bottom
                 pnl.AutoSize = True
@@ -31,7 +34,6 @@ Namespace JR.Utils.GUI.Forms
                     pnl.Controls.Add(bt)
                     If i = CInt(defaultButton) \ 256 OrElse (i = 0 AndAlso f.AcceptButton Is Nothing) Then f.AcceptButton = bt
                 Next
-                f.Controls.Add(rtb)
                 Dim ik As Icon = Nothing
                 Select Case icon
                     Case MessageBoxIcon.Error : ik = SystemIcons.Error
@@ -61,12 +63,19 @@ Namespace JR.Utils.GUI.Forms
                     Case "<c>" : srodek = True
                     Case "</c>", "<d>" : srodek = False
                     Case Else
-                        rtb.SelectionStart = rtb.TextLength
-                        rtb.SelectionAlignment = If(srodek, HorizontalAlignment.Center, HorizontalAlignment.Left)
+                        Dim start As Integer = rtb.TextLength
+                        rtb.AppendText(If(kawalek.ToLower = "<cr>", vbLf, kawalek.Replace(vbCrLf, vbLf)))
+                        rtb.Select(start, rtb.TextLength - start)
                         rtb.SelectionFont = New Font(rtb.Font, If(gruby, FontStyle.Bold, FontStyle.Regular))
-                        rtb.SelectedText = If(kawalek.ToLower = "<cr>", vbLf, kawalek.Replace(vbCrLf, vbLf))
+                        ' Wyrównanie od pierwszego znaku po nowej linii, by nie ruszać poprzedniego akapitu.
+                        While start < rtb.TextLength AndAlso rtb.Text(start) = vbLf
+                            start += 1
+                        End While
+                        rtb.Select(start, rtb.TextLength - start)
+                        If start < rtb.TextLength Then rtb.SelectionAlignment = If(srodek, HorizontalAlignment.Center, HorizontalAlignment.Left)
                 End Select
             Next
+            rtb.Select(0, 0)
         End Sub
     End Class
 
