@@ -6,16 +6,17 @@ Partial Public Class Form1
     ''' Start programu: splash, tytuł okna, wersje GT, skrypty SQL, źródło importu i wybory opcji.
     ''' </summary>
     Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        Dim fm_splash As New fm_about
-        fm_splash.Show(Me)
-        Application.DoEvents()
+        ' Styl okna splasha ustawiony przed pokazaniem: jego zmiana w Load odtwarza uchwyt okna.
+        Dim fm_splash As New fm_about With {.SplashTime = 2000, .FormBorderStyle = FormBorderStyle.None,
+            .ShowInTaskbar = False, .MaximizeBox = False, .MinimizeBox = False}
+        fm_splash.ShowDialog(Me)
 
         Text = Reg_Proj & " " & Reg_Proj_Wersja
         KeyPreview = True
         If SerwisInsert Then check_login()
         WersjeGT()
 
-        SQLSkryptFile = IO.Path.Combine(Application.StartupPath, "CynoZaSkrypty.xml")
+        SQLSkryptFile = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CynoZaSkrypty.xml")
         SQLSkryptyTabele = New Skrypty_SQL(SQLSkryptFile, -1, False, Nothing)
         For Each skrypt As Skrypty_SQL.WlasnySkrypt In SQLSkryptyTabele.tbl_wlasne_skrypty
             cmb_skrypt.Items.Add(skrypt.nazwa_skryptu)
@@ -86,7 +87,6 @@ Partial Public Class Form1
             New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = 3, .Nazwa = "Kasy gotówkowe"},
             New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = 4, .Nazwa = "Rachunki bankowe podmiotu"}}, False, "")
         TerminatorInit()
-        fm_splash.Close()
     End Sub
 
     ''' <summary>
