@@ -120,7 +120,7 @@ Partial Public Class Form1
 #End Region
 
 #Region "Deklaracja zachowań"
-    Private Sub tx_ikt_nazwa_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tx_ikt_nazwa.TextChanged
+    Private Sub tx_ikt_nazwa_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tx_ikt_nazwa.TextChanged, tx_ikt_login.TextChanged, tx_ikt_pass.TextChanged
         ' Any change to the name drops the login flag and disconnects the source, so a new
         ' connection is needed before mapping or sending.
         IKT_SqlZalogowano = False 'wyzerowałem

@@ -571,9 +571,9 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Any change of table invalidates the connected state.
+    ''' Any change of table, query or target company invalidates the connected state.
     ''' </summary>
-    Private Sub cmb_ikt_tabela_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_ikt_tabela.SelectedIndexChanged
+    Private Sub cmb_ikt_tabela_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_ikt_tabela.SelectedIndexChanged, tx_ikt_sqlSel.TextChanged, cmb_ikt_pdm.SelectedIndexChanged
         IKT_ZrodloDanychPolaczono(False)
     End Sub
 
