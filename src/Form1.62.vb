@@ -50,6 +50,7 @@ Partial Public Class Form1
     ''' bBledyDoWyniku: błędy jako wiersze SqlResultTable zamiast komunikatu, wyniki zapytań pomijane
     ''' (tryb zbiorczy); bPrzewin: DVgrid_log na ostatni wiersz; bCzyscPule: ClearAllPools przed
     ''' połączeniem. Poza trybem zbiorczym wyniki zapytań trafiają do SqlResultTable i DVgrid_log.
+    ''' Once sql1 has run, sql3 runs also when sql2 fails.
     ''' </summary>
     Friend Function sql_wykonaj_baza(Raport As RodzajRaportowaniaZakonczenia, Blokada As RodzajBlokadyBazy, CzyscLog As Boolean, ctrl As Control, BazaPolacz As String, BazaSQL As String, sql1 As String, sql2 As String, sql3 As String, bWierszBazy As Boolean, bBledyDoWyniku As Boolean, bPrzewin As Boolean, bCzyscPule As Boolean) As Boolean
         Dim ok As Boolean = False
@@ -68,8 +69,10 @@ Partial Public Class Form1
             If Blokada = RodzajBlokadyBazy.BlokujGdyUzyta AndAlso pracuje_subiekt(conn, BazaSQL, True) Then
                 Komunikat = "Baza jest w użyciu"
             Else
+                Dim Krok As Integer = 0
                 Try
                     For Each s As String In {sql1, sql2, sql3}
+                        Krok += 1
                         If String.IsNullOrEmpty(s) Then Continue For
                         Using da As New SqlClient.SqlDataAdapter(s, conn)
                             da.SelectCommand.CommandTimeout = 7200
@@ -81,6 +84,17 @@ Partial Public Class Form1
                 Catch ex As Exception
                     Komunikat = ex.Message
                     If Not bBledyDoWyniku Then blad("Błąd wykonania SQL. Baza: " & BazaSQL, ex, Nothing, Nothing)
+                    ' sql3 undoes what sql1 set (MULTI_USER after the repairs' SINGLE_USER), so it runs
+                    ' also when sql2 failed; the result stays a failure.
+                    If Krok = 2 AndAlso Not String.IsNullOrEmpty(sql1) AndAlso Not String.IsNullOrEmpty(sql3) Then
+                        Try
+                            Using da As New SqlClient.SqlDataAdapter(sql3, conn)
+                                da.SelectCommand.CommandTimeout = 7200
+                                da.Fill(New DataTable)
+                            End Using
+                        Catch ex3 As Exception
+                        End Try
+                    End If
                 End Try
             End If
             conn.Close()
@@ -88,6 +102,8 @@ Partial Public Class Form1
         End If
         Me.Cursor = Kursor
         If bWierszBazy Then DodajWierszWyniku("Baza SQL: " & BazaSQL & If(ok, ".....OK", ".....BŁĄD"), Not ok)
+        ' Without the database row a batch caller reads all of SqlResultTable as this call's error.
+        If bBledyDoWyniku AndAlso Not bWierszBazy Then SqlResultTable.Rows.Clear()
         If bBledyDoWyniku AndAlso Not ok Then DodajWierszWyniku("   " & Komunikat, True)
         If bPrzewin AndAlso DVgrid_log.Rows.Count > 0 Then DVgrid_log.CurrentCell = DVgrid_log.Rows(DVgrid_log.Rows.Count - 1).Cells("Wiadomość")
         ' Błąd pokazał już blad (lub trafił do SqlResultTable), więc koniec zgłasza tylko wynik.
@@ -206,7 +222,7 @@ Partial Public Class Form1
 
 #Region "Handlery wołane po nazwie"
     ' Indeks 0 to "Insert Biuro GT", gdy baza InsBiuroGT istnieje; podmioty są wtedy przesunięte o jeden.
-    Private Sub cmb_pdm1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmb_pdm1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_pdm1_UsrPasswd.SelectedIndexChanged
         Dim i As Integer = cmb_pdm1_UsrPasswd.SelectedIndex
         cmb_usr.Items.Clear()
         DTUsr.Clear()
@@ -218,7 +234,7 @@ Partial Public Class Form1
         conn.Dispose()
     End Sub
 
-    Private Sub cmb_pdm10_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmb_pdm10_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_pdm10_extProp.SelectedIndexChanged
         Dim dt As New DataTable
         tx_ExtProp_wer.Text = "" : tx_ExtProp_nwer.Text = "" : tx_ExtProp_Nazwa.Text = "" : tx_ExtProp_Baza.Text = ""
         lb_ExtProp_navireo.Visible = False
@@ -248,7 +264,7 @@ Partial Public Class Form1
     ''' Zaznacza kopie baz: nazwa zawiera "kopia z wersji" i tekst tx_UK_kopia_z_wersji, a przy
     ''' wypełnionym tx_UK_wersja wersja bazy jest równa podanej.
     ''' </summary>
-    Friend Sub bt_UK_Zaznacz_Click(sender As Object, e As EventArgs)
+    Friend Sub bt_UK_Zaznacz_Click(sender As Object, e As EventArgs) Handles bt_UKZaznacz.Click
         Dim ok As Boolean = False
         For Each dk As DataRow In DTGridSQL.Rows
             Dim nazwa As String = dk("Nazwa_Podmiotu").ToString.ToUpper

@@ -133,7 +133,8 @@ Partial Public Class Form1
             Exit Sub
         End If
         Dim katalog As String = SQLBackupDir()
-        If katalog <> "" Then tx_db_backup.Text = katalog
+        ' Outside batch mode the box holds one backup file, named after the selected database.
+        If katalog <> "" Then tx_db_backup.Text = If(BatchModeCheckBox.Checked, katalog, IO.Path.Combine(katalog, cmb_db_SqlBaza.Text.Trim & ".bak"))
     End Sub
 
     ''' <summary>
@@ -153,10 +154,6 @@ Partial Public Class Form1
 #End Region
 
 #Region "Usuń/Odłącz Bazy"
-    Private Sub bt_UKZaznacz_Click(sender As Object, e As EventArgs) Handles bt_UKZaznacz.Click
-        bt_UK_Zaznacz_Click(sender, e)
-    End Sub
-
     ''' <summary>
     ''' Zaznaczone bazy są usuwane albo odłączane jak w bt_usun/bt_odlacz, potem logowanie od nowa.
     ''' </summary>
@@ -209,16 +206,14 @@ Partial Public Class Form1
     Private Sub tx_SqlLogowanie_TextChanged(sender As Object, e As EventArgs) Handles tx_SqlSrv.TextChanged, tx_SqlLogin.TextChanged, tx_SqlPasswd.TextChanged
         If WTrakcieOperacji Or bgwLogResult_work Or Not (bZalogowano Or bZalogowanoSQL) Then Exit Sub
         podmioty.Clear() : bZalogowano = False : bZalogowanoSQL = False
+        BatchModeCheckBox.Checked = False
+        DVgrid_log.DataSource = Nothing : DVgrid_log.Columns.Clear()
         ustaw_pelne_grid()
         cmb_cpy_pdm_src_SelectedIndexChanged(Nothing, Nothing)
     End Sub
 #End Region
 
 #Region "Użytkownicy"
-    Private Sub cmb_pdm1_UsrPasswd_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_pdm1_UsrPasswd.SelectedIndexChanged
-        cmb_pdm1_SelectedIndexChanged(sender, e)
-    End Sub
-
     ' Przy istniejącej bazie InsBiuroGT pozycja 0 to "Insert Biuro GT", a podmioty są przesunięte o jeden.
     Private Function PdmUsrBaza() As String
         Dim i As Integer = cmb_pdm1_UsrPasswd.SelectedIndex
@@ -284,10 +279,6 @@ Partial Public Class Form1
 #End Region
 
 #Region "GT Extended Properties"
-    Private Sub cmb_pdm10_extProp_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_pdm10_extProp.SelectedIndexChanged
-        cmb_pdm10_SelectedIndexChanged(sender, e)
-    End Sub
-
     Private Sub bt_ExtProp_GTWer_Click(sender As Object, e As EventArgs) Handles bt_ExtProp_GTWer.Click
         Dim i As Integer = cmb_ExtProp_GTWer.SelectedIndex
         If i < 0 Then

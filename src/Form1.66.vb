@@ -126,6 +126,8 @@ Partial Public Class Form1
 
     Private Sub ch_cpy_Rew_AnalCpy_CheckedChanged(sender As Object, e As EventArgs) Handles ch_cpy_Rew_AnalCpy.CheckedChanged
         lk_cpy_Rew_AnalCpy.Enabled = ch_cpy_Rew_AnalCpy.Checked
+        ' The copy (Form1.35) reads the picker, not the box.
+        If Not ch_cpy_Rew_AnalCpy.Checked AndAlso opc_cpy_anal_wyb.Zainicjowany Then opc_cpy_anal_wyb.ZaznaczID(-1, False)
     End Sub
 #End Region
 
@@ -135,9 +137,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItemInsCpWz_Zaznacz_Click(sender As Object, e As EventArgs) Handles MenuItemInsCpWz_Zaznacz.Click, MenuItemCpWz_Odznacz.Click
-        For Each row As DataRow In PrintTemplates.Rows
-            If Not IsDBNull(row("wzw_id")) Then row("Zaznacz") = sender Is MenuItemInsCpWz_Zaznacz
-        Next
+        grid_UstawAll(False, sender Is MenuItemInsCpWz_Zaznacz, grid_wz_cp, "wzw_id", "Zaznacz")
     End Sub
 #End Region
 

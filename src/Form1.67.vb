@@ -14,8 +14,8 @@ Partial Public Class Form1
         cmbM_TermKhPozostawGrupCech.Dodaj({"grupy", "cechą"}, 1, 1)
         cmbM_TermTwPozostawGrupCech.Init(lk_term_TowarySGT_PozostawGrupCech, False, "", False, "", False)
         cmbM_TermTwPozostawGrupCech.Dodaj({"grupy", "cechą"}, 1, 1)
-        cmbM_TermKhPozostawGrupCech.DodajUruchomienieProceduryPoZmianieWyboru(AddressOf TermGCLaduj)
-        cmbM_TermTwPozostawGrupCech.DodajUruchomienieProceduryPoZmianieWyboru(AddressOf TermGCLaduj)
+        cmbM_TermKhPozostawGrupCech.DodajUruchomienieProceduryPoZmianieWyboru(AddressOf TermKhGCLaduj)
+        cmbM_TermTwPozostawGrupCech.DodajUruchomienieProceduryPoZmianieWyboru(AddressOf TermTwGCLaduj)
         ' id = indeks w ProgramyGT
         opc_term_Programy.Init(lk_term_DeklaracjeKsg, "Wybierz Programy", {"Rachmistrz GT", "Rewizor GT", "Gratyfikant GT"}.Select(Function(s, i) New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = i + 1, .Nazwa = s}).ToArray, True, "Wszystkie")
         lk_term_DeklaracjeKsg.Enabled = False
@@ -24,7 +24,15 @@ Partial Public Class Form1
 
     ' Listy grup/cech wybranego podmiotu
     Private Sub TermGCLaduj() Handles cmb_pdm6_terminator.SelectedIndexChanged
+        TermKhGCLaduj()
+        TermTwGCLaduj()
+    End Sub
+
+    Private Sub TermKhGCLaduj()
         TermGCLaduj(opc_TermKhPozostawGC, lk_term_FirmySGT_PozostawGCWybierz, If(cmbM_TermKhPozostawGrupCech.WybraneId = 2, "SELECT ckh_Id, ckh_Nazwa FROM dbo.sl_CechaKh ORDER BY ckh_Nazwa", "SELECT grk_Id, grk_Nazwa FROM dbo.sl_GrupaKh ORDER BY grk_Nazwa"))
+    End Sub
+
+    Private Sub TermTwGCLaduj()
         TermGCLaduj(opc_TermTwPozostawGC, lk_term_TowarySGT_PozostawGCWybierz, If(cmbM_TermTwPozostawGrupCech.WybraneId = 2, "SELECT ctw_Id, ctw_Nazwa FROM dbo.sl_CechaTw ORDER BY ctw_Nazwa", "SELECT grt_Id, grt_Nazwa FROM dbo.sl_GrupaTw ORDER BY grt_Nazwa"))
     End Sub
 
@@ -83,25 +91,25 @@ Partial Public Class Form1
     Private Sub bt_terminator_wykonaj_Click(sender As Object, e As EventArgs) Handles bt_terminator_wykonaj.Click
         If WTrakcieOperacji Then Exit Sub
         If bgwLogResult_work Then
-            tipshowtbc(bt_terminator_wykonaj, "Trwa inna operacja", True)
+            tipshowtbc2(bt_terminator_wykonaj, "Trwa inna operacja", True)
             Exit Sub
         End If
         If Not bZalogowano Then
-            tipshowtbc(bt_terminator_wykonaj, "Nie zalogowano do SQLa", True)
+            tipshowtbc2(bt_terminator_wykonaj, "Nie zalogowano do SQLa", True)
             Exit Sub
         End If
         If cmb_pdm6_terminator.SelectedIndex = -1 Then
-            tipshowtbc(bt_terminator_wykonaj, "Nie jest wybrany podmiot", True)
+            tipshowtbc2(bt_terminator_wykonaj, "Nie jest wybrany podmiot", True)
             Exit Sub
         End If
         Dim folder As String = tx_term_Folder.Text.Trim
         If (ch_term_rem.Checked OrElse ch_term_nal.Checked) AndAlso Not IO.Directory.Exists(folder) Then
-            tipshowtbc(tx_term_Folder, "Brak folderu na pliki eksportu", True)
+            tipshowtbc2(tx_term_Folder, "Brak folderu na pliki eksportu", True)
             Exit Sub
         End If
         Dim grupy As Integer() = opc_TermTwPozostawGC.ZaznaczoneID
         If ch_term_TowarySGT.Checked AndAlso ch_term_TowarySGT_Pozostaw.Checked AndAlso grupy.Length = 0 Then
-            tipshowtbc(lk_term_TowarySGT_PozostawGCWybierz, "Wybierz grupy", True)
+            tipshowtbc2(lk_term_TowarySGT_PozostawGCWybierz, "Wybierz grupy", True)
             Exit Sub
         End If
         Dim rw As DataRow = podmioty.Rows(cmb_pdm6_terminator.SelectedIndex)
@@ -135,7 +143,7 @@ Partial Public Class Form1
             Next
         End If
 
-        ' {opis, sql, tabela}; opcje bez tabel w programie są pomijane (notes/h11b.md)
+        ' {opis, sql, tabela}; opcje bez tabel w programie są pomijane
         Dim opcje As New List(Of String())
         Dim pominiete As New List(Of String)
         If ch_term_DokSGT.Checked Then
@@ -189,17 +197,22 @@ Partial Public Class Form1
                 For i As Integer = 0 To opcje.Count - 1
                     If opcje(i)(1).Contains("@g") Then
                         ro = wyniksql_DodajInfo(opcje(i)(0) & " (" & opcje(i)(2) & ")")
-                        ro("Wiadomość") &= If(sql_Exec(cn, True, opcje(i)(1), "Błąd usuwania towarów", Nothing, grupy.Select(Function(g, j) New SqlClient.SqlParameter("@g" & j, g)).ToArray, 18000), "......OK", "......Błąd")
+                        ok = sql_Exec(cn, True, opcje(i)(1), "Błąd usuwania towarów", Nothing, grupy.Select(Function(g, j) New SqlClient.SqlParameter("@g" & j, g)).ToArray, 18000)
+                        ro("Wiadomość") &= If(ok, "......OK", "......Błąd")
                     Else
-                        sql_wykonaj_opcja(cn, opcje(i)(0), opcje(i)(1), opcje(i)(2))
+                        ok = sql_wykonaj_opcja(cn, opcje(i)(0), opcje(i)(1), opcje(i)(2))
                     End If
+                    If Not ok Then Exit For
                     If ch_term_KompaktujWtrakcie.Checked AndAlso bWersjaPlus AndAlso (i = opcje.Count - 1 OrElse opcje(i + 1)(0) <> opcje(i)(0)) Then sql_term_wykonaj_kompaktowanie(cn, baza)
                 Next
                 ro = wyniksql_DodajInfo("Włączanie triggerów i więzów.....")
-                ro("Wiadomość") &= If(DBConstTrigOnOff(cn, dtTrig, dtConst, tabele, True), "......OK", "......Błąd")
+                Dim wlaczone As Boolean = DBConstTrigOnOff(cn, dtTrig, dtConst, tabele, True)
+                ro("Wiadomość") &= If(wlaczone, "......OK", "......Błąd")
+                ok = ok AndAlso wlaczone
             End If
         End If
-        If ok Then
+        ' Compaction and the ins_ident reset follow a deletion only.
+        If ok AndAlso tabele.Length > 0 Then
             sql_term_wykonaj_kompaktowanie(cn, baza)
             If Not ch_term_insident.Checked Then
                 ro = wyniksql_DodajInfo("Aktualizacja identyfikatorów (ins_ident).....")

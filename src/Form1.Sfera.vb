@@ -38,7 +38,8 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Sets GT to the server and login of the main SQL connection and the database of conn. Navireo first asks for
-    ''' its operator (fm_SferaUser); the other programs ask for it themselves. Nothing when cancelled or failed.
+    ''' its operator (fm_SferaUser); the other programs log in the active user with the lowest uz_Id, as the
+    ''' import of settlements does (Form1.13). Nothing when cancelled or failed.
     ''' </summary>
     Private Function StartSferaGT(ByVal conn As SqlConnection, ByRef oGT As InsERT.GT, ByVal Produkt As InsERT.ProduktEnum, ByVal CzyNavireo As Boolean, ByVal Tytul As String, ByVal Pytanie As String) As Object
         oGT = New InsERT.GT
@@ -62,6 +63,15 @@ Partial Public Class Form1
                 oGT.Operator = DTUsr.Rows(fm.cmb_ikt_pdm_usr_Sfera.SelectedIndex).Item("Nazwa").ToString.Trim
                 oGT.OperatorHaslo = DTUsr.Rows(fm.cmb_ikt_pdm_usr_Sfera.SelectedIndex).Item("uz_Haslo").ToString.Trim
             End Using
+        Else
+            Dim tab_Uzytkownik As New DataTable
+            If Not sql_Select(conn, True, tab_Uzytkownik, "SELECT TOP 1 uz_Id, LTRIM (RTRIM (LTRIM(RTRIM (uz_Nazwisko))+' '+LTRIM (RTRIM (uz_Imie)))) as uz_Login, uz_Haslo FROM dbo.pd_Uzytkownik WHERE uz_Status=1 ORDER BY uz_Id", Tytul & "Błąd sprawdzania użytkownika do logowania w Sferze", Nothing, 1500, Nothing) Then Return Nothing
+            If tab_Uzytkownik.Rows.Count = 0 Then
+                blad(Tytul & "Brak aktywnego użytkownika do logowania w Sferze", Nothing, Nothing, Nothing)
+                Return Nothing
+            End If
+            oGT.Operator = tab_Uzytkownik.Rows(0).Item("uz_Login").ToString.Trim
+            oGT.OperatorHaslo = tab_Uzytkownik.Rows(0).Item("uz_Haslo").ToString.Trim
         End If
         Try
             StartSferaGT = oGT.Uruchom(0, 18)

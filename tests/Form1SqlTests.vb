@@ -91,6 +91,11 @@ Public Class Form1SqlTests
                        Assert.Equal("Baza SQL: Firma.....BŁĄD", f.SqlResultTable.Rows(0)("Wiadomość"))
                        Assert.Equal("   Błąd połączenia z serwerem SQL", f.SqlResultTable.Rows(1)("Wiadomość"))
                        Assert.Equal(1, f.SqlResultTable.Rows(1)("iBlad"))
+                       ' Without the database row (batch shrink) the table holds only the last call's error
+                       For i As Integer = 1 To 2
+                           ZamykajOkna(f, Sub() f.sql_wykonaj_baza(Form1.RodzajRaportowaniaZakonczenia.Brak, Form1.RodzajBlokadyBazy.BrakBlokadyBazy, False, f.bt_shrink, "master", "Firma", "SELECT 1", "", "", False, True, False, True))
+                       Next
+                       Assert.Equal(1, f.SqlResultTable.Rows.Count)
                    End Sub)
     End Sub
 

@@ -78,14 +78,19 @@ Public Class Handlers1Tests
         End Using
     End Sub
 
-    ' Zmiana serwera po zalogowaniu wylogowuje, bo NewSqlConn czyta pole przy każdym połączeniu
+    ' Zmiana serwera po zalogowaniu wylogowuje, bo NewSqlConn czyta pole przy każdym połączeniu;
+    ' tryb zbiorczy i log wracają do stanu jak przy logowaniu
     <Fact>
     Public Sub Logowanie_ZmianaSerweraWylogowuje()
         Using f As New Form1
             Ustaw(f, "bZalogowano", True)
             f.bZalogowanoSQL = True
+            f.BatchModeCheckBox.Checked = True
+            f.DVgrid_log.DataSource = New DataTable
             f.tx_SqlSrv.Text = "inny"
             Assert.False(CBool(Pole(f, "bZalogowano")) Or f.bZalogowanoSQL)
+            Assert.False(f.BatchModeCheckBox.Checked)
+            Assert.Null(f.DVgrid_log.DataSource)
         End Using
     End Sub
 

@@ -48,6 +48,13 @@ Public Class Handlers2Tests
             f.ch_crx_qr_NIPOdbiorcy.Checked = True
             f.ch_crx_qr_drukowanie_odbiorcy.Checked = False
             Assert.False(f.ch_crx_qr_NIPOdbiorcy.Checked)
+            ' The copy reads the analytics picker, so unticking "Kopiuj Analityki" clears its choice
+            Dim anal As Wybor_Opcji = GetType(Form1).GetField("opc_cpy_anal_wyb", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+            anal.Init(f.lk_cpy_Rew_AnalCpy, "Wybierz Schematy", {New Wybor_Opcji.StrDaneOpcjiPozycje With {.Id = 1, .Nazwa = "Pracownicy"}}, False, "")
+            f.ch_cpy_Rew_AnalCpy.Checked = True
+            anal.ZaznaczID(1, True)
+            f.ch_cpy_Rew_AnalCpy.Checked = False
+            Assert.False(anal(1))
         End Using
     End Sub
 
@@ -61,7 +68,7 @@ Public Class Handlers2Tests
         End Using
     End Sub
 
-    ' Zaznacz/Odznacz wszystkie: skrypty, InsMail, wzorce do kopiowania (tylko wiersze z wzw_id)
+    ' Zaznacz/Odznacz wszystkie: skrypty, InsMail, wzorce do kopiowania (tylko wiersze, które pokazuje filtr gridu)
     <Fact>
     Public Sub MenuZaznaczOdznacz_NaSwoichTabelach()
         Using f As New Form1
@@ -71,10 +78,12 @@ Public Class Handlers2Tests
                 t.Rows.Add(1, False)
                 t.Rows.Add(DBNull.Value, False)
             Next
+            f.grid_wz_cp.DataSource = f.PrintTemplates
+            f.PrintTemplates.DefaultView.RowFilter = "ISNULL(wzw_id, 0) <> 1"
             f.MenuItemSkrypt_Zaznacz.PerformClick()
             f.MenuItemInsMail_Zaznacz.PerformClick()
             f.MenuItemInsCpWz_Zaznacz.PerformClick()
-            Assert.Equal({True, True, True, True, True, False}, {f.SubjectScripts, f.pdm_ins, f.PrintTemplates}.SelectMany(Function(t) t.Rows.Cast(Of DataRow).Select(Function(r) CBool(r("Zaznacz")))))
+            Assert.Equal({True, True, True, True, False, True}, {f.SubjectScripts, f.pdm_ins, f.PrintTemplates}.SelectMany(Function(t) t.Rows.Cast(Of DataRow).Select(Function(r) CBool(r("Zaznacz")))))
             f.MenuItemSkrypt_Odznacz.PerformClick()
             f.MenuItemInsMail_Odznacz.PerformClick()
             f.MenuItemCpWz_Odznacz.PerformClick()

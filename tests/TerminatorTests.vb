@@ -16,4 +16,20 @@ Public Class TerminatorTests
             Assert.Equal(0, f.wynikSql.Columns.Count)
         End Using
     End Sub
+
+    ' Wybór "grupy/cechą" kontrahentów przeładowuje tylko ich listę, a towarów tylko swoją, więc druga zachowuje zaznaczenia
+    <Fact>
+    Public Sub GrupyCechy_KazdyWyborSwojaLista()
+        Using f As New Form1
+            Dim flagi = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            GetType(Form1).GetMethod("TerminatorInit", flagi).Invoke(f, Nothing)
+            Dim lista = Function(n As String) GetType(Form1).GetField(n, flagi).GetValue(f)
+            For Each p In {({"cmbM_TermKhPozostawGrupCech", "opc_TermKhPozostawGC", "opc_TermTwPozostawGC"}), ({"cmbM_TermTwPozostawGrupCech", "opc_TermTwPozostawGC", "opc_TermKhPozostawGC"})}
+                Dim wlasna As Object = lista(p(1)), druga As Object = lista(p(2))
+                CType(lista(p(0)), ComboMenuBox).menu.Items(1).PerformClick()
+                Assert.NotSame(wlasna, lista(p(1)))
+                Assert.Same(druga, lista(p(2)))
+            Next
+        End Using
+    End Sub
 End Class
