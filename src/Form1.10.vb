@@ -116,9 +116,9 @@ Partial Public Class Form1
                     If hasError Then Exit Sub
 
                     Try
-                        ' This is the folder of the running program, taken from the command line
-                        ' without quotes. The three 7-Zip files must all be there.
-                        Dir7z = Path.GetDirectoryName(Path.GetFullPath(System.Environment.CommandLine.Replace("""", "")))
+                        ' This is the folder of the running program. The three 7-Zip files must
+                        ' all be there.
+                        Dir7z = Application.StartupPath
                         tmpGUID = Path.Combine(Dir7z, "7z.exe")
                         If Not System.IO.File.Exists(System.IO.Path.Combine(Dir7z, "7z.dll")) OrElse Not System.IO.File.Exists(tmpGUID) OrElse Not System.IO.File.Exists(System.IO.Path.Combine(Dir7z, "7-zip.dll")) Then
                             CynoZa.JR.Utils.GUI.Forms.FlexibleMessageBox.Show("<b>Brak wymaganych plików packera 7-zip</b><cr><cr>Pliki można pozyskać instalując packera 7-zip ze strony www.7-zip.org<cr>A następnie z katalogu z programem przekopiować wymagane pliki do katalogu CynoZa<cr>Wymagane pliki to:<cr> 7z.exe<cr> 7-zip.dll<cr> 7z.dll", "Błąd", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -153,6 +153,8 @@ Partial Public Class Form1
                 ' server's side, because the server reads the backup, not this program.
                 If sql_Select(sqlConn, True, st_backupsetstart, "EXEC master..xp_fileexist " & str2sqlQuot(tx_db_backup.Text.Trim, False), "Błąd sprawdzania dostępu SQL do pliku backupu", Nothing, 1500, Nothing) AndAlso st_backupsetstart.Rows.Count > 0 AndAlso st_backupsetstart.Rows(0).Item("File Exists") = 0 Then
                     TipShowUni(tx_db_backup, ToolTip1, "Serwer SQL nie ma dostępu do pliku backupu", True, 1.5D)
+                    sqlConn.Close()
+                    sqlConn.Dispose()
                     Exit Sub
                 End If
 
@@ -167,9 +169,9 @@ Partial Public Class Form1
 
             ' sprawdzenie czy baza istnieje
             For Each MyROW In bazy.Rows
-                ' The names must match exactly. bNazwaBazy is already trimmed and only the list
-                ' entry is trimmed here.
-                If String.Compare(MyROW.Item(0).ToString.Trim, bNazwaBazy) = 0 Then
+                ' The names are compared without regard to letter case. bNazwaBazy is already
+                ' trimmed and only the list entry is trimmed here.
+                If String.Compare(MyROW.Item(0).ToString.Trim, bNazwaBazy, True) = 0 Then
                     BzDodajOK = True
                     Exit For
                 End If
@@ -307,6 +309,7 @@ Partial Public Class Form1
                     Do
                         If proc.HasExited Then Exit Do
                         proc.Refresh()
+                        Application.DoEvents()
                         Thread.Sleep(1000)
                         timerIco += 1
                     Loop While timerIco <= 3600

@@ -317,8 +317,6 @@ Partial Public Class Form1
                 BatchModeCheckBox.Checked = False
             Else
 
-                Dim _path As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(Environment.CommandLine.Replace("""", "")))
-
                 BatchModeLink.Location = New Point(cmb_db_SqlBaza.Location.X, cmb_db_SqlBaza.Location.Y + 2)
                 ' A new picker over bazy, keyed by dbid, is built each time batch mode turns on.
                 ' The recovery-model button reads its ZaznaczoneID.

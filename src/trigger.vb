@@ -126,10 +126,9 @@ Public Class trigger
             End If
             Dim dSave As New SaveFileDialog
             Try
-                ' Quotes are stripped so the command line can be read as a path; if that fails,
-                ' the dialog starts at C:\. The default name and folder match the file
-                ' trigger_Load looks for.
-                dSave.InitialDirectory = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(Environment.CommandLine.Replace("""", "")))
+                ' The dialog starts in the program's folder; if that fails, at C:\. The default
+                ' name and folder match the file trigger_Load looks for.
+                dSave.InitialDirectory = Application.StartupPath
             Catch ex As Exception
                 dSave.InitialDirectory = "C:\"
             End Try
@@ -922,7 +921,7 @@ Public Class trigger
 
         ' Looks for the definition file next to the program, the same default place the
         ' Ctrl+Alt+Shift save offers.
-        Dim FabrycznePlik As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(Environment.CommandLine.Replace("""", ""))), "CynoZaDef.trc")
+        Dim FabrycznePlik As String = System.IO.Path.Combine(Application.StartupPath, "CynoZaDef.trc")
         Dim Deszyfr As String = ""
         If System.IO.File.Exists(FabrycznePlik) = True Then
             Dim PlikDef = New Deszyfruj_Szyfruj(FabrycznePlik, CShort(Form1.ProgramNumer), False, Nothing)
