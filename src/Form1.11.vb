@@ -313,10 +313,14 @@ MapowanieUz:
         adb.Dispose()
     End Sub
     Private Sub bt_ldf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_db_ldf.Click
-        Dim db As OpenFileDialog = New OpenFileDialog()
         If WTrakcieOperacji Then Exit Sub
+        Dim db As OpenFileDialog = New OpenFileDialog()
         If Not String.IsNullOrEmpty(DataFilePathBox.Text.Trim) Then
-            db.InitialDirectory = Path.GetDirectoryName(DataFilePathBox.Text)
+            Try
+                db.InitialDirectory = Path.GetDirectoryName(DataFilePathBox.Text)
+            Catch ex As Exception
+                db.InitialDirectory = "c:\"
+            End Try
         Else
             db.InitialDirectory = "c:\"
         End If
@@ -327,6 +331,7 @@ MapowanieUz:
         If db.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             LogFilePathBox.Text = db.FileName
         End If
+        db.Dispose()
     End Sub
     ''' <summary>
     ''' The backup box is colour-checked only in batch mode. Any edit hides the info label.
