@@ -120,6 +120,9 @@ Partial Public Class Form1
                     DTrowLine.Item("Wiadomość") = "PRZERWANO OPERACJĘ"
                     SqlResultTable.Rows.Add(DTrowLine)
                     If DVgrid_log.Rows.Count > 0 Then DVgrid_log.CurrentCell = DVgrid_log.Rows(DVgrid_log.Rows.Count - 1).Cells("Wiadomość")
+                    cmd.Dispose()
+                    conn.Close()
+                    conn.Dispose()
                     Return False
                 End If
 
@@ -153,6 +156,9 @@ Partial Public Class Form1
                     DTRowline.Item("Wiadomość") = "PRZERWANO OPERACJĘ"
                     SqlResultTable.Rows.Add(DTRowline)
                     If DVgrid_log.Rows.Count > 0 Then DVgrid_log.CurrentCell = DVgrid_log.Rows(DVgrid_log.Rows.Count - 1).Cells("Wiadomość")
+                    cmd.Dispose()
+                    conn.Close()
+                    conn.Dispose()
                     Return False
                 End If
             Next
@@ -169,6 +175,7 @@ Partial Public Class Form1
         dttable.Dispose()
         ' Discards pooled connections so none stays open to this database after the run.
         SqlConnection.ClearAllPools()
+        Return bledy = dataLen
     End Function
 
 #End Region
