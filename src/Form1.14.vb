@@ -168,6 +168,8 @@ Partial Public Class Form1
             result = sql_Select(myconn1, result, dt_Kh, "SELECT DISTINCT kh_id, kh_symbol FROM (" & InsertSQL & ") AS AA ORDER BY kh_symbol", "Błąd odczytu danych z bazy SQL.")
             ProgressBar.Value = 5
             If result = False Then
+                myconn1.Close() : myconn1.Dispose()
+                ProgressBar.Visible = False
                 Return False
             End If
 
