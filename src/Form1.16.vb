@@ -366,6 +366,7 @@ Partial Public Class Form1
 
             myconn.Close()
         Catch ex As Exception
+            If myconn IsNot Nothing Then myconn.Dispose()
             blad("Błąd odczytu danych user mappings dla użytkownika. " + ex.Message, Nothing, Nothing, Nothing)
             Return False
         End Try
