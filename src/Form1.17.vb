@@ -119,6 +119,8 @@ Partial Public Class Form1
         ' Without the DTsqlUsers schema, no new row could be built for the dialog.
         If DTsqlUsers Is Nothing OrElse DTsqlUsers.Columns.Count < 1 Then
             tipshowtbc(bt_dodajusr, "Nie odczytano użytkowników SQLa", True)
+            myconnsql.Close()
+            myconnsql.Dispose()
             Exit Sub
         End If
         ' This is the same dialog as the password change, with ZmianaHasla False selecting add
