@@ -281,45 +281,50 @@ Partial Public Class Form1
 
             ' The value of pd_licEmail is passed as the database name for the company connection.
             sqlcon = NewSqlConn(pdm6row("pd_licEmail").ToString.Trim, -1)  'nawiazanie polaczenia sql z firma
-            ' Either documents in dok__dokument or a session with ss_apid=8 counts as a configured
-            ' program.
-            If sql_Select(sqlcon, True, dane, "SELECT TOP 10 * FROM dbo.dok__dokument", "Błąd odczytu parametrów Subiekta", Nothing, 1500, Nothing) = True AndAlso dane.Rows.Count > 0 Then prog_skonfigurowany = True
-            If sql_Select(sqlcon, True, dane, "SELECT * FROM pd_sesja WHERE ss_apid=8", "Błąd odczytu danych sesji Subiekta", Nothing, 1500, Nothing) = True AndAlso dane.Rows.Count > 0 Then prog_skonfigurowany = True
-            If sql_Select(sqlcon, True, dane, "SELECT su_wizard FROM dbo.su_Parametr where su_id=1", "Błąd odczytu parametrów Subiekta", Nothing, 1500, Nothing) = True Then
-                ' su_wizard 0 shows green. It is a brighter green when neither documents nor
-                ' sessions were found.
-                If dane.Rows(0)("su_wizard") = 0 Then
-                    lb_SubGT.BackColor = Color.LightGreen : lb_SubGT.ForeColor = Color.Black
-                    If prog_skonfigurowany = False Then lb_SubGT.BackColor = Color.GreenYellow : lb_SubGT.ForeColor = Color.Black 'gdy nie wykonano ani razu programu
-                ElseIf prog_skonfigurowany = True Then
-                    lb_SubGT.BackColor = Color.LightGreen : lb_SubGT.ForeColor = Color.Black
-                Else
-                    lb_SubGT.ForeColor = Color.Gray : lb_SubGT.BackColor = Color.LightYellow 'odczytaj zawartosc firmy i jesli nie ma to wyszarz
-                End If
-            End If
-
-            ' Only the second dot-separated part is compared. For example "1.1385.0" gives 1385,
-            ' which reaches the 1380 threshold. A non-numeric part leaves 0, so the Vendero check
-            ' is skipped.
-            Dim tmp As String() = pdm6row("pd_Wersja").ToString.Split(".")
-            Dim wersja As Integer = 0
-            If IsNumeric(tmp(1)) Then Integer.TryParse(tmp(1), wersja)
-
-            lb_Vendero.ForeColor = Color.Gray : lb_Vendero.BackColor = Color.LightYellow
-            If wersja >= 1380 Then
-                If sql_Select(sqlcon, True, dane, "SELECT * FROM dbo.fnx__Feniks", Nothing, Nothing, 1500, Nothing) = True AndAlso dane.Rows.Count > 0 Then
-                    ' Vendero is marked only when the first row's mt_WebsiteType is 2 and not
-                    ' NULL.
-                    If IsDBNull(dane.Rows(0)("mt_WebsiteType")) = False AndAlso dane.Rows(0)("mt_WebsiteType") = 2 Then
-                        lb_Vendero.ForeColor = Color.Black : lb_Vendero.BackColor = Color.LightGreen
+            Try
+                ' Either documents in dok__dokument or a session with ss_apid=8 counts as a configured
+                ' program.
+                If sql_Select(sqlcon, True, dane, "SELECT TOP 10 * FROM dbo.dok__dokument", "Błąd odczytu parametrów Subiekta", Nothing, 1500, Nothing) = True AndAlso dane.Rows.Count > 0 Then prog_skonfigurowany = True
+                If sql_Select(sqlcon, True, dane, "SELECT * FROM pd_sesja WHERE ss_apid=8", "Błąd odczytu danych sesji Subiekta", Nothing, 1500, Nothing) = True AndAlso dane.Rows.Count > 0 Then prog_skonfigurowany = True
+                If sql_Select(sqlcon, True, dane, "SELECT su_wizard FROM dbo.su_Parametr where su_id=1", "Błąd odczytu parametrów Subiekta", Nothing, 1500, Nothing) = True Then
+                    ' su_wizard 0 shows green. It is a brighter green when neither documents nor
+                    ' sessions were found.
+                    If dane.Rows(0)("su_wizard") = 0 Then
+                        lb_SubGT.BackColor = Color.LightGreen : lb_SubGT.ForeColor = Color.Black
+                        If prog_skonfigurowany = False Then lb_SubGT.BackColor = Color.GreenYellow : lb_SubGT.ForeColor = Color.Black 'gdy nie wykonano ani razu programu
+                    ElseIf prog_skonfigurowany = True Then
+                        lb_SubGT.BackColor = Color.LightGreen : lb_SubGT.ForeColor = Color.Black
+                    Else
+                        lb_SubGT.ForeColor = Color.Gray : lb_SubGT.BackColor = Color.LightYellow 'odczytaj zawartosc firmy i jesli nie ma to wyszarz
                     End If
                 End If
-            End If
 
-            ' Everything after this line reads only pdm6row, so the company connection is no
-            ' longer needed.
-            sqlcon.Close()
-            sqlcon.Dispose()
+                ' Only the second dot-separated part is compared. For example "1.1385.0" gives 1385,
+                ' which reaches the 1380 threshold. A non-numeric part leaves 0, so the Vendero check
+                ' is skipped.
+                Dim tmp As String() = pdm6row("pd_Wersja").ToString.Split(".")
+                Dim wersja As Integer = 0
+                If tmp.Length > 1 AndAlso IsNumeric(tmp(1)) Then Integer.TryParse(tmp(1), wersja)
+
+                lb_Vendero.ForeColor = Color.Gray : lb_Vendero.BackColor = Color.LightYellow
+                If wersja >= 1380 Then
+                    If sql_Select(sqlcon, True, dane, "SELECT * FROM dbo.fnx__Feniks", Nothing, Nothing, 1500, Nothing) = True AndAlso dane.Rows.Count > 0 Then
+                        ' Vendero is marked only when the first row's mt_WebsiteType is 2 and not
+                        ' NULL.
+                        If IsDBNull(dane.Rows(0)("mt_WebsiteType")) = False AndAlso dane.Rows(0)("mt_WebsiteType") = 2 Then
+                            lb_Vendero.ForeColor = Color.Black : lb_Vendero.BackColor = Color.LightGreen
+                        End If
+                    End If
+                End If
+
+                ' Everything after this line reads only pdm6row, so the company connection is no
+                ' longer needed.
+            Finally
+                If sqlcon IsNot Nothing Then
+                    sqlcon.Close()
+                    sqlcon.Dispose()
+                End If
+            End Try
 
             If prog_skonfigurowany = True Then
                 ch_term_DokSGT.Enabled = True

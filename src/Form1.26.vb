@@ -75,7 +75,7 @@ Partial Public Class Form1
                     ' unlock the user, business-update and telemetry steps.
                     lSrcWer = DRr.Item("pd_Wersja").ToString.Trim.Split(".")
                     SQLwer = 0
-                    If IsNumeric(lSrcWer(1)) Then
+                    If lSrcWer.Length > 1 AndAlso IsNumeric(lSrcWer(1)) Then
                         Try
                             SQLwer = Val(lSrcWer(1))
                         Catch ex As Exception

@@ -437,7 +437,7 @@ Partial Public Class Form1
         ' gives 2800 and passes; a non-numeric part leaves 0 and is rejected.
         Dim _tb As String() = podmioty.Rows(cmb_pdm_odksiegowanie.SelectedIndex).Item("pd_Wersja").ToString.Split("."c)
         _wersjaI = 0
-        If IsNumeric(_tb(1)) = True Then
+        If _tb.Length > 1 AndAlso IsNumeric(_tb(1)) = True Then
             Try
                 _wersjaI = Val(_tb(1))
             Catch ex As Exception
