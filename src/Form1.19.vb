@@ -83,10 +83,10 @@ Partial Public Class Form1
                         Try
                             SqlTrig = CStr(Rw("name"))
                             MyCmd.CommandText = "select objectproperty(object_id(@nazwa), 'ExecIsTriggerDisabled') as wyn"
-                            MyCmd.Parameters("@nazwa").Value = SqlTrig
+                            MyCmd.Parameters("@nazwa").Value = "[" & Rw("schem").ToString.Replace("]", "]]") & "].[" & SqlTrig.Replace("]", "]]") & "]"
                             MyRD = MyCmd.ExecuteReader
                             If MyRD.Read = True Then
-                                ' objectproperty gives NULL when the bare name does not resolve,
+                                ' objectproperty gives NULL when the schema-qualified name does not resolve,
                                 ' and such a row keeps Enabled = 1.
                                 If Not IsDBNull(MyRD("wyn")) AndAlso MyRD("wyn") = 1 Then
                                     Rw("Enabled") = 0
@@ -100,7 +100,7 @@ Partial Public Class Form1
                         Try
                             SqlTrig = CStr(Rw("name"))
                             MyCmd.CommandText = "select objectproperty(object_id(@nazwa), 'CnstIsDisabled') as wyn"
-                            MyCmd.Parameters("@nazwa").Value = SqlTrig
+                            MyCmd.Parameters("@nazwa").Value = "[" & Rw("schem").ToString.Replace("]", "]]") & "].[" & SqlTrig.Replace("]", "]]") & "]"
                             MyRD = MyCmd.ExecuteReader
                             If MyRD.Read = True Then
                                 If Not IsDBNull(MyRD("wyn")) AndAlso MyRD("wyn") = 1 Then
