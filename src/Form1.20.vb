@@ -221,45 +221,50 @@ Partial Public Class Form1
         ' podmioty rows are taken by the combo box index, so both must keep the same order.
         dp = podmioty.Rows(cmb_pdm7.SelectedIndex)
         myAdCn = NewSqlConn(dp.Item("pd_licEmail").ToString.Trim, 0)
-        If myAdCn.State <> ConnectionState.Open Then myAdCn.Open()
-        If cb_wzdomyslne.CheckState = CheckState.Checked Then
-            ' SQL Server ignores trailing spaces when comparing with '', so all-space names are
-            ' excluded here just like empty ones.
-            sql = sql & " WHERE wzd_NazwaKomputera<>'' ORDER BY wtp_Nazwa, wzw_Nazwa"
-        Else
-            sql = sql & " ORDER BY wtp_Nazwa, wzw_Nazwa"
-        End If
-        wzdm.Clear()
-        wzdm.Rows.Clear()
-        wzdm.Columns.Clear()
-        grid_WzorceDomyslne.Columns.Clear()
-        ' wzr is reloaded only here. The add and edit dialogs fill their list in wzr row order and
-        ' map the chosen index straight back to a wzr row.
-        If sql_Select(myAdCn, True, wzdm, sql, "Błąd odczytu wzorców domyślnych", Nothing, 1500, Nothing) AndAlso
-            sql_Select(myAdCn, True, wzr, "SELECT wzw_id, wzw_Typ, wzw_Nazwa, wtp_Nazwa FROM dbo.wy_Wzorzec INNER JOIN dbo.wy_Typ ON wtp_Id=wzw_Typ ORDER by wtp_Nazwa, wzw_Nazwa", "Błąd odczytu wzorców wydruków", Nothing, 1500, Nothing) Then
-            grid_WzorceDomyslne.DataSource = wzdm
-            grid_WzorceDomyslne.Columns("wzd_id").Visible = False
-            grid_WzorceDomyslne.Columns("wzd_Domyslny").Visible = False
-            grid_WzorceDomyslne.Columns("wzd_WzorzecId").Visible = False
+        Try
+            If myAdCn.State <> ConnectionState.Open Then myAdCn.Open()
+            If cb_wzdomyslne.CheckState = CheckState.Checked Then
+                ' SQL Server ignores trailing spaces when comparing with '', so all-space names are
+                ' excluded here just like empty ones.
+                sql = sql & " WHERE wzd_NazwaKomputera<>'' ORDER BY wtp_Nazwa, wzw_Nazwa"
+            Else
+                sql = sql & " ORDER BY wtp_Nazwa, wzw_Nazwa"
+            End If
+            wzdm.Clear()
+            wzdm.Rows.Clear()
+            wzdm.Columns.Clear()
+            grid_WzorceDomyslne.Columns.Clear()
+            ' wzr is reloaded only here. The add and edit dialogs fill their list in wzr row order and
+            ' map the chosen index straight back to a wzr row.
+            If sql_Select(myAdCn, True, wzdm, sql, "Błąd odczytu wzorców domyślnych", Nothing, 1500, Nothing) AndAlso
+                sql_Select(myAdCn, True, wzr, "SELECT wzw_id, wzw_Typ, wzw_Nazwa, wtp_Nazwa FROM dbo.wy_Wzorzec INNER JOIN dbo.wy_Typ ON wtp_Id=wzw_Typ ORDER by wtp_Nazwa, wzw_Nazwa", "Błąd odczytu wzorców wydruków", Nothing, 1500, Nothing) Then
+                grid_WzorceDomyslne.DataSource = wzdm
+                grid_WzorceDomyslne.Columns("wzd_id").Visible = False
+                grid_WzorceDomyslne.Columns("wzd_Domyslny").Visible = False
+                grid_WzorceDomyslne.Columns("wzd_WzorzecId").Visible = False
 
-            grid_WzorceDomyslne.Columns("wtp_Nazwa").ReadOnly = True
-            grid_WzorceDomyslne.Columns("wtp_Nazwa").Visible = True
-            grid_WzorceDomyslne.Columns("wtp_Nazwa").FillWeight = 110
-            grid_WzorceDomyslne.Columns("wtp_Nazwa").HeaderText = "Typ wzorca"
+                grid_WzorceDomyslne.Columns("wtp_Nazwa").ReadOnly = True
+                grid_WzorceDomyslne.Columns("wtp_Nazwa").Visible = True
+                grid_WzorceDomyslne.Columns("wtp_Nazwa").FillWeight = 110
+                grid_WzorceDomyslne.Columns("wtp_Nazwa").HeaderText = "Typ wzorca"
 
-            grid_WzorceDomyslne.Columns("wzw_Nazwa").ReadOnly = True
-            grid_WzorceDomyslne.Columns("wzw_Nazwa").Visible = True
-            grid_WzorceDomyslne.Columns("wzw_Nazwa").FillWeight = 120
-            grid_WzorceDomyslne.Columns("wzw_Nazwa").HeaderText = "Nazwa wzorca"
+                grid_WzorceDomyslne.Columns("wzw_Nazwa").ReadOnly = True
+                grid_WzorceDomyslne.Columns("wzw_Nazwa").Visible = True
+                grid_WzorceDomyslne.Columns("wzw_Nazwa").FillWeight = 120
+                grid_WzorceDomyslne.Columns("wzw_Nazwa").HeaderText = "Nazwa wzorca"
 
-            grid_WzorceDomyslne.Columns("wzd_NazwaKomputera").ReadOnly = False
-            grid_WzorceDomyslne.Columns("wzd_NazwaKomputera").Visible = True
-            grid_WzorceDomyslne.Columns("wzd_NazwaKomputera").FillWeight = 70
-            grid_WzorceDomyslne.Columns("wzd_NazwaKomputera").HeaderText = "Nazwa komputera"
+                grid_WzorceDomyslne.Columns("wzd_NazwaKomputera").ReadOnly = False
+                grid_WzorceDomyslne.Columns("wzd_NazwaKomputera").Visible = True
+                grid_WzorceDomyslne.Columns("wzd_NazwaKomputera").FillWeight = 70
+                grid_WzorceDomyslne.Columns("wzd_NazwaKomputera").HeaderText = "Nazwa komputera"
 
-            myAdCn.Close()
-            myAdCn.Dispose()
-        End If
+            End If
+        Finally
+            If myAdCn IsNot Nothing Then
+                myAdCn.Close()
+                myAdCn.Dispose()
+            End If
+        End Try
     End Sub
 
     ''' <summary>
@@ -317,6 +322,7 @@ Partial Public Class Form1
                     myCmd.CommandTimeout = 60
                     myCmd.CommandType = CommandType.Text
                     myCmd.ExecuteNonQuery()
+                    kmpnazwa = dg.Cells("wzd_NazwaKomputera").EditedFormattedValue.ToString.Trim
                     myCmd.Dispose()
                 Catch ex As Exception
                     tipshowtbc(grid_WzorceDomyslne, "Błąd podmiany danych", True)
