@@ -4,6 +4,7 @@ Imports System.Data.OleDb
 Imports System.Math
 Imports System.DirectoryServices
 Imports System.ComponentModel
+Imports System.Text.RegularExpressions
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -98,10 +99,10 @@ Partial Public Class Form1
                     ' per-database work is done by AktualizacjaInsIdent.
                     SkryptSQLWlasny = "SELCET @@VERSION"
                 End If
-                ' Batches split on a line that begins with GO. For example, "A" & vbCrLf & "GO" &
+                ' Batches split on a line that holds only GO. For example, "A" & vbCrLf & "GO" &
                 ' vbCrLf & "B" gives "A" & vbCrLf and vbCrLf & "B". Chr(245) is the split marker,
                 ' so it must not appear in the script text.
-                tmptxt1 = SkryptSQLWlasny.Replace(vbCrLf & "GO", vbCrLf & Chr(245))
+                tmptxt1 = Regex.Replace(SkryptSQLWlasny, "(?<=\r\n)GO(?=[ \t]*(\r\n|$))", Chr(245).ToString)
                 Sciezki = tmptxt1.Split(Chr(245))
             Else
                 skrypt = SQLSkryptyTabele.znajdz_wersje_skryptu(oryginalna, -1, SQLSkryptyTabele.tbl_wlasne_skrypty(cmb_skrypt.SelectedIndex).id)
@@ -197,7 +198,7 @@ Partial Public Class Form1
                     Else
                         If cmb_skrypt.SelectedIndex = cmb_skrypt.Items.Count - 1 Or bIdentSkip Then
                             'jeżeli wlasny skrypt
-                            tmptxt1 = SkryptSQLWlasny.Replace(vbCrLf & "GO", vbCrLf & Chr(245))
+                            tmptxt1 = Regex.Replace(SkryptSQLWlasny, "(?<=\r\n)GO(?=[ \t]*(\r\n|$))", Chr(245).ToString)
                             Sciezki = tmptxt1.Split(Chr(245))
                             For tmpwersjagt = 0 To Sciezki.Length - 1
                                 Sciezki(tmpwersjagt) = Sciezki(tmpwersjagt).Trim
@@ -427,47 +428,51 @@ Partial Public Class Form1
 
         tmpConnDst = NewSqlConn(tmpDR("pd_licEmail").ToString.Trim, -1)
 
+        Try
+            If Not tmpConnDst.State = ConnectionState.Open Then
+                tmpConnDst.Open()
+            End If
 
-        If Not tmpConnDst.State = ConnectionState.Open Then
-            tmpConnDst.Open()
-        End If
-
-        ' The table loses its rows and columns so the fill takes the query's schema. The filter is
-        ' reapplied by wzwrcp_ustaw_filtr.
-        PrintTemplates.DefaultView.RowFilter = ""
-        PrintTemplates.Rows.Clear()
-        PrintTemplates.Columns.Clear()
-        PrintTemplates.Clear()
-        'odczyt tabeli wzorców
-        If Wspolne_RALSAZA.sql_Select(tmpConnDst, True, PrintTemplates, selsql, "Błąd odczytu wzorców wydruku", Nothing, 1500, Nothing) Then
-            grid_wz_cp.DataSource = PrintTemplates
-            grid_wz_cp.Columns("wzw_id").Visible = False
-            grid_wz_cp.Columns("wzw_Zrodlo").Visible = False
-            grid_wz_cp.Columns("wzw_TypPliku").Visible = False
-            grid_wz_cp.Columns("wzw_Typ").Visible = False
-            grid_wz_cp.Columns("Zaznacz").HeaderText = "Zaznacz"
-            grid_wz_cp.Columns("Zaznacz").Resizable = DataGridViewTriState.NotSet
-            grid_wz_cp.Columns("Zaznacz").AutoSizeMode = DataGridViewAutoSizeColumnMode.None
-            grid_wz_cp.Columns("Zaznacz").Width = 55
-            grid_wz_cp.Columns("Zaznacz").HeaderText = "Wybierz"
-            'Typ
-            grid_wz_cp.Columns("wtp_Nazwa").HeaderText = "Typ wzorca"
-            grid_wz_cp.Columns("wtp_Nazwa").FillWeight = 100
-            'Nazwa wzorca w bazie
-            grid_wz_cp.Columns("wzw_Nazwa").HeaderText = "Nazwa wzorca"
-            grid_wz_cp.Columns("wzw_Nazwa").FillWeight = 150
-            grid_wz_cp.Columns("wzw_wzorzec").HeaderText = "Źrodło"
-            grid_wz_cp.Columns("wzw_wzorzec").Resizable = DataGridViewTriState.NotSet
-            grid_wz_cp.Columns("wzw_wzorzec").AutoSizeMode = DataGridViewAutoSizeColumnMode.None
-            grid_wz_cp.Columns("wzw_wzorzec").Width = 77
-            grid_wz_cp.Columns("wzw_tekstowy").HeaderText = "Rodzaj"
-            grid_wz_cp.Columns("wzw_tekstowy").Resizable = DataGridViewTriState.NotSet
-            grid_wz_cp.Columns("wzw_tekstowy").AutoSizeMode = DataGridViewAutoSizeColumnMode.None
-            grid_wz_cp.Columns("wzw_tekstowy").Width = 65
-            wzwrcp_ustaw_filtr()
-            tmpConnDst.Close()
-            tmpConnDst.Dispose()
-        End If
+            ' The table loses its rows and columns so the fill takes the query's schema. The filter is
+            ' reapplied by wzwrcp_ustaw_filtr.
+            PrintTemplates.DefaultView.RowFilter = ""
+            PrintTemplates.Rows.Clear()
+            PrintTemplates.Columns.Clear()
+            PrintTemplates.Clear()
+            'odczyt tabeli wzorców
+            If Wspolne_RALSAZA.sql_Select(tmpConnDst, True, PrintTemplates, selsql, "Błąd odczytu wzorców wydruku", Nothing, 1500, Nothing) Then
+                grid_wz_cp.DataSource = PrintTemplates
+                grid_wz_cp.Columns("wzw_id").Visible = False
+                grid_wz_cp.Columns("wzw_Zrodlo").Visible = False
+                grid_wz_cp.Columns("wzw_TypPliku").Visible = False
+                grid_wz_cp.Columns("wzw_Typ").Visible = False
+                grid_wz_cp.Columns("Zaznacz").HeaderText = "Zaznacz"
+                grid_wz_cp.Columns("Zaznacz").Resizable = DataGridViewTriState.NotSet
+                grid_wz_cp.Columns("Zaznacz").AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+                grid_wz_cp.Columns("Zaznacz").Width = 55
+                grid_wz_cp.Columns("Zaznacz").HeaderText = "Wybierz"
+                'Typ
+                grid_wz_cp.Columns("wtp_Nazwa").HeaderText = "Typ wzorca"
+                grid_wz_cp.Columns("wtp_Nazwa").FillWeight = 100
+                'Nazwa wzorca w bazie
+                grid_wz_cp.Columns("wzw_Nazwa").HeaderText = "Nazwa wzorca"
+                grid_wz_cp.Columns("wzw_Nazwa").FillWeight = 150
+                grid_wz_cp.Columns("wzw_wzorzec").HeaderText = "Źrodło"
+                grid_wz_cp.Columns("wzw_wzorzec").Resizable = DataGridViewTriState.NotSet
+                grid_wz_cp.Columns("wzw_wzorzec").AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+                grid_wz_cp.Columns("wzw_wzorzec").Width = 77
+                grid_wz_cp.Columns("wzw_tekstowy").HeaderText = "Rodzaj"
+                grid_wz_cp.Columns("wzw_tekstowy").Resizable = DataGridViewTriState.NotSet
+                grid_wz_cp.Columns("wzw_tekstowy").AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+                grid_wz_cp.Columns("wzw_tekstowy").Width = 65
+                wzwrcp_ustaw_filtr()
+            End If
+        Finally
+            If tmpConnDst IsNot Nothing Then
+                tmpConnDst.Close()
+                tmpConnDst.Dispose()
+            End If
+        End Try
     End Sub
 
     ''' <summary>
@@ -625,7 +630,7 @@ Partial Public Class Form1
     ''' keeps them out of CheckedItems once a command has run.
     ''' </summary>
     Private Sub cmb_pdm_wzorce_dst_list_SelectedValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles cmb_CpWz_pdm_dst_list.ItemCheck
-        If (e.Index >= cmb_CpWz_pdm_dst_list.Items.Count - 2 And e.Index <= cmb_CpWz_pdm_dst_list.Items.Count - 1) And e.CurrentValue = CheckState.Checked Then
+        If (e.Index >= cmb_CpWz_pdm_dst_list.Items.Count - 2 And e.Index <= cmb_CpWz_pdm_dst_list.Items.Count - 1) And e.NewValue = CheckState.Checked Then
             e.NewValue = CheckState.Unchecked
         End If
     End Sub
