@@ -90,6 +90,12 @@ Partial Public Class Form1
         sqlcmd(26) = "if exists (select * from sysobjects where id = object_id('[dbo].[nz_Cesja]') and xtype = 'U') UPDATE dbo.nz_Cesja SET nzc_StatusKsieg=1 FROM dbo.dkr__Dokument INNER JOIN dbo.nz_Cesja ON dkr_IdDokImport=nzc_Id WHERE nzc_StatusKsieg = 3 AND dkr_ImportPochodzenie IN (11) AND dkr_TypDokImport=27721728 AND dkr_IdRoku=" & rokobrId.ToString
 
 
+        cmb_pdm_odksiegowanie.Enabled = False
+        cmb_RokObrotowy.Enabled = False
+        bt_odksieguj_dokumenty.Enabled = False
+        bt_bo_odtwierdz.Enabled = False
+        bt_rok_odtwierdz.Enabled = False
+        bt_bo_historia_usun.Enabled = False
         Try
 
             ProgressBar.Visible = True
@@ -151,6 +157,9 @@ Partial Public Class Form1
             blad("Błąd odksięgowywania dokumentów", ex, Nothing, Nothing)
             bezBledu = False
         End Try
+
+        cmb_pdm_odksiegowanie.Enabled = True
+        cmb_RokObrotowy.Enabled = True
 
         ' This runs after both commit and rollback. It uses the same query as the list fill, so
         ' the columns read by cmb_RokObrotowy_SelectedIndexChanged stay the same.
