@@ -424,9 +424,9 @@ Partial Public Class Form1
                 ' exist.
                 ProgressBar.Value = Int(licznikTabel / maxTabel * 100)
 
-                ' In this loop the name is passed as schema.name without brackets, with only "'"
-                ' doubled for the string literal.
-                tSql = "sp_spaceused @objname = '" & row.Item("schem").ToString.Replace("'", "''") & "." & row.Item("name").ToString.Replace("'", "''") & "'"
+                ' In this loop the name is passed as [schema].[name], with "]" doubled inside each
+                ' identifier and "'" doubled for the string literal.
+                tSql = "sp_spaceused @objname = '[" & row.Item("schem").ToString.Replace("]", "]]").Replace("'", "''") & "].[" & row.Item("name").ToString.Replace("]", "]]").Replace("'", "''") & "]'"
 
                 If UpdateUsage = True Then tSql &= ", @updateusage = 'true'"
 
