@@ -11,8 +11,8 @@ Partial Public Class Form1
     ''' <summary>
     ''' Fills LGTWer with one GTVersion per release, then builds cmbM_WersjeGT over
     ''' cmb_ExtProp_GTWer from that list. LGTWer is only appended to and never cleared here, so the
-    ''' method expects to run once per list. The table below adds 376 entries, and a second call
-    ''' would leave 752 in LGTWer, all of which would be passed to the new ComboBoxData.
+    ''' method expects to run once per list. The table below adds 374 entries, and a second call
+    ''' would leave 748 in LGTWer, all of which would be passed to the new ComboBoxData.
     ''' </summary>
     Private Sub WersjeGT()
 
@@ -153,8 +153,6 @@ Partial Public Class Form1
         LGTWer.Add(New GTVersion("1.64 HF1", "1.6401.1.4876", "2020-09-23"))
         LGTWer.Add(New GTVersion("1.64", "1.6400.0.4871", "2020-09-18"))
         LGTWer.Add(New GTVersion("1.63 SP2 HF1", "1.6305.21.4861", "2020-08-05"))
-        LGTWer.Add(New GTVersion("1.63 SP2 HF1", "1.6305.21.4861", "2020-08-05"))
-        LGTWer.Add(New GTVersion("1.63 SP2 HF1", "1.6305.21.4861", "2020-08-05"))
         LGTWer.Add(New GTVersion("1.63 SP2", "1.6305.20.4858", "2020-07-28"))
         LGTWer.Add(New GTVersion("1.63 SP1 HF1", "1.6304.11.4843", "2020-07-16"))
         LGTWer.Add(New GTVersion("1.63 SP1", "1.6303.10.4838", "2020-07-10"))
@@ -201,9 +199,9 @@ Partial Public Class Form1
         LGTWer.Add(New GTVersion("1.56 SP1", "1.5602.10.4405", "2019-03-12"))
         LGTWer.Add(New GTVersion("1.56 HF1", "1.5601.1.4389", "2019-02-11"))
         LGTWer.Add(New GTVersion("1.56", "1.5600.0.4386", "2019-02-05"))
-        LGTWer.Add(New GTVersion("1.55 SP1 HF1", "1.5504.11.4372", "2018-01-15"))
-        LGTWer.Add(New GTVersion("1.55 SP1", "1.5503.10.4365", "2018-01-09"))
-        LGTWer.Add(New GTVersion("1.55 HF2", "1.5502.2.4342", "2018-01-03"))
+        LGTWer.Add(New GTVersion("1.55 SP1 HF1", "1.5504.11.4372", "2019-01-15"))
+        LGTWer.Add(New GTVersion("1.55 SP1", "1.5503.10.4365", "2019-01-09"))
+        LGTWer.Add(New GTVersion("1.55 HF2", "1.5502.2.4342", "2019-01-03"))
         LGTWer.Add(New GTVersion("1.55 HF1", "1.5501.1.4341", "2018-12-23"))
         LGTWer.Add(New GTVersion("1.55", "1.5500.0.4339", "2018-12-15"))
         LGTWer.Add(New GTVersion("1.54 HF3", "1.5401.1.4298", "2018-11-19"))
