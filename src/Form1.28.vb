@@ -77,8 +77,19 @@ Partial Public Class Form1
         Me.Refresh()
         Application.DoEvents()
 
-        bosrc = SferaBilansOtwarcia(oNavSrc, oRewSrc, CzyNavireoSrc)
-        boDst = SferaBilansOtwarcia(oNavDst, oRewDst, CzyNavireoDst)
+        Try
+            bosrc = SferaBilansOtwarcia(oNavSrc, oRewSrc, CzyNavireoSrc)
+            boDst = SferaBilansOtwarcia(oNavDst, oRewDst, CzyNavireoDst)
+        Catch ex As Exception
+            Wspolne_RALSAZA.blad("Błąd przygotowania BO do przeniesienia", ex)
+            LogPrzyciski()
+            While bgwLogResult_work
+                System.Threading.Thread.Sleep(500)
+                System.Windows.Forms.Application.DoEvents()
+            End While
+            ProgressBar.Visible = False
+            Return False
+        End Try
         ProgressBar.Visible = True
         ProgressBar.Value = 0
         MainStatusStrip.Refresh()
@@ -326,14 +337,14 @@ Partial Public Class Form1
                                                 End If
                                                 If (Not IsDBNull(KontrahentDst.AnalitykaDostawcy) AndAlso Not String.IsNullOrEmpty(KontrahentDst.AnalitykaDostawcy.ToString)) Then
                                                     ' The destination account number is the source
-                                                    ' number with every occurrence of the source
+                                                    ' number with the last occurrence of the source
                                                     ' supplier analytic replaced by the destination one.
                                                     ' For example, "202-1-00015" with source analytic
                                                     ' "00015" and destination "00042" gives
                                                     ' "202-1-00042". If the analytic is still empty,
                                                     ' KtoDst stays "" and the account is reported as
                                                     ' missing below.
-                                                    KtoDst = b.Numer.Replace(NumerDostawcy, KontrahentDst.AnalitykaDostawcy)
+                                                    KtoDst = ZamienOstatnie(b.Numer, NumerDostawcy, KontrahentDst.AnalitykaDostawcy.ToString)
                                                 End If
                                             End If
 
@@ -353,7 +364,7 @@ Partial Public Class Form1
                                                 If (Not IsDBNull(KontrahentDst.AnalitykaOdbiorcy) AndAlso Not String.IsNullOrEmpty(KontrahentDst.AnalitykaOdbiorcy.ToString)) Then
                                                     ' Same substitution as for suppliers, using the
                                                     ' customer analytic.
-                                                    KtoDst = b.Numer.Replace(NumerOdbiorcy, KontrahentDst.AnalitykaOdbiorcy)
+                                                    KtoDst = ZamienOstatnie(b.Numer, NumerOdbiorcy, KontrahentDst.AnalitykaOdbiorcy.ToString)
                                                 End If
                                             End If
                                         End If
@@ -654,7 +665,8 @@ Partial Public Class Form1
         End While
 
         ProgressBar.Visible = False
-        ' Always returns True; per-account errors appear only in the log.
+        ' Returns True unless the opening balances cannot be read; per-account errors appear only
+        ' in the log.
         PrzeniesBOdoBO = True
     End Function
 End Class

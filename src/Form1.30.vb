@@ -129,6 +129,16 @@ Partial Class Form1
         Catch ex As Exception
             ' Failing before any line is added ends the run at once with False.
             Wspolne_RALSAZA.blad("Błąd przygotowania BO do przeniesienia", ex)
+            Try
+                If Not dkrDst Is Nothing Then dkrDst.Zamknij()
+            Catch
+            End Try
+            LogPrzyciski()
+            While bgwLogResult_work
+                System.Threading.Thread.Sleep(500)
+                System.Windows.Forms.Application.DoEvents()
+            End While
+            ProgressBar.Visible = False
             Return False
         End Try
         '' składamy WHERE dla pozycji dekertu do przeniesienia
@@ -141,9 +151,9 @@ Partial Class Form1
               " OR dko_Konto LIKE " & Wspolne_RALSAZA.str2sqlQuot(KontoDo.Trim & "%", False) & " )"
 
         LiczZapisow = 0
-        ' The count only scales the progress bar. If the query fails, the number of opening
-        ' balance positions is used instead.
-        If Not Wspolne_RALSAZA.sql_Select_Value(SqlConnSrc, True, LiczZapisow, sql, "Ilosc", "Błąd sprawdzania ilości pozycji do przeniesienia w BO") Then
+        ' The count only scales the progress bar. If the query fails or returns 0, the number of
+        ' opening balance positions is used instead.
+        If Not Wspolne_RALSAZA.sql_Select_Value(SqlConnSrc, True, LiczZapisow, sql, "Ilosc", "Błąd sprawdzania ilości pozycji do przeniesienia w BO") OrElse LiczZapisow <= 0 Then
             LiczZapisow = ktns
         End If
 
@@ -357,6 +367,7 @@ Partial Class Form1
                                 CzyUwagiBledyPrzeniesienia = True
                             End If
                             kDst.Zamknij()
+                            kDst = Nothing
                         Else
                             ' przeniesienie nie możliwe
                             LogResultRTF(Wspolne_RALSAZA.NewLine(1) & "     <b><r>BŁĄD</r></b> BRAK KONTA w bazie docelowej. Przeniesienie nie możliwe")
@@ -388,8 +399,8 @@ Partial Class Form1
                                     ' These segments are later replaced by the target
                                     ' counterparty's segment. For example "202-1-00015" with
                                     ' source segment "00015" and target "00231" becomes
-                                    ' "202-1-00231". String.Replace changes every place the
-                                    ' segment text occurs in the number.
+                                    ' "202-1-00231". Only the last place the segment text
+                                    ' occurs in the number is changed.
                                     StrKontoSC = KhSrc.AnalitykaOdbiorcy.ToString
 
                                     SymbolKh = KhSrc.Symbol
@@ -469,6 +480,7 @@ Partial Class Form1
                                                 Catch ex As Exception
 
                                                 End Try
+                                                KhDst = Nothing
                                             End If
                                         End If
                                     End If
@@ -519,7 +531,7 @@ Partial Class Form1
                                                 KhDst.Zapisz()
                                             End If
                                             If Not IsDBNull(KhDst.AnalitykaDostawcy) AndAlso Not String.IsNullOrEmpty(KhDst.AnalitykaDostawcy.ToString) Then
-                                                StrKontoDst = kOO.Numer.Replace(StrKontoOO, KhDst.AnalitykaDostawcy)
+                                                StrKontoDst = ZamienOstatnie(kOO.Numer, StrKontoOO, KhDst.AnalitykaDostawcy.ToString)
                                             End If
                                         End If
                                         ' The customer case mirrors the supplier one, using the
@@ -539,7 +551,7 @@ Partial Class Form1
                                                 KhDst.Zapisz()
                                             End If
                                             If Not IsDBNull(KhDst.AnalitykaOdbiorcy) AndAlso Not String.IsNullOrEmpty(KhDst.AnalitykaOdbiorcy.ToString) Then
-                                                StrKontoDst = kOO.Numer.Replace(StrKontoSC, KhDst.AnalitykaOdbiorcy)
+                                                StrKontoDst = ZamienOstatnie(kOO.Numer, StrKontoSC, KhDst.AnalitykaOdbiorcy.ToString)
                                             End If
                                         End If
                                     End If
@@ -635,6 +647,7 @@ Partial Class Form1
                                         End If
                                     End If
                                     kDst.Zamknij()
+                                    kDst = Nothing
                                 Catch ex As Exception
                                     Wspolne_RALSAZA.blad("  Błąd zapisu pozycji dekertu", ex)
                                     LogResult("  Błąd zapisu pozycji dekretu" & Wspolne_RALSAZA.NewLine(1))
@@ -666,8 +679,8 @@ Partial Class Form1
                     End Try
 
                     ' Progress covers 0-90 % in this phase. For example LiczZapisow 200 and ktno
-                    ' 99 give 100 / 200 * 90 = 45. If the count query returned 0, the division
-                    ' yields infinity and CInt throws into the per-position handler.
+                    ' 99 give 100 / 200 * 90 = 45. A count of 0 is replaced before the loop, so
+                    ' the divisor is not zero here.
                     ProcentOstatni = CInt(Int((CDbl(ktno + 1) / CDbl(LiczZapisow)) * 90))
                     If ProcentOstatni > 90 Then ProcentOstatni = 90
                     Me.ProgressBar.Value = ProcentOstatni
@@ -685,6 +698,16 @@ Partial Class Form1
                 Wspolne_RALSAZA.blad("Błąd przenoszniea BO", ex)
                 LogResultRTF(Wspolne_RALSAZA.NewLine(1) & "     <b><r>BŁĄD</r></b> przenoszenia pozycji BO" & Wspolne_RALSAZA.NewLine(1))
                 CzyUwagiBledyPrzeniesienia = True
+                Try
+                    If Not kOO Is Nothing Then kOO.Zamknij()
+                Catch
+                End Try
+                kOO = Nothing
+                Try
+                    If Not kDst Is Nothing Then kDst.Zamknij()
+                Catch
+                End Try
+                kDst = Nothing
             End Try
         Next
 
@@ -824,9 +847,9 @@ Partial Class Form1
             End Try
 
             Try
-                ' Settlement runs only when the save did not throw, the mode is 1 or 2, and the
-                ' option is checked.
-                If Not CzyBladZapisu AndAlso iPrzeniesStornujac > 0 AndAlso ch_bo_PK_RozliczRozrachunki.Checked Then
+                ' Settlement runs only when the save did not throw and was not cancelled, the mode
+                ' is 1 or 2, and the option is checked.
+                If Not CzyBladZapisu AndAlso Not PrzerwijZapisDek AndAlso iPrzeniesStornujac > 0 AndAlso ch_bo_PK_RozliczRozrachunki.Checked Then
                     ' trzeba rozliczyć dekret który właśnie zapisano
                     LogResult("Automatyczne rozliczanie rozrachunków" & Wspolne_RALSAZA.NewLine(1))
 
@@ -988,6 +1011,13 @@ Partial Class Form1
         ' the log and its closing warning.
         Return True
 
+    End Function
+
+    Private Shared Function ZamienOstatnie(ByVal Tekst As String, ByVal Stary As String, ByVal Nowy As String) As String
+        If String.IsNullOrEmpty(Stary) Then Return Tekst.Replace(Stary, Nowy)
+        Dim poz As Integer = Tekst.LastIndexOf(Stary, StringComparison.Ordinal)
+        If poz < 0 Then Return Tekst
+        Return Tekst.Substring(0, poz) & Nowy & Tekst.Substring(poz + Stary.Length)
     End Function
 
 End Class
