@@ -121,6 +121,7 @@ Partial Public Class Form1
         Dim iTempINT As Integer
         Dim Typ_new As DokFinTypEnum
         Dim bDokFin As Boolean
+        Dim bZmianaTypu As Boolean
 
 
         dTemp = 0
@@ -270,12 +271,13 @@ Partial Public Class Form1
                     End Select
 
                     If bDokFin Then
-                        If Typ_new <> oDekretPozycja.Rozrachunek.Typ Then
+                        bZmianaTypu = (Typ_new <> oDekretPozycja.Rozrachunek.Typ)
+                        If bZmianaTypu Then
                             oDekretPozycja.RozrachunekZmienTyp(Typ_new)
                         End If
 
                         'Rejestruje rozrachunki przepięte, może to posłuzyć do jakiegoś logu
-                        If Typ_new <> oDekretPozycja.Rozrachunek.Typ Then
+                        If bZmianaTypu Then
                             If Typ_new = DokFinTypEnum.gtaDokFinTypNal Or Typ_new = DokFinTypEnum.gtaDokFinTypZob Then
                                 LpRozDkr = RozrachunkiDkr.Length
                                 ' Grows the array by one and appends. The array belongs to the
