@@ -156,6 +156,16 @@ Partial Public Class Form1
             End If
         End If
     End Sub
+    Private Sub cpy_Zwolnij(ByRef opc As Wybor_Opcji)
+        If (opc IsNot Nothing) Then
+            Try
+                opc.Zakoncz()
+            Catch ex As Exception
+            End Try
+        End If
+        ' An empty picker holds no IDs, so the copy asks for a choice instead of failing on Nothing.
+        opc = New Wybor_Opcji
+    End Sub
     Private Sub cmb_cpy_pdm_src_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_cpy_pdm_src.SelectedIndexChanged
         ' Before login, or with no source selected, every picker is shut down and released. Each
         ' Zakoncz failure is swallowed, so one failure does not stop the others.
@@ -209,8 +219,9 @@ Partial Public Class Form1
             Dim wer = WersjaGT(row.Item("pd_Wersja"))
             Dim cn_tmp As SqlConnection = NewSqlConn(row.Item("pd_licEmail").ToString.Trim, -1)
 
-            ' Each query stands alone. If a read fails, that picker is not rebuilt and keeps
-            ' whatever it held before. One category table feeds two pickers.
+            ' Each query stands alone. If a read fails, that picker is shut down and replaced by an
+            ' empty one, so nothing from the previous source remains. One category table feeds two
+            ' pickers.
             If (Wspolne_RALSAZA.sql_Select(cn_tmp, True, DTCpyKat, "SELECT kat_Id, kat_nazwa FROM dbo.sl_Kategoria ORDER BY kat_nazwa", "Błąd odczytu kategorii", Nothing, 1500, Nothing)) Then
                 Try
                     If (opc_cpy_ST_kat IsNot Nothing) Then
@@ -227,6 +238,9 @@ Partial Public Class Form1
                 If (opc_cpy_Kat.Init(Me.lk_cpy_Kategorie, "Wybierz kategoire", DTCpyKat, "kat_Id", "kat_nazwa", True, "Wszystkie", False, Me.ToolTip1, False)) Then
                     opc_cpy_Kat.ZaznaczID(-1, True)
                 End If
+            Else
+                cpy_Zwolnij(opc_cpy_ST_kat)
+                cpy_Zwolnij(opc_cpy_Kat)
             End If
 
             ' The kind prefix is added only when the source version is 7700 or newer. In both
@@ -242,6 +256,8 @@ Partial Public Class Form1
                 If (opc_cpy_SchIm.Init(Me.lk_cpy_sch_im, "Wybierz schematy", DTCpySch, "si_id", "si_Nazwa", True, "Wszystkie", False, Me.ToolTip1, False)) Then
                     opc_cpy_SchIm.ZaznaczID(-1, True)
                 End If
+            Else
+                cpy_Zwolnij(opc_cpy_SchIm)
             End If
 
 
@@ -256,6 +272,8 @@ Partial Public Class Form1
                 If (opc_cpy_Piecz.Init(Me.lk_cpy_piecz, "Wybierz pieczęcie", DTCpyPiecz, "dkpk_id", "dkpk_Nazwa", True, "Wszystkie", False, Me.ToolTip1, False)) Then
                     opc_cpy_Piecz.ZaznaczID(-1, True)
                 End If
+            Else
+                cpy_Zwolnij(opc_cpy_Piecz)
             End If
 
             ' The label is built in SQL as "opis (type)". A td_TypDokumentu outside 1 to 7 gives
@@ -272,6 +290,8 @@ Partial Public Class Form1
                     ' The payroll pickers preselect ID -2, while the other pickers use -1.
                     opc_cpy_GratTr.ZaznaczID(-2, True)
                 End If
+            Else
+                cpy_Zwolnij(opc_cpy_GratTr)
             End If
 
             ' Components with sp_id below 1000 get the "(s) " prefix and sort after all others.
@@ -286,6 +306,8 @@ Partial Public Class Form1
                 If (opc_cpy_GratSP.Init(Me.lk_cpy_Grat_SkladPlac2, "Wybierz Składniki", DTCpyGrSP, "sp_Id", "sp_Nazwa", True, "Wszystkie", False, Me.ToolTip1, False)) Then
                     opc_cpy_GratSP.ZaznaczID(-2, True)
                 End If
+            Else
+                cpy_Zwolnij(opc_cpy_GratSP)
             End If
 
             ' Source accounting type 0 disables both groups, types 1 and 2 enable fixed assets
