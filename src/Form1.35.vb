@@ -285,10 +285,10 @@ Partial Public Class Form1
                             TmpSql = ""
                             ' Builds the st_typ list from two boxes. Both ticked gives "0,1", only
                             ' CopyStatusStateCheckBox gives "0", and only ch_cpy_st_wnip gives
-                            ' "1". With neither ticked the list is empty, "st_typ IN ()" does not
-                            ' parse, and the whole run rolls back.
+                            ' "1". With neither ticked no type is chosen, and the condition 1=0
+                            ' copies no asset.
                             TmpSql += IIf(CopyStatusStateCheckBox.Checked = True, "0", "") + IIf(ch_cpy_st_wnip.Checked = True, IIf(CopyStatusStateCheckBox.Checked = True, ",", "") + "1", "")
-                            TmpSql = "st_typ IN (" & TmpSql & ")"
+                            TmpSql = If(String.IsNullOrEmpty(TmpSql), "1=0", "st_typ IN (" & TmpSql & ")")
 
                             If cmb_cpy_st_status.SelectedIndex = 1 Then
 
@@ -395,9 +395,9 @@ Partial Public Class Form1
                                 ' number. For example, the third qualifying asset gets "OT
                                 ' <yyyy/MM>/3" and "HA <yyyy/MM>/3". @NR advances only for
                                 ' qualifying assets, so the numbers have no gaps.
-                                cmd += "  SELECT @NRP='OT " & CopyStatusDatePicker.Value.ToString("yyyy/MM") & "/'+CAST (@NR as varchar)" & NewLine(1)
+                                cmd += "  SELECT @NRP='OT " & CopyStatusDatePicker.Value.ToString("yyyy'/'MM") & "/'+CAST (@NR as varchar)" & NewLine(1)
                                 cmd += "  UPDATE [" & PodmiotDst & "].dbo.st_Operacja SET sto_NrDok=@NRP WHERE sto_IdSrodka=@ID AND sto_TypOper=1" & NewLine(1)
-                                cmd += "  SELECT @NRP='HA " & CopyStatusDatePicker.Value.ToString("yyyy/MM") & "/'+CAST (@NR as varchar)" & NewLine(1)
+                                cmd += "  SELECT @NRP='HA " & CopyStatusDatePicker.Value.ToString("yyyy'/'MM") & "/'+CAST (@NR as varchar)" & NewLine(1)
                                 ' The new entry carries the accumulated depreciation as its value,
                                 ' tax in sto_Wartosc and balance in sto_WartoscBil, dated on the
                                 ' picker date.
@@ -442,7 +442,7 @@ Partial Public Class Form1
 
             ' In replace mode the scheme tables are emptied here, ahead of the later copy block.
             ' That block can still refuse to copy because of the version pair, missing tables or
-            ' duplicate category names. If it does, the run commits with these tables empty.
+            ' duplicate category names. If it does, the whole run for this company is rolled back.
             If ch_cpy_Rew_SchemImp.Checked = True AndAlso cmbM_cpy_schim_wyb.WybraneId = 1 Then
                 TypOper = "Kasowanie schematów importu"
                 If SprawdzBazyTabele(myConn, PodmiotDst, PodmiotSrc, {"im_SchematImportuPozDekretu", "im_SchematImportuAnalitykiKP", "im_SchematImportuKwotyUzytkownika", "im_SchematImportu", "im_SchematImportuZPiK", "im_SchematImportuPozycjaRach"}, myTrans) = True Then
@@ -869,6 +869,7 @@ Partial Public Class Form1
                                     bLog += TmpLog
                                     LogResult(TmpLog)
                                     OK = False
+                                    If cmbM_cpy_schim_wyb.WybraneId = 1 Then Throw New Exception(TmpLog.Trim)
                                 End If
 
                                 ListaTabel.AddRange({"im_SchematImportuPozDekretu", "im_SchematImportuAnalitykiKP", "im_SchematImportuKwotyUzytkownika", "im_SchematImportu", "im_SchematImportuZPiK", "im_SchematImportuPozycjaRach", "im_SchematImportuTypTransakcji", "im_SchematImportuOpisy", "im_SchematImportuCechaKontrahenta", "im_SchematImportuGrupaKontrahenta", "im_SchematImportuKategoria", "im_SchematImportuKontrahent", "im_SchematImportuOznaczeniaJpkVat", "im_SchematImportuRodzajFaktury", "im_SchematImportuEtykiety"})
@@ -1174,6 +1175,7 @@ Partial Public Class Form1
                                 TmpLog = "   " & TypOper + "....Błąd..Bazy mają różne tabele" & NewLine(1)
                                 bLog += TmpLog
                                 LogResult(TmpLog)
+                                If cmbM_cpy_schim_wyb.WybraneId = 1 Then Throw New Exception(TmpLog.Trim)
 
                             End If
 
@@ -1182,6 +1184,7 @@ Partial Public Class Form1
                             TmpLog = "   " & TypOper + "....Błąd..Bazy mają różne tabele" & NewLine(1)
                             bLog += TmpLog
                             LogResult(TmpLog)
+                            If cmbM_cpy_schim_wyb.WybraneId = 1 Then Throw New Exception(TmpLog.Trim)
 
                         End If
 
@@ -1190,6 +1193,7 @@ Partial Public Class Form1
                         TmpLog = "   " & TypOper + "....Błąd..Bazy mają różne tabele" & NewLine(1)
                         bLog += TmpLog
                         LogResult(TmpLog)
+                        If cmbM_cpy_schim_wyb.WybraneId = 1 Then Throw New Exception(TmpLog.Trim)
 
                     End If
 
@@ -1197,6 +1201,7 @@ Partial Public Class Form1
                     TmpLog = "   " & TypOper + "....Błąd..Bazy mają różne tabele. Rózne wersje GT" & NewLine(1)
                     bLog += TmpLog
                     LogResult(TmpLog)
+                    If cmbM_cpy_schim_wyb.WybraneId = 1 Then Throw New Exception(TmpLog.Trim)
 
                 End If
 
