@@ -403,15 +403,6 @@ Partial Public Class Form1
                 End If
             Catch ex As Exception
                 LogResult("BŁĄD Sfera: " & ex.Message.ToString & NewLine(1))
-                ' With the checkbox ticked, the error is logged and the next row is processed.
-                ' _kontynuuj then changes the final message.
-                If ch_sm_wywolaj_kontynuuj.Checked Then
-                    _kontynuuj = True
-                Else
-                    LogResult("UWAGA !!! Częściowo odłożone skutki magazynowe POZOSTAŁY !!!!. Można ponownie wywołać funkcję odłożenia skutków magazynowych (bez zamykania CynoZa), aby przywrócić stan" & NewLine(1))
-                    _BB = True
-                    Exit For
-                End If
                 ' DokS is reused across rows and may still point to a document closed in an
                 ' earlier step. For that reason its close failure is ignored.
                 If DokS IsNot Nothing Then
@@ -420,6 +411,15 @@ Partial Public Class Form1
                     Catch ex2 As Exception
 
                     End Try
+                End If
+                ' With the checkbox ticked, the error is logged and the next row is processed.
+                ' _kontynuuj then changes the final message.
+                If ch_sm_wywolaj_kontynuuj.Checked Then
+                    _kontynuuj = True
+                Else
+                    LogResult("UWAGA !!! Częściowo odłożone skutki magazynowe POZOSTAŁY !!!!. Można ponownie wywołać funkcję odłożenia skutków magazynowych (bez zamykania CynoZa), aby przywrócić stan" & NewLine(1))
+                    _BB = True
+                    Exit For
                 End If
             End Try
 
