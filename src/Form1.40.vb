@@ -255,9 +255,9 @@ Partial Public Class Form1
             grid_crx_popraw.Columns("wzw_wzorzec").Width = 95
             grid_crx_popraw.Columns("wzw_wzorzec").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
-            cn.Close()
-            cn.Dispose()
         End If
+        cn.Close()
+        cn.Dispose()
     End Sub
 
     Private Sub ch_crx_ZrobKopie_CheckedChanged(sender As Object, e As EventArgs) Handles ch_crx_ZrobKopie.CheckedChanged
