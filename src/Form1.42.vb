@@ -59,9 +59,9 @@ Partial Public Class Form1
             grid_NaglStopka.Columns("wngl_Standardowy").HeaderText = "Standardowy"
 
 
-            RalsazaPod_sql_conn.Close()
-            RalsazaPod_sql_conn.Dispose()
         End If
+        RalsazaPod_sql_conn.Close()
+        RalsazaPod_sql_conn.Dispose()
     End Sub
 
     Private Sub cmb_pdm9_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_pdm9.SelectedIndexChanged
