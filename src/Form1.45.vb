@@ -176,7 +176,7 @@ Partial Public Class Form1
             End Try
             ' The reading phase fills only 0 to 50 percent. For example, 11 rows at i = 5 give
             ' Int(5 / 10 * 50) = 25, and the last row gives 50.
-            If EofRows = 1 Then proc = 50 Else proc = Int(CDbl(i) / CDbl(EofRows - 1) * 50)
+            If DTLocal.Rows.Count = 1 Then proc = 50 Else proc = Int(CDbl(i) / CDbl(EofRows - 1) * 50)
             If proc > 50 Then proc = 50
             ProgressBar.Value = proc
             LogProcent(proc)
@@ -576,7 +576,7 @@ Partial Public Class Form1
                 LogResult("Błąd importu kontrahenta. Opis Błędu: " + ex.Message + NewLine(1))
                 Err = True
             End Try
-            If EofRows = 1 Then proc = 50 Else proc = Int(CDbl(i) / CDbl(EofRows - 1) * 50)
+            If DTLocal.Rows.Count = 1 Then proc = 50 Else proc = Int(CDbl(i) / CDbl(EofRows - 1) * 50)
             If proc > 50 Then proc = 50
             ProgressBar.Value = proc
             LogProcent(proc)

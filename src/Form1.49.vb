@@ -46,8 +46,7 @@ Partial Public Class Form1
         MainStatusStrip.Refresh()
         Application.DoEvents()
         rzLiczbaRozr = DTLocal.Rows.Count
-        ' A single row is counted as two, so the divisor at the progress step is never zero; with
-        ' one row the progress stays at 0 for this phase.
+        ' A single row is counted as two, so the divisor at the progress step is never zero.
         If rzLiczbaRozr = 1 Then rzLiczbaRozr = rzLiczbaRozr + 1
 
         For xx = 0 To DTLocal.Rows.Count - 1
@@ -297,7 +296,7 @@ Partial Public Class Form1
                 rzObslugaBledu = True
                 Continue For
             End Try
-            If rzLiczbaRozr = 1 Then
+            If DTLocal.Rows.Count = 1 Then
                 rzProcent = 50
             Else
                 ' This phase fills 0 to 50. With 11 rows, row 5 gives Int(5 / 10 * 50) = 25.

@@ -425,7 +425,7 @@ Partial Public Class Form1
                 CzyBledyImportu = True
 
             End Try
-            If IloscWierszy = 1 Then
+            If DTLocal.Rows.Count = 1 Then
                 i = 50
             Else
                 ' Reading fills the bar from 0 to 50 only. For example, with 11 rows, row
