@@ -172,8 +172,8 @@ Partial Public Class Form1
                     vVal += 1
                 End If
             Next
+            lk_ikt_WybierzRekordy.Text = "Wybrano " & vVal.ToString & " rekodów"
         End If
-        lk_ikt_WybierzRekordy.Text = "Wybrano " & vVal.ToString & " rekodów"
         FmTemp.Close()
         FmTemp.Dispose()
     End Sub
