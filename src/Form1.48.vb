@@ -314,7 +314,7 @@ Partial Public Class Form1
                     ' Style 112 gives yyyymmdd, and the cast drops the time.
                     If Not sql_Select(MySQLConnection, True, DTTEST, "Select CAST( CONVERT( CHAR(8), GetDate(), 112) AS DATETIME) as dt", "~Błąd komunikacji z serwerem SQL", Nothing, 5, Nothing) Then
                         tipshowtbc(bt_ikt_login, " Błąd ustawienia SQL Servera", True)
-                        Exit Sub
+                        Exit Try
                     End If
 
                     ' More than one row from the test query is treated as a server configuration
@@ -322,7 +322,7 @@ Partial Public Class Form1
                     If DTTEST.Rows.Count > 1 Then
                         blad("~Błąd odczytu danych podmiotów", Nothing, Nothing, Nothing)
                         tipshowtbc(bt_ikt_login, " Błąd ustawienia SQL Servera", True)
-                        Exit Sub
+                        Exit Try
                     End If
 
                     DTIktBazy.Clear()
@@ -357,8 +357,8 @@ Partial Public Class Form1
                     cmb_ikt_baza.Items.Clear()
                 End Try
 
-                ' The connection is still set here only after an exception, because the success
-                ' path disposes it and sets it to Nothing.
+                ' The connection is still set here only after an exception or a failed test query,
+                ' because the success path disposes it and sets it to Nothing.
                 If Not MySQLConnection Is Nothing Then
                     Try
                         MySQLConnection.Close()
