@@ -7,7 +7,8 @@ Partial Public Class Form1
     ''' <summary>
     ''' Reads the selected source rows through the column mapping and checks each entry. It then
     ''' finds the counterparty and writes the accepted entries either to an EPP file or to the
-    ''' database. Returns False when cancelled or when the user declines to go on after errors.
+    ''' database. Returns False when cancelled, when the user declines to go on after errors, or
+    ''' when the layout queries fail and nothing is written.
     ''' </summary>
     Private Function IKT_ZapiszRozrachunki(PlikEPP As String, Sfera As Boolean, DTLocal As DataTable, Wybrane As Boolean, MyConn As SqlConnection, LWersjaGT As Integer, SposobSynchronizacji As Byte) As Boolean
 
@@ -210,8 +211,8 @@ Partial Public Class Form1
                                     ' the database.
                                     rzSQL &= "REPLACE (REPLACE (REPLACE (adr_NIP,' ',''),'-',''),'PL','')=" & str2sqlQuot(rzImportRozrachunki.CounterpartyTaxId.Replace("PL", "").Replace("-", "").Replace(" ", ""), False)
                                 End If
-                                ' If the lookup query itself fails, the entry is neither added nor
-                                ' logged, and the error flag is not set.
+                                ' If the lookup query itself fails, the entry is not added; it is
+                                ' logged and the error flag is set.
                                 If sql_Select(MyConn, True, dtRzCheck, rzSQL, Nothing, Nothing, 1500, Nothing) Then
                                     If dtRzCheck.Rows.Count > 0 Then
                                         ' The values matched in the database replace the source
@@ -237,6 +238,9 @@ Partial Public Class Form1
                                         LogResult("Bład importu rozrachunku: " & rzImportRozrachunki.CounterpartySymbol & " / " & rzImportRozrachunki.CounterpartyName & " / NIP: " & rzImportRozrachunki.CounterpartyTaxId & " Data: " & rzImportRozrachunki.rzDataRozrachunku.ToString("yyyy/MM/dd") & " Kwota: " & rzImportRozrachunki.rzKwotaRozrachunkuWaluta.ToString("### ### ### ##0.00") & " -  nie znaleziono kontrahenta w bazie" & NewLine(1))
                                         rzObslugaBledu = True
                                     End If
+                                Else
+                                    LogResult("Bład importu rozrachunku: " & rzImportRozrachunki.CounterpartySymbol & " / " & rzImportRozrachunki.CounterpartyName & " / NIP: " & rzImportRozrachunki.CounterpartyTaxId & " Data: " & rzImportRozrachunki.rzDataRozrachunku.ToString("yyyy/MM/dd") & " Kwota: " & rzImportRozrachunki.rzKwotaRozrachunkuWaluta.ToString("### ### ### ##0.00") & " -  błąd wyszukiwania kontrahenta w bazie" & NewLine(1))
+                                    rzObslugaBledu = True
                                 End If
                             Else
                                 LogResult("Bład importu rozrachunku: " & rzImportRozrachunki.CounterpartySymbol & " / " & rzImportRozrachunki.CounterpartyName & " / NIP: " & rzImportRozrachunki.CounterpartyTaxId & " Data: " & rzImportRozrachunki.rzDataRozrachunku.ToString("yyyy/MM/dd") & " Kwota: " & rzImportRozrachunki.rzKwotaRozrachunkuWaluta.ToString("### ### ### ##0.00") & " -  brak wymaganych danych" & NewLine(1))
@@ -327,7 +331,10 @@ Partial Public Class Form1
             rzSQL &= "LEFT JOIN dbo.sl_Kategoria G ON G.kat_id=N.nzf_IdKategorii LEFT JOIN dbo.fl_Wartosc FW ON (FW.flw_IdObiektu=N.nzf_id AND FW.flw_IdGrupyFlag=1) LEFT JOIN dbo.fl__Flagi FL ON FW.flw_IdFlagi=FL.flg_Id " & NewLine(1)
             rzSQL &= "WHERE 1=0"
             ' If either layout query fails, nothing is written.
-            If Not sql_Select(MyConn, True, rzKH_Roz, rzSQL, "Błąd inicjalizacji tablicy rozrachunków", Nothing, 1500, Nothing) OrElse Not sql_Select(MyConn, True, dtNewKH, "SELECT kh_id, kh_symbol FROM dbo.kh__Kontrahent WHERE 1=0", "Błąd inicjalizacji tablicy kontrahentów", Nothing, 1500, Nothing) Then Exit Function
+            If Not sql_Select(MyConn, True, rzKH_Roz, rzSQL, "Błąd inicjalizacji tablicy rozrachunków", Nothing, 1500, Nothing) OrElse Not sql_Select(MyConn, True, dtNewKH, "SELECT kh_id, kh_symbol FROM dbo.kh__Kontrahent WHERE 1=0", "Błąd inicjalizacji tablicy kontrahentów", Nothing, 1500, Nothing) Then
+                IKT_ZapiszRozrachunki = False
+                Exit Function
+            End If
 
             For Each rzImportRozrachunki In ListaRozrachunków
                 rzRoz = rzKH_Roz.NewRow
