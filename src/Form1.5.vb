@@ -108,6 +108,13 @@ Partial Public Class Form1
                                     ' is touched, so the combo keeps its previous entries.
                                     If Numer_SQL_L < 9 Then
                                         blad("Zybt stara wersja SQL Servera 2000 lub starsza. Nie jest obsługiwana przez program.", Nothing, Nothing, Nothing)
+                                        Try
+                                            SqlConnection.ClearPool(myconn)
+                                            myconn.Close()
+                                            myconn.Dispose()
+                                            SqlConnection.ClearAllPools()
+                                        Catch ex2 As Exception
+                                        End Try
                                         Return False
                                     Else
                                         cmbM_CompLevel.Czysc()
