@@ -18,6 +18,7 @@ Partial Public Class Form1
 
             ' Errors are only logged and are not rethrown to the caller.
             LogResult("Wystąpił bład zapisu pliku EPP. Opis błędu: " & ex.Message & NewLine(1))
+            Sukces = False
         End Try
         IKT_Zapisz_RozrachunkiEPP = Sukces
 
