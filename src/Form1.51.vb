@@ -108,9 +108,14 @@ Partial Public Class Form1
             If CzyAnulowano = True Then
                 CzyBlad = True
             Else
-                oSDok.AutoPrzeliczanie = True
-                oSDok.Przelicz()
-                oSDok.Zapisz()
+                Try
+                    oSDok.AutoPrzeliczanie = True
+                    oSDok.Przelicz()
+                    oSDok.Zapisz()
+                Catch ex As Exception
+                    LogResult("Błąd zapisu dokumentu PW. Opis błędu:  " + ex.Message + NewLine(1))
+                    CzyBlad = True
+                End Try
 
                 If CzyBlad = True Then
                     LogResult("Zakończono wczytywanie stanów towarów. UWAGA ! Wystąpiły błędy." + NewLine(1))
