@@ -339,7 +339,7 @@ Partial Public Class Form1
                         If Not String.IsNullOrEmpty(nTow.twPole8) OrElse (CzyPoprawiacIstniejace AndAlso CzyJestMapowanie(208)) Then oTowarSferaT.Pole8 = nTow.twPole8
 
                         ' czyszczenie lub ustalenie wartosci
-                        If Not String.IsNullOrEmpty(nTow.twSymboltwUDostawcy) OrElse (TylkoPoprawaSfera AndAlso CzyJestMapowanie(11)) Then oTowarSferaT.SymbolUDostawcy = nTow.twSymboltwUDostawcy
+                        If Not String.IsNullOrEmpty(nTow.twSymboltwUDostawcy) OrElse (CzyPoprawiacIstniejace AndAlso CzyJestMapowanie(11)) Then oTowarSferaT.SymbolUDostawcy = nTow.twSymboltwUDostawcy
 
                         ' Features are only added, never removed. Names that resolve to no id are
                         ' skipped silently.
