@@ -105,6 +105,7 @@ Partial Public Class Form1
                         bSymbol = True
                         'Dodaje kontrahenta
                         oKH = SferaKhManager(oNav, oSGT, CzyNavireo).DodajKontrahenta()
+                        If Not String.IsNullOrEmpty(impKH.khSymbol) Then oKH.Symbol = impKH.khSymbol
                         ' Only kinds 0, 1 and 2 are accepted. Any other value means the record is
                         ' not saved.
                         Select Case impKH.khRodzaj
@@ -116,6 +117,9 @@ Partial Public Class Form1
                                 oKH.Typ = InsERT.KontrahentTypEnum.gtaKontrahentTypOdbiorca
                             Case Else
                                 bSymbol = False
+                                oKH.Zamknij()
+                                System.Runtime.InteropServices.Marshal.ReleaseComObject(oKH)
+                                oKH = Nothing
                                 LogResult("Błąd kontrahent o symbolu: " & impKH.khSymbol & " nieznany typ kontrahenta" & Wspolne_RALSAZA.NewLine(1))
                                 JestWyniknaBlad = True
                         End Select
@@ -127,8 +131,8 @@ NiZapisujKontrahenta:
                     oKH.PowielNIPBezUI = True
                     oKH.PowielPESELBezUI = True
 
-                    ' Symbol is written only when updating is off, because existing records are
-                    ' found by their symbol.
+                    ' A new record gets its symbol when created; otherwise the symbol is written
+                    ' only when updating is off, because existing records are found by their symbol.
                     If Not String.IsNullOrEmpty(impKH.khSymbol) AndAlso Not PoprawIstniejace Then
                         oKH.Symbol = impKH.khSymbol
                     End If
