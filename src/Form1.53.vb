@@ -568,7 +568,7 @@ NiZapisujKontrahenta:
 
     ''' <summary>
     ''' Finds a partner feature by trimmed, case-insensitive name, or inserts it with the next id
-    ''' from tbl_insIdent_max_id. Only a single matching row is reused. Returns -1 when the query,
+    ''' from tbl_insIdent_max_id. The first matching row is reused. Returns -1 when the query,
     ''' the id or the insert fails.
     ''' </summary>
     Function GKIdCechy(ByVal KhCecha As String, ByVal MyConnSQL As SqlConnection) As Integer
@@ -579,7 +579,7 @@ NiZapisujKontrahenta:
         KhCecha = Strings.Left(KhCecha, 50)
         KhCecha = KhCecha.Replace(vbCr, "").Replace(vbLf, "")
         If Wspolne_RALSAZA.sql_Select(MyConnSQL, True, ndt, "SELECT * FROM dbo.sl_CechaKh WHERE UPPER (LTRIM (RTRIM (ckh_nazwa)))=" & Wspolne_RALSAZA.str2sqlQuot(KhCecha.Trim.ToUpper, False), "Błąd odczytu danych z bazy SQL.", Nothing, 1500, Nothing) = True Then
-            If ndt.Rows.Count = 1 Then
+            If ndt.Rows.Count >= 1 Then
                 rl = ndt.Rows(0).Item("ckh_id")
             Else
                 Dim UID As Integer = Wspolne_RALSAZA.tbl_insIdent_max_id(MyConnSQL, "sl_CechaKh", 1, Nothing)
@@ -606,7 +606,7 @@ NiZapisujKontrahenta:
         TwCecha = Strings.Left(TwCecha, 50)
         TwCecha = TwCecha.Replace(vbCr, "").Replace(vbLf, "")
         If Wspolne_RALSAZA.sql_Select(MyConnSQL, True, ndt, "SELECT * FROM dbo.sl_CechaTw WHERE UPPER (LTRIM (RTRIM (ctw_nazwa)))=" & Wspolne_RALSAZA.str2sqlQuot(TwCecha.Trim.ToUpper, False), "Błąd odczytu danych z bazy SQL.", Nothing, 1500, Nothing) = True Then
-            If ndt.Rows.Count = 1 Then
+            If ndt.Rows.Count >= 1 Then
                 rl = ndt.Rows(0).Item("ctw_id")
             Else
                 Dim UID As Integer = Wspolne_RALSAZA.tbl_insIdent_max_id(MyConnSQL, "sl_CechaTw", 1, Nothing)

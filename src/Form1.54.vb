@@ -19,9 +19,9 @@ Partial Public Class Form1
         TwGrupa = Strings.Left(TwGrupa, 50).Replace(vbLf, "").Replace(vbCr, "")
         Result = sql_Select(MyConnSQL, True, MyTable, "SELECT * FROM dbo.sl_GrupaTw WHERE UPPER (LTRIM (RTRIM (grt_nazwa)))=" & str2sqlQuot(TwGrupa.Trim.ToUpper, False), "Błąd odczytu danych z bazy SQL.", Nothing, 1500, Nothing)
         If Result = True Then
-            ' Any row count other than exactly one, including duplicate names, leads to inserting
-            ' a new group.
-            If MyTable.Rows.Count = 1 Then
+            ' When several groups share the name, the first row returned is used; only when none
+            ' exists is a new group inserted.
+            If MyTable.Rows.Count >= 1 Then
                 GTIdGrupy = MyTable.Rows(0).Item("grt_id")
             Else
                 ' An id of 0 or less counts as failure: nothing is inserted, the failure is
@@ -47,8 +47,9 @@ Partial Public Class Form1
         KhGrupa = Strings.Left(KhGrupa, 50).Replace(vbLf, "").Replace(vbCr, "")
         Result = sql_Select(MyConnSQL, True, MyTable, "SELECT * FROM dbo.sl_GrupaKh WHERE UPPER (LTRIM (RTRIM (grk_nazwa)))=" & str2sqlQuot(KhGrupa.Trim.ToUpper, False), "Błąd odczytu danych z bazy SQL.", Nothing, 1500, Nothing)
         If Result = True Then
-            ' Any row count other than exactly one leads to inserting a new group.
-            If MyTable.Rows.Count = 1 Then
+            ' When several groups share the name, the first row returned is used; only when none
+            ' exists is a new group inserted.
+            If MyTable.Rows.Count >= 1 Then
                 GKIdGrupy = MyTable.Rows(0).Item("grk_id")
             Else
                 Dim newId As Integer = tbl_insIdent_max_id(MyConnSQL, "sl_GrupaKh", 1, Nothing)
@@ -101,8 +102,9 @@ Partial Public Class Form1
         KhPanstwo = Strings.Left(KhPanstwo, 50).Replace(vbLf, "").Replace(vbCr, "")
         Result = sql_Select(MyConnSQL, True, MyTable, "SELECT * FROM dbo.sl_Panstwo WHERE UPPER (LTRIM (RTRIM (pa_nazwa)))=" & str2sqlQuot(KhPanstwo.Trim.ToUpper, False), "Błąd odczytu danych z bazy SQL.", Nothing, 1500, Nothing)
         If Result = True Then
-            ' Any row count other than exactly one leads to inserting a new country.
-            If MyTable.Rows.Count = 1 Then
+            ' When several countries share the name, the first row returned is used; only when none
+            ' exists is a new country inserted.
+            If MyTable.Rows.Count >= 1 Then
                 GKIdPanstwa = MyTable.Rows(0).Item("pa_id")
             Else
                 Dim newId As Integer = tbl_insIdent_max_id(MyConnSQL, "sl_Panstwo", 1, Nothing)
@@ -126,21 +128,21 @@ Partial Public Class Form1
         Try
             ' The file is overwritten, not appended, and is written in Windows-1250, which matches
             ' the "1250" passed to the header.
-            Dim WriterEPP As StreamWriter = New StreamWriter(PlikEPP, False, System.Text.Encoding.GetEncoding(1250))
-            IKT_Zapisz_TowaryEPP = IKT_EPPZapisz_Naglowek(WriterEPP, System.DateTime.Today, System.DateTime.Today, "1.05", "1250", "3")
-            If IKT_Zapisz_TowaryEPP = True Then
-                ' Positions are written only after the header succeeds.
-                IKT_Zapisz_TowaryEPP = IKT_EPPZapisz_TowaryPozycje(WriterEPP, Towary)
-            End If
-            ' The writer is closed even when the header or the positions fail, so the file is
-            ' released either way.
-            WriterEPP.Close()
-            WriterEPP.Dispose()
+            ' The writer is closed even when the header or the positions fail or throw, so the file
+            ' is released either way.
+            Using WriterEPP As StreamWriter = New StreamWriter(PlikEPP, False, System.Text.Encoding.GetEncoding(1250))
+                IKT_Zapisz_TowaryEPP = IKT_EPPZapisz_Naglowek(WriterEPP, System.DateTime.Today, System.DateTime.Today, "1.05", "1250", "3")
+                If IKT_Zapisz_TowaryEPP = True Then
+                    ' Positions are written only after the header succeeds.
+                    IKT_Zapisz_TowaryEPP = IKT_EPPZapisz_TowaryPozycje(WriterEPP, Towary)
+                End If
+            End Using
             If IKT_Zapisz_TowaryEPP = True Then
                 LogResult("Zapisano plik poprawnie" & NewLine(1))
             End If
         Catch ex As Exception
             LogResult("Wystąpił bład zapisu pliku EPP. Opis błędu: " & ex.Message & NewLine(1))
+            IKT_Zapisz_TowaryEPP = False
         End Try
         Return IKT_Zapisz_TowaryEPP
     End Function
@@ -178,9 +180,9 @@ Partial Public Class Form1
                     wystapily_bledy = True
                 End If
                 If IKT_Zapisz_StanyEPP = True Then
-                    ' A symbol must match exactly one product. Zero matches or several matches
-                    ' skip the item and log it.
-                    If MyTableSk.Rows.Count = 1 Then
+                    ' A symbol must match exactly one product with a VAT rate. Zero matches,
+                    ' several matches or a missing rate skip the item and log it.
+                    If MyTableSk.Rows.Count = 1 AndAlso Not IsDBNull(MyTableSk.Rows(0)("vat_Stawka")) Then
                         Dim DRkom As DataRow = MyTableMagazyn.NewRow
                         Dim DRs As DataRow = MyTableSk.Rows(0)
                         Dim vTwVat As Decimal = DRs("vat_Stawka")
@@ -227,6 +229,7 @@ Partial Public Class Form1
             If IKT_Zapisz_StanyEPP Then LogResult("Zapisano plik" & IIf(wystapily_bledy, ". Uwaga !!! Wystąpiły błędy", " poprawnie.") & NewLine(1))
         Catch ex As Exception
             LogResult("Wystąpił bład zapisu pliku EPP. Opis błędu: " & ex.Message & NewLine(1))
+            IKT_Zapisz_StanyEPP = False
         End Try
         Return IKT_Zapisz_StanyEPP
     End Function
@@ -235,18 +238,18 @@ Partial Public Class Form1
         IKT_Zapisz_KontrahenciEPP = True
         Try
             ' The file is overwritten in Windows-1250, which matches the "1250" header argument.
-            Dim WriterEPP As StreamWriter = New StreamWriter(PlikEPP, False, System.Text.Encoding.GetEncoding(1250))
-            IKT_Zapisz_KontrahenciEPP = IKT_EPPZapisz_Naglowek(WriterEPP, System.DateTime.Today, System.DateTime.Today, "1.05", "1250", "3")
-            If IKT_Zapisz_KontrahenciEPP = True Then
-                IKT_Zapisz_KontrahenciEPP = IKT_EPPZapisz_FirmyPozycje(WriterEPP, Firmy)
-            End If
-            WriterEPP.Close()
-            WriterEPP.Dispose()
+            Using WriterEPP As StreamWriter = New StreamWriter(PlikEPP, False, System.Text.Encoding.GetEncoding(1250))
+                IKT_Zapisz_KontrahenciEPP = IKT_EPPZapisz_Naglowek(WriterEPP, System.DateTime.Today, System.DateTime.Today, "1.05", "1250", "3")
+                If IKT_Zapisz_KontrahenciEPP = True Then
+                    IKT_Zapisz_KontrahenciEPP = IKT_EPPZapisz_FirmyPozycje(WriterEPP, Firmy)
+                End If
+            End Using
             If IKT_Zapisz_KontrahenciEPP = True Then
                 LogResult("Zapisano plik poprawnie" & NewLine(1))
             End If
         Catch ex As Exception
             LogResult("Wystąpił bład zapisu pliku EPP. Opis błędu: " & ex.Message & NewLine(1))
+            IKT_Zapisz_KontrahenciEPP = False
         End Try
         Return IKT_Zapisz_KontrahenciEPP
     End Function
