@@ -398,7 +398,7 @@ Partial Public Class Form1
                 SW.WriteLine(lewo2("TOWARYKODYCN", 20) & NewLine(1))
                 SW.WriteLine("[ZAWARTOSC]")
                 For Each LPoz As CImportTowary In TowList
-                    If LPoz.twKodCN.Length > 0 Then
+                    If LPoz.twKodCN.Trim.Length > 0 Then
                         SW.WriteLine(lewo2(LPoz.twSymbol, 20) & "," & lewo2(LPoz.twKodCN, 10) & ",")
                     End If
                 Next
