@@ -457,6 +457,7 @@ Partial Public Class Form1
                     schemaW.Close()
                     schemaW.Dispose()
                 Catch ex As Exception
+                    If schemaW IsNot Nothing Then schemaW.Dispose()
                     Call blad("Błąd zapisu pliku schema.ini", ex, Nothing, Nothing)
                     tab1.Dispose()
                     tabKlineta.Dispose()

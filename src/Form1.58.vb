@@ -92,6 +92,10 @@ Partial Public Class Form1
         End If
         If zapisOK = False Then
             If PWZewnetrzne = False Then
+                If MyConn IsNot Nothing Then
+                    MyConn.Close()
+                    MyConn.Dispose()
+                End If
                 ProgressBar.Visible = False
             End If
             Return False
@@ -109,14 +113,20 @@ Partial Public Class Form1
             ' existing file that the user agreed to overwrite is still rewritten.
             If TblPozycje.Rows.Count = 0 AndAlso
                 Not IO.File.Exists(filename) Then
+                If PWZewnetrzne = False Then
+                    MyConn.Close()
+                    MyConn.Dispose()
+                    ProgressBar.Visible = False
+                End If
                 Return True
             End If
         Catch ex As Exception
         End Try
 
+        Dim WS As StreamWriter = Nothing
         Try
             ' Code page 1250 matches the "1250" passed to the header.
-            Dim WS As New StreamWriter(filename, False, System.Text.Encoding.GetEncoding(1250))
+            WS = New StreamWriter(filename, False, System.Text.Encoding.GetEncoding(1250))
             ' If the header fails, the writer is closed and a connection opened here is released
             ' before returning False.
             If Zapisz_Naglowek_Epp(WS, rw_podmiot, rw_magazyn, data_remanentu, data_remanentu, Reg_Proj & " 4.01 15.02.2026 Lic: " & LicencjaOpcje.ToString, "1.05", "1250", If(EppCentrala = True, 2, 3)) = False Then
@@ -307,6 +317,12 @@ Partial Public Class Form1
             End If
             WS.Close()
         Catch ex As Exception
+            If WS IsNot Nothing Then
+                Try
+                    WS.Close()
+                Catch
+                End Try
+            End If
             ' External runs log the error; otherwise it is shown to the user.
             If PWZewnetrzne Then
                 LogResult("Wystąpił błąd przy zapisie. Opis błedu: " & ex.Message)
