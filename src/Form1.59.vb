@@ -207,7 +207,7 @@ Partial Public Class Form1
             tmp_RezultatKh = False
         End Try
 
-        ' Closing sits in its own Try so that a close failure cannot change the returned result.
+        ' Closing sits in its own Try so that a close failure is reported and makes the result False.
         ' FileEPP is Nothing if the constructor threw.
         Try
             If Not FileEPP Is Nothing Then
@@ -216,7 +216,8 @@ Partial Public Class Form1
 
 
         Catch ex As Exception
-
+            blad("Wystąpił błąd przy zapisie", ex, Nothing, Nothing)
+            tmp_RezultatKh = False
         End Try
 
         Return tmp_RezultatKh
