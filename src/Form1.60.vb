@@ -320,9 +320,10 @@ Partial Public Class Form1
 #Region "Ustalenie adresu kontrahnta"
             ' Only the main address is read (adr_TypAdresu 1, the type inserted for one-time
             ' partners above), together with its highest history id. Zero or several main
-            ' addresses stop the entry and log it as partner not found.
+            ' addresses, or a main address without history, stop the entry and log it as
+            ' partner not found.
             queryExec = "SELECT adr_Id, max (adrh_Id) As adrh_Id FROM dbo.adr__Ewid A LEFT JOIN dbo.adr_Historia H On A.adr_id=H.adrh_IdAdresu WHERE adr_TypAdresu=1 And adr_IdObiektu=" & idKh.ToString & " GROUP BY adr_id"
-            If sql_Select(myConnSQL, True, tabsql, queryExec, "Błąd sprawdzania ID adresu kontrahenta", Nothing, 1500, Nothing) AndAlso tabsql.Rows.Count = 1 Then
+            If sql_Select(myConnSQL, True, tabsql, queryExec, "Błąd sprawdzania ID adresu kontrahenta", Nothing, 1500, Nothing) AndAlso tabsql.Rows.Count = 1 AndAlso Not IsDBNull(tabsql.Rows(0)("adrh_Id")) Then
                 idHistAdres = tabsql.Rows(0)("adrh_Id")
                 idAdres = tabsql.Rows(0)("adr_Id")
                 ' Remaining amount is converted to PLN and rounded to 2 places. For example,
