@@ -185,6 +185,11 @@ Partial Public Class Form1
             st_ZbiorczoBackupSet = {tx_db_backup.Text}
         End If
 
+        ' WTrakcieOperacji blocks a second start, which is checked at the top of this method. This
+        ' matters because DoEvents below lets the restore button be clicked again while the run is
+        ' going.
+        WTrakcieOperacji = True
+
         ' The log grid is rebound to the cleared result table before the run, so each run shows
         ' only its own messages.
         DVgrid_log.DataSource = Nothing
@@ -225,12 +230,14 @@ Partial Public Class Form1
         ' log file is used instead.
         str_Insert_Crystal = str_Insert_Crystal & "SELECT isnull(@DefaultData, @MasterData) as DataDir, isnull(@DefaultLog, @MasterLog) as LogDir " + NewLine(1)
         If Not sql_Select(sqlConn, True, st_zap, str_Insert_Crystal, "Bład odczytu katalogów głównych MS SQLa", Nothing, 1500, Nothing) Then
+            WTrakcieOperacji = False
             sqlConn.Close()
             sqlConn.Dispose()
             Exit Sub
         End If
         If st_zap.Rows.Count <> 1 Then
             blad("Błąd odczytu katalogu głównego MS SQLa", Nothing, Nothing, Nothing)
+            WTrakcieOperacji = False
             sqlConn.Close()
             sqlConn.Dispose()
             Exit Sub
@@ -238,12 +245,8 @@ Partial Public Class Form1
         Dim bazyDataSciez As String = st_zap.Rows(0).Item("DataDir").ToString
         Dim bazyLogSciez As String = st_zap.Rows(0).Item("LogDir").ToString
 
-        ' WTrakcieOperacji blocks a second start, which is checked at the top of this method. This
-        ' matters because DoEvents below lets the restore button be clicked again while the run is
-        ' going.
         AbortButton.Visible = True
         DBPrzerwijProces = False
-        WTrakcieOperacji = True
 
 
         Try

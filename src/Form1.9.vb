@@ -90,6 +90,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
+            WTrakcieOperacji = True
             If (UzywajTempDir) Then
                 If String.IsNullOrEmpty(tx_db_nazwa_bazy.Text.Trim) Then
                     ' An empty folder field falls back to SQLBackupDir.
@@ -98,6 +99,7 @@ Partial Public Class Form1
                     dbTempDir = tx_db_nazwa_bazy.Text
                 End If
                 If String.IsNullOrEmpty(dbTempDir) Then
+                    WTrakcieOperacji = False
                     blad("Brak katalogu tymczasowego", Nothing, Nothing, Nothing)
                     Exit Sub
                 End If
@@ -168,17 +170,24 @@ Partial Public Class Form1
 
             AbortButton.Visible = True
             DBPrzerwijProces = False
-            WTrakcieOperacji = True
 
             For Each tbaza In dbNameLst
                 zbiorczy = False
+                iDBCyk += 1
 
                 If (BatchModeCheckBox.Checked) Then
-                    dbFileName = Path.Combine(tx_db_backup.Text, tbaza & ".bak")
+                    Try
+                        dbFileName = Path.Combine(tx_db_backup.Text, tbaza & ".bak")
+                    Catch ex As Exception
+                        r = SqlResultTable.NewRow()
+                        r("Wiadomość") = (If(iDBCount > 1, iDBCyk.ToString & "/" & iDBCount.ToString & " ", "")) + "Baza SQLa: " + tbaza + ("....BŁĄD " + ex.Message)
+                        r("iBlad") = 1
+                        SqlResultTable.Rows.Add(r)
+                        Continue For
+                    End Try
                 Else
                     dbFileName = tx_db_backup.Text
                 End If
-                iDBCyk += 1
                 ProgressBar.Visible = True
                 ProgressBar.Value = 0
 
@@ -271,6 +280,9 @@ Partial Public Class Form1
                             If DVgrid_log.Rows.Count > 0 Then
                                 DVgrid_log.CurrentCell = DVgrid_log.Rows(DVgrid_log.Rows.Count - 1).Cells("Wiadomość")
                             End If
+                            If UzywajTempDir Then
+                                DeleteBAKFile(dbConn, ffrom)
+                            End If
                             Exit For
                         Else
                             If String.IsNullOrEmpty(DBSqlErrorMsg) Then
@@ -337,6 +349,8 @@ Partial Public Class Form1
                                 ' deletion below, so no partial backup file is left at the target
                                 ' path.
                                 DestFileCreated = True
+                                r("Wiadomość") = r("Wiadomość") + ("....BŁĄD " + ex.Message)
+                                r("iBlad") = 1
                             End Try
 
                             Try
