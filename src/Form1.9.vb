@@ -396,6 +396,8 @@ Partial Public Class Form1
                         End If
 
                     Catch ex As Exception
+                        If DBSqlDA IsNot Nothing Then DBSqlDA.Dispose()
+                        DBSqlDA = Nothing
                         r("Wiadomość") = r("Wiadomość") + ("....BŁĄD " + ex.Message)
                         r("iBlad") = 1
                     End Try

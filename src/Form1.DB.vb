@@ -89,9 +89,9 @@ Partial Public Class Form1
                         ' values ask the user.
                         If cmbM_sql_overwrite.WybraneId < 3 Then
                             For Each da As DataRow In DTBazyTmp.Rows
-                                ' This match is case-sensitive against the trimmed names in
+                                ' This match is case-insensitive against the trimmed names in
                                 ' DTBazyTmp.
-                                If String.Compare(da(0).ToString().Trim(), Baza) = 0 Then
+                                If String.Compare(da(0).ToString().Trim(), Baza, True) = 0 Then
                                     ' System databases are not prompted for here; they are skipped
                                     ' further down.
                                     If Not (String.Compare(Baza.ToUpper(), "MASTER") = 0 _
@@ -160,11 +160,14 @@ Partial Public Class Form1
                         .CommandTimeout = 7200
                         .CommandType = CommandType.Text
                         .CommandText = Sql
-                        .ExecuteNonQuery()
-                        .Dispose()
+                        Try
+                            .ExecuteNonQuery()
+                        Finally
+                            .Dispose()
+                            ' This is cleared so the handler does not try to cancel a disposed command.
+                            DBSqlDA = Nothing
+                        End Try
                     End With
-                    ' This is cleared so the handler does not try to cancel a disposed command.
-                    DBSqlDA = Nothing
 
                     If String.IsNullOrEmpty(DBSqlErrorMsg) Then
 
