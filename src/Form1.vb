@@ -87,7 +87,7 @@ Partial Public Class Form1
     ''' the active window, until a second call with zero detaches them. Every attach needs that
     ''' matching detach, even when the work between the two calls fails.
     ''' </summary>
-    Public Declare Function AttachThreadInput Lib "user32" (ByVal idAttach As Long, ByVal idAttachTo As Long, ByVal fAttach As Long) As Long
+    Public Declare Function AttachThreadInput Lib "user32" (ByVal idAttach As Integer, ByVal idAttachTo As Integer, ByVal fAttach As Integer) As Long
     ''' <summary>
     ''' Can return IntPtr.Zero, for example while activation is passing between windows, so check
     ''' for zero before passing the handle on.
@@ -112,7 +112,7 @@ Partial Public Class Form1
     ''' The return value only reports whether the window was visible before the call, not whether
     ''' the call worked. The command values are SW_SHOW and SW_RESTORE below.
     ''' </summary>
-    Public Declare Function ShowWindow Lib "user32" (ByVal hWnd As IntPtr, ByVal nCmdShow As Long) As IntPtr
+    Public Declare Function ShowWindow Lib "user32" (ByVal hWnd As IntPtr, ByVal nCmdShow As Integer) As IntPtr
     Public Declare Function SwitchToThisWindow Lib "user32" (ByVal hWnd As IntPtr, ByVal fAltTab As Boolean) As Boolean
     ''' <summary>
     ''' Auto picks the Unicode entry point on current Windows. Passing Nothing for either argument
