@@ -12,6 +12,7 @@ Public Class GT_WyborKontaRewizor
     Friend CzyMultiwybor As Boolean = False
     Private TM As Long
     Private bNewRow As Boolean
+    Private iPozycjaEnter As Integer = -1
 
     Friend iRow As Integer
     Friend DTPlanKont As New DataTable
@@ -325,6 +326,9 @@ Public Class GT_WyborKontaRewizor
             If lDelta.TotalSeconds > 30 Then tx_find.Text = ""
         End If
     End Sub
+    Private Sub f2_dane_keydown(sender As Object, e As KeyEventArgs) Handles dgv_dok.KeyDown
+        If e.KeyCode = Keys.Enter Then iPozycjaEnter = _bindingSource.Position
+    End Sub
     Private Sub f2_dane_key(sender As Object, e As KeyPressEventArgs) Handles dgv_dok.KeyPress
 
         Dim lDelta As System.TimeSpan
@@ -344,9 +348,9 @@ Public Class GT_WyborKontaRewizor
             ' zatwierdzenie numeru
             s = tx_find.Text.Trim
             If key = 13 Then
-                ' Enter in the grid moves the current row down before KeyPress arrives. Stepping
-                ' back picks the row that was current when Enter was pressed.
-                _bindingSource.MovePrevious()
+                ' Enter in the grid moves the current row down before KeyPress arrives, except on
+                ' the last row. Stepping back picks the row that was current when Enter was pressed.
+                If _bindingSource.Position <> iPozycjaEnter Then _bindingSource.MovePrevious()
                 iRow = dgv_dok.CurrentCell.RowIndex
                 Zamknij_OK()
             End If
