@@ -117,6 +117,7 @@ Partial Class ZmianaHasla
         Me.tx_new_login2.Location = New System.Drawing.Point(222, 111)
         Me.tx_new_login2.MaxLength = 50
         Me.tx_new_login2.Name = "tx_new_login2"
+        Me.tx_new_login2.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.tx_new_login2.Size = New System.Drawing.Size(233, 20)
         Me.tx_new_login2.TabIndex = 7
         '
