@@ -40,6 +40,7 @@ Public Class cDateTimeProvider
     End Property
 
     Private _IsTimeLoaded As Boolean = False
+    Private _LoadedLocalTime As DateTime
     
     Public ReadOnly Property IsTimeLoaded As Boolean
         Get
@@ -123,6 +124,7 @@ Public Class cDateTimeProvider
                     ' A value on or before 1 January 2020 counts as a failed read.
                     If bReturn AndAlso Wyn > #1/1/2020# Then
                         _CurrentDateTime = Wyn
+                        _LoadedLocalTime = DateTime.Now
                         _IsTimeLoaded = True
                         _Source = "SQL"
                         _LastError = ""
@@ -131,6 +133,7 @@ Public Class cDateTimeProvider
                     End If
                 Catch ex As Exception
                     bReturn = False
+                    _LastError = ex.Message
                 End Try
 
                 ' The connection is closed and its pools are cleared even after a failed query.
@@ -195,7 +198,8 @@ Public Class cDateTimeProvider
     End Function
 
     Private Function GetTimeFromHttps(url As String) As DateTime?
-        _ServerTime = "www.time-service.example"
+        Dim serverUri As Uri = Nothing
+        _ServerTime = If(Uri.TryCreate(url, UriKind.Absolute, serverUri), serverUri.Host, url)
         Try
             Dim request As HttpWebRequest = WebRequest.Create(url)
             request.Timeout = HttpTimeout
@@ -244,7 +248,7 @@ Public Class cDateTimeProvider
     Public ReadOnly Property TimeDifference As TimeSpan?
         Get
             If _IsTimeLoaded Then
-                Return _CurrentDateTime - DateTime.Now
+                Return _CurrentDateTime - _LoadedLocalTime
             Else
                 Return Nothing
             End If
@@ -280,6 +284,7 @@ Public Class cDateTimeProvider
             dt = Await GetTimeFromNtpAsync()
             If dt IsNot Nothing Then
                 _CurrentDateTime = dt.Value
+                _LoadedLocalTime = DateTime.Now
                 _IsTimeLoaded = True
                 _Source = "NTP"
                 _LastError = ""
@@ -292,6 +297,7 @@ Public Class cDateTimeProvider
                 dt = GetTimeFromHttps(_httpFallbackUrl)
                 If dt IsNot Nothing Then
                     _CurrentDateTime = dt.Value
+                    _LoadedLocalTime = DateTime.Now
                     _IsTimeLoaded = True
                     _Source = "HTTPS"
                     _LastError = ""
