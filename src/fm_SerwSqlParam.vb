@@ -37,6 +37,8 @@ Public Class fm_SerwSqlParam
                 If Not ExtendStatus Then Form1.SQLAdvancedFunctions(sqlConn, False, ExtendStatus)
                 ' On failure the dialog stays open so the values can be corrected or cancelled.
                 Me.Close()
+            Else
+                If Not ExtendStatus Then Form1.SQLAdvancedFunctions(sqlConn, False, ExtendStatus)
             End If
         Else
             blad("Błąd uruchomienia zaawansowanych funkcji konfiguracji", Nothing, Nothing, Nothing)
