@@ -22,7 +22,7 @@ Public Class fm_about
         Dim strNip As String
         Dim fmTip As New System.Windows.Forms.ToolTip()
         If SplashScreen = True Then
-            Me.InitializeComponent()
+            If lb_program_nazwa Is Nothing Then Me.InitializeComponent()
             fsize = 9.75
             ' Shrinks the bold name in 0.25 pt steps until it fits 295 px, stopping once the size
             ' reaches 5 pt. AutoSize updates Width after each font change.
