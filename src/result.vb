@@ -1,4 +1,5 @@
 Imports System.Runtime.InteropServices
+Imports System.Text.RegularExpressions
 
 Public Class result
 
@@ -85,7 +86,7 @@ Public Class result
 
 
         ' Runs before the length is taken, so every index below refers to the replaced string.
-        Opis = Opis.Replace("<cr>", Environment.NewLine)
+        Opis = Regex.Replace(Opis, "<cr>", Environment.NewLine, RegexOptions.IgnoreCase)
         lenOpis = Opis.Length
 
         While i < lenOpis
