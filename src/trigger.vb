@@ -257,8 +257,8 @@ Public Class trigger
                 Catch ex As Exception
                     Wspolne_RALSAZA.blad("Wystąpił błąd podczas zapisu pliku.", ex, Nothing, Nothing)
                     Try
-                        DeflateStream.Close()                               ' zamykanie po zapisie
-                        fZip.Close()
+                        If DeflateStream IsNot Nothing Then DeflateStream.Close() ' zamykanie po zapisie
+                        If fZip IsNot Nothing Then fZip.Close()
                         MS_OBJ.Close()
                     Catch ex2 As Exception
 
@@ -845,6 +845,14 @@ Public Class trigger
             trans.Commit()
         Catch ex As Exception
             Wspolne_RALSAZA.blad("Blad zatwierdzania transakcji", ex, Nothing, Nothing)
+            Cursor = Cursors.Default
+            Cnn.Close()
+            Cnn.Dispose()
+            SqlClient.SqlConnection.ClearAllPools()
+            pg1.Visible = False
+            Refresh()
+            Application.DoEvents()
+            Exit Sub
         End Try
 
         pg1.Value = 100
