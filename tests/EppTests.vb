@@ -100,4 +100,17 @@ Public Class EppTests
         End Using
     End Sub
 
+
+    ' Import Kartotek do EPP: nieudany zapis (bez wybranej firmy, plik w miejscu katalogu) zwraca False
+    <Fact>
+    Sub ZapisEpp_BladZapisuZwracaFalse()
+        Using f As New Form1, r As New result
+            r.Show()
+            GetType(Form1).GetField("_cancelState", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, r)
+            Dim rozrachunki = GetType(Form1).GetMethod("IKT_Zapisz_RozrachunkiEPP", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Assert.False(CBool(rozrachunki.Invoke(f, {Path.Combine(Path.GetTempPath, "rozrachunki.epp"), New DataTable, New DataTable, Nothing})))
+            Dim kontrahenci = GetType(Form1).GetMethod("IKT_Zapisz_KontrahenciEPP", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Assert.False(CBool(kontrahenci.Invoke(f, {Path.GetTempPath, New List(Of Form1.CImportKH)})))
+        End Using
+    End Sub
 End Class

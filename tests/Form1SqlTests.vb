@@ -15,14 +15,15 @@ Public Class Form1SqlTests
         If blad IsNot Nothing Then Throw blad
     End Sub
 
-    ' Zamyka komunikaty (MsgBox) otwarte w trakcie akcji, żeby test nie czekał na użytkownika.
-    Private Shared Sub ZamykajOkna(f As Form, akcja As Action)
+    ' Zamyka komunikaty (MsgBox) otwarte w trakcie akcji, żeby test nie czekał na użytkownika;
+    ' tytuły zamkniętych okien trafiają do listy, gdy jest podana.
+    Private Shared Sub ZamykajOkna(f As Form, akcja As Action, Optional tytuly As List(Of String) = Nothing)
         Dim tm As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
                                 Dim okna(Application.OpenForms.Count - 1) As Form
                                 CType(Application.OpenForms, Collections.ICollection).CopyTo(okna, 0)
                                 For Each o As Form In okna
-                                    If o IsNot f Then o.Close()
+                                    If o IsNot f Then tytuly?.Add(o.Text) : o.Close()
                                 Next
                             End Sub
         tm.Start()
@@ -161,6 +162,49 @@ Public Class Form1SqlTests
                        f.LogPrzyciski()
                        Assert.True(r.bt_zamknij.Visible)
                        r.Close()
+                   End Sub)
+    End Sub
+
+    ' Odtwarzanie bazy: nazwa różniąca się od istniejącej tylko wielkością liter pyta o nadpisanie
+    <Fact>
+    Public Sub Restore_NazwaInnaWielkoscLiter_PytaONadpisanie()
+        NaWatkuSTA(Sub()
+                       Dim f As New Form1, tytuly As New List(Of String)
+                       f.tx_SqlSrv.Text = New String("x"c, 129)
+                       f.bZalogowanoSQL = True
+                       f.bazy.Columns.Add("name") : f.bazy.Rows.Add("Firma")
+                       f.tx_db_nazwa_bazy.Text = "firma"
+                       ZamykajOkna(f, Sub()
+                                          Try
+                                              GetType(Form1).GetMethod("bt_restore_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+                                          Catch ex As Reflection.TargetInvocationException
+                                          End Try
+                                      End Sub, tytuly)
+                       Assert.Contains("Pytanie", tytuly)
+                   End Sub)
+    End Sub
+
+    ' Kopiowanie danych: nieudany odczyt list nowej firmy źródłowej nie zostawia wyboru z poprzedniej
+    <Fact>
+    Public Sub KopiowanieZmianaZrodla_BladOdczytuCzysciWybor()
+        NaWatkuSTA(Sub()
+                       Dim f As New Form1
+                       f.tx_SqlSrv.Text = New String("x"c, 129)
+                       GetType(Form1).GetField("bZalogowano", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, True)
+                       For Each c In {"pd_Wersja", "pd_licEmail"} : f.podmioty.Columns.Add(c) : Next
+                       For Each c In {"pd_TypKsiegowosci", "pd_TypKadr"} : f.podmioty.Columns.Add(c, GetType(Integer)) : Next
+                       f.podmioty.Rows.Add("1.8700", "Firma", 3, 1)
+                       Dim kat As New DataTable
+                       kat.Columns.Add("kat_Id", GetType(Integer)) : kat.Columns.Add("kat_nazwa")
+                       kat.Rows.Add(5, "Stara")
+                       Dim stary As New Wybor_Opcji
+                       stary.Init(f.lk_cpy_Kategorie, "Wybierz kategoire", kat, "kat_Id", "kat_nazwa", True, "Wszystkie", False, f.ToolTip1, False)
+                       stary.ZaznaczID(5, True)
+                       Dim pole = GetType(Form1).GetField("opc_cpy_Kat", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                       pole.SetValue(f, stary)
+                       f.cmb_cpy_pdm_src.Items.Add("Firma")
+                       ZamykajOkna(f, Sub() f.cmb_cpy_pdm_src.SelectedIndex = 0)
+                       Assert.Empty(CType(pole.GetValue(f), Wybor_Opcji).ZaznaczoneID)
                    End Sub)
     End Sub
 End Class

@@ -116,6 +116,21 @@ Public Class Handlers1Tests
             f.cmb_ExtProp_GTWer.SelectedIndex = 0
             Klik(f.bt_ExtProp_GTWer)
             Assert.Equal({"1.8701.1.6781", "1.87 HF1"}, {f.tx_ExtProp_wer.Text, f.tx_ExtProp_nwer.Text})
+            Dim wersje = f.cmb_ExtProp_GTWer.Items.Cast(Of Object).Select(Function(o) f.cmb_ExtProp_GTWer.GetItemText(o)).ToList
+            Assert.Equal(wersje.Count, wersje.Distinct.Count)
+        End Using
+    End Sub
+
+    ' Kopiowanie wzorców: dwie ostatnie pozycje listy firm to polecenia i nie zostają zaznaczone
+    <Fact>
+    Public Sub KopiowanieWzorcow_PoleceniaNieZostajaZaznaczone()
+        Using f As New Form1
+            Dim l As CheckedListBox = f.cmb_CpWz_pdm_dst_list
+            l.Items.AddRange({"A", "(+++Zaznacz wszystko+++)", "(---Odznacz wszystko---)"})
+            l.SetItemChecked(1, True)
+            l.SetItemChecked(2, True)
+            l.SetItemChecked(0, True)
+            Assert.Equal("0", Zaznaczone(l))
         End Using
     End Sub
 

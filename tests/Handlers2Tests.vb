@@ -110,4 +110,17 @@ Public Class Handlers2Tests
             Assert.False(CBool(g.Rows(0).Cells("Zaznacz").Value))
         End Using
     End Sub
+
+    ' Import Kartotek (Sfera): z poprawą istniejących nowy kontrahent dostaje symbol z importu
+    <Fact>
+    Public Sub ImportKontrahentow_NowyZPoprawaMaSymbol()
+        Using f As New Form1, r As New result
+            r.Show()
+            GetType(Form1).GetField("_cancelState", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, r)
+            f.ch_ikt_PoprawIstniejaceRekordy.Checked = True
+            Dim sgt As New InsERT.Subiekt
+            Wywolaj(f, "IKT_Zapisz_KontrahenciSfera", sgt, Nothing, False, New List(Of Form1.CImportKH) From {New Form1.CImportKH With {.khSymbol = "ABC", .khNazwa = "Firma", .khRodzaj = 0}}, Nothing, False)
+            Assert.True(sgt.KontrahenciManager.IstniejeWg("ABC", InsERT.KontrahentParamWyszukEnum.gtaKontrahentWgSymbolu))
+        End Using
+    End Sub
 End Class
