@@ -59,9 +59,9 @@ Partial Public Class Form1
             grid_NaglStopka.Columns("wngl_Standardowy").HeaderText = "Standardowy"
 
 
-            RalsazaPod_sql_conn.Close()
-            RalsazaPod_sql_conn.Dispose()
         End If
+        RalsazaPod_sql_conn.Close()
+        RalsazaPod_sql_conn.Dispose()
     End Sub
 
     Private Sub cmb_pdm9_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_pdm9.SelectedIndexChanged
@@ -317,8 +317,6 @@ Partial Public Class Form1
                 BatchModeCheckBox.Checked = False
             Else
 
-                Dim _path As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(Environment.CommandLine.Replace("""", "")))
-
                 BatchModeLink.Location = New Point(cmb_db_SqlBaza.Location.X, cmb_db_SqlBaza.Location.Y + 2)
                 ' A new picker over bazy, keyed by dbid, is built each time batch mode turns on.
                 ' The recovery-model button reads its ZaznaczoneID.
@@ -439,7 +437,7 @@ Partial Public Class Form1
         ' gives 2800 and passes; a non-numeric part leaves 0 and is rejected.
         Dim _tb As String() = podmioty.Rows(cmb_pdm_odksiegowanie.SelectedIndex).Item("pd_Wersja").ToString.Split("."c)
         _wersjaI = 0
-        If IsNumeric(_tb(1)) = True Then
+        If _tb.Length > 1 AndAlso IsNumeric(_tb(1)) = True Then
             Try
                 _wersjaI = Val(_tb(1))
             Catch ex As Exception

@@ -18,6 +18,7 @@ Partial Public Class Form1
 
             ' Errors are only logged and are not rethrown to the caller.
             LogResult("Wystąpił bład zapisu pliku EPP. Opis błędu: " & ex.Message & NewLine(1))
+            Sukces = False
         End Try
         IKT_Zapisz_RozrachunkiEPP = Sukces
 
@@ -425,7 +426,7 @@ Partial Public Class Form1
                 CzyBledyImportu = True
 
             End Try
-            If IloscWierszy = 1 Then
+            If DTLocal.Rows.Count = 1 Then
                 i = 50
             Else
                 ' Reading fills the bar from 0 to 50 only. For example, with 11 rows, row
