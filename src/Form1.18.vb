@@ -174,9 +174,9 @@ Partial Public Class Form1
         AttachThreadInput(ThreadID_AppAtv, ThreadID_MyApp, False)
         ' Activate window
         If IsIconic(hWnd) Then
-            ShowWindow(hWnd, 9) ' restore
+            ShowWindow(hWnd, SW_RESTORE)
         Else
-            ShowWindow(hWnd, 5) ' show
+            ShowWindow(hWnd, SW_SHOW)
         End If
         Return rap1
 
