@@ -632,7 +632,7 @@ Partial Public Class Form1
                         End Try
                         ' The message states 5700 as version 1.57. Each exit from this point
                         ' on ends the started program and disposes the connection.
-                        If wersja_gt_id < 5700 Then   'COMPTIBILITY
+                        If wersja_gt_id < WersjaMin Then   'COMPTIBILITY
                             Call blad("Zbyt stara wersja Insert GT. Minimalna wymagana wersja to 1.57", Nothing, Nothing, Nothing)
                             Try
                                 If Not (subiekt Is Nothing) Then
@@ -708,7 +708,7 @@ Partial Public Class Form1
                         ' On the direct path the version comes from the podmioty row instead
                         ' of a running program, with the same 5700 minimum.
                         wersja_gt_id = WersjaGT(podmioty.Rows(cmb_pdm4_eppExport.SelectedIndex).Item("pd_Wersja").ToString) 'COMPTIBILITY
-                        If wersja_gt_id < 5700 Then
+                        If wersja_gt_id < WersjaMin Then
                             Call blad("Zbyt stara wersja Insert GT. Minimalna wymagana wersja to 1.57", Nothing, Nothing, Nothing)
                             Exit Sub
                         End If

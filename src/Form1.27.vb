@@ -169,12 +169,12 @@ Partial Public Class Form1
 
         ' Both versions are checked before exiting, so the user sees every failing side. The
         ' threshold 5700 matches the 1.57 named in the message.
-        If iWersjaGTsrc < 5700 Then
+        If iWersjaGTsrc < WersjaMin Then
             blad("Zbyt stara wersja Insert GT/Navireo podmiotu źródłowego. Minimalna wymagana wersja to 1.57", Nothing, Nothing, Nothing)
             bOK = False
         End If
 
-        If iWersjaGTdst < 5700 Then
+        If iWersjaGTdst < WersjaMin Then
             blad("Zbyt stara wersja Insert GT/Navireo podmiotu docelowego. Minimalna wymagana wersja to 1.57", Nothing, Nothing, Nothing)
             bOK = False
         End If
