@@ -338,7 +338,7 @@ Partial Public Class Form1
     Private Function reload_user_mappings() As Boolean
 
         ' DTsqlUsers without columns means the user list was never loaded.
-        If DirectCast(DTsqlUsers, DataTable).Columns.Count < 1 Then Return False
+        If DTsqlUsers.Columns.Count < 1 Then Return False
         Dim SschemasList As New DataSet
         Dim DTLoginsSchemas As DataTable 'SchemasList.Tables(0)
         Dim DTUserMappings As DataTable 'SchemasList.Tables(1)
