@@ -134,7 +134,7 @@ Partial Public Class Form1
             "FROM nz__Finanse N INNER JOIN nz_RozDekret D ON N.nzf_Id = D.nzd_IdRozrachunku INNER JOIN dkr_Pozycja P ON D.nzd_IdDekretu = P.dko_Id " & _
             " WHERE dko_IdRoku = " & iSrcIdRoku.ToString & " AND nzd_IdRoku = " & iSrcIdRoku.ToString & _
             " AND nzd_Status = 5 And dko_Konto=" & str2sqlQuot(sKontoSrc, False) & _
-                       " AND " & CStr(If(StronaKontaSrc = DekretStronaKontaEnum.gtaStronaMa, "dko_KwotaMa<>0", "dko_KwotaWn<>0"))
+                       " AND " & If(StronaKontaSrc = DekretStronaKontaEnum.gtaStronaMa, "dko_KwotaMa<>0", "dko_KwotaWn<>0")
         ' If the read fails, the function returns False before anything is added to the decree.
         bRozrachProces = sql_Select(sqlSrcCon, True, tbRoz, sSQL, "Bład odczytu rozrachunków BO dla konta: " & sKontoSrc, Nothing, 1500, Nothing)
         If Not bRozrachProces Then Return bRozrachProces
