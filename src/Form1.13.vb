@@ -654,9 +654,9 @@ Partial Public Class Form1
                         ' The name of the company opened by Sfera is compared with the combo
                         ' text. A mismatch only asks the user, and Yes continues with the
                         ' company Sfera opened.
-                        If sferaNazwa2.Trim <> cmb_pdm4_eppExport.Text.ToString.Trim Then
+                        If sferaNazwa2.Trim <> cmb_pdm4_eppExport.Text.Trim Then
                             eppConnectionStr = "Podmiot wybrany do dodania rozrachuków oraz ten uruchomiony przez Sferę są różne!"
-                            eppConnectionStr = eppConnectionStr & NewLine(1) & "Podmiot wybrany w programie CynoZa: " & cmb_pdm4_eppExport.Text.ToString.Trim
+                            eppConnectionStr = eppConnectionStr & NewLine(1) & "Podmiot wybrany w programie CynoZa: " & cmb_pdm4_eppExport.Text.Trim
                             eppConnectionStr = eppConnectionStr & NewLine(1) & "Podmiot wybrany przez Sfera GT             : " & sferaNazwa2.Trim
                             If FlexibleMessageBox.Show(eppConnectionStr & "<cr><cr><c><b>Czy kontynuować ?</b>", "Pytanie co dalej", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
                                 Try

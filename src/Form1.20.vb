@@ -55,7 +55,7 @@ Partial Public Class Form1
 
     Private Sub tx_terminator_folder_TextChanged(sender As System.Object, e As System.EventArgs) Handles tx_term_Folder.TextChanged
         ' The colour shows whether the trimmed path exists, and is rechecked on every keystroke.
-        If Directory.Exists(tx_term_Folder.Text.ToString.Trim) Then
+        If Directory.Exists(tx_term_Folder.Text.Trim) Then
             tx_term_Folder.BackColor = Color.LightGreen
         Else
             tx_term_Folder.BackColor = Color.LightPink

@@ -335,12 +335,12 @@ Partial Public Class Form1
                 ' typed text. From 1001 to 3000, PoleDB holds the typed text and no source column.
                 ' Otherwise PoleDB holds the source column.
                 If IKT_StDefPola(cmb_ikt_PoleGT.SelectedIndex).IdPolaGT > 3000 Then
-                    mDtRowPom.Item("PoleDB") = cmb_ikt_PoleDB.Text.ToString
+                    mDtRowPom.Item("PoleDB") = cmb_ikt_PoleDB.Text
                     mDtRowPom.Item("Parametr") = tx_ikt_warunek.Text
                 ElseIf IKT_StDefPola(cmb_ikt_PoleGT.SelectedIndex).IdPolaGT > 1000 Then
                     mDtRowPom.Item("PoleDB") = tx_ikt_warunek.Text
                 Else
-                    mDtRowPom.Item("PoleDB") = cmb_ikt_PoleDB.Text.ToString
+                    mDtRowPom.Item("PoleDB") = cmb_ikt_PoleDB.Text
                 End If
                 DtIktMapowania.Rows.Add(mDtRowPom)
                 ' Only added rows are resorted. Edited rows are rebound without sorting.
@@ -370,12 +370,12 @@ Partial Public Class Form1
                         mDtRowPom.Item("PoleGT") = IKT_StDefPola(cmb_ikt_PoleGT.SelectedIndex).PoleGT
                         mDtRowPom.Item("IdPolaGT") = IKT_StDefPola(cmb_ikt_PoleGT.SelectedIndex).IdPolaGT
                         If IKT_StDefPola(cmb_ikt_PoleGT.SelectedIndex).IdPolaGT > 3000 Then
-                            mDtRowPom.Item("PoleDB") = cmb_ikt_PoleDB.Text.ToString
+                            mDtRowPom.Item("PoleDB") = cmb_ikt_PoleDB.Text
                             mDtRowPom.Item("Parametr") = tx_ikt_warunek.Text
                         ElseIf IKT_StDefPola(cmb_ikt_PoleGT.SelectedIndex).IdPolaGT > 1000 Then
                             mDtRowPom.Item("PoleDB") = tx_ikt_warunek.Text
                         Else
-                            mDtRowPom.Item("PoleDB") = cmb_ikt_PoleDB.Text.ToString
+                            mDtRowPom.Item("PoleDB") = cmb_ikt_PoleDB.Text
                         End If
                         DtIktMapowania.Rows.Add(mDtRowPom)
                         IKT_MapowaniaDGV()

@@ -74,7 +74,7 @@ Partial Public Class Form1
                     If cmb_ikt_tabelaSQLWybor.SelectedIndex = 1 Then
                         ' CDATA keeps the query text unchanged, including quotes and angle
                         ' brackets.
-                        [xOr].AppendChild(xDoc.CreateElement("SQLSelect")).AppendChild(xDoc.CreateCDataSection(tx_ikt_sqlSel.Text.ToString))
+                        [xOr].AppendChild(xDoc.CreateElement("SQLSelect")).AppendChild(xDoc.CreateCDataSection(tx_ikt_sqlSel.Text))
                     End If
                     For Each dr As DataRow In DtIktMapowania.Rows
                         xEl = CType([xOr].AppendChild(xDoc.CreateElement("Mapowanie")), XmlElement)
