@@ -155,12 +155,10 @@ Partial Public Class Form1
                             ' cannot be 0 here, because the loop runs only when rows exist.
                             ProgressBar.Value = Int(j1 / max_j1 * 100)
                         End If
-                        Dim cone_dbcc_check As SqlClient.SqlConnection
                         Dim sqlDA As SqlDataAdapter
-                        cone_dbcc_check = cones
                         ' The id is a numeric object id from sysobjects, so it is concatenated as
                         ' a number. NO_INFOMSGS leaves only violation rows, one per row.
-                        sqlDA = New SqlDataAdapter("DBCC CHECKCONSTRAINTS (" + CN.Item("id").ToString.Trim + ") With ALL_CONSTRAINTS, ALL_ERRORMSGS, NO_INFOMSGS", cone_dbcc_check)
+                        sqlDA = New SqlDataAdapter("DBCC CHECKCONSTRAINTS (" + CN.Item("id").ToString.Trim + ") With ALL_CONSTRAINTS, ALL_ERRORMSGS, NO_INFOMSGS", cones)
                         sqlDA.SelectCommand.CommandTimeout = 7200
                         ' Columns are cleared as well as rows, so each table's result replaces the
                         ' previous schema instead of merging into it.
