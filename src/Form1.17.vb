@@ -269,8 +269,8 @@ Partial Public Class Form1
     ''' Otherwise the batch returns no result set.
     ''' </summary>
     Friend Shared Function DtKtoPolaczonyBazaGTShared(ByVal BazaSQL As String, ByVal Grupuj As Boolean, ByVal hostproces As Integer, ByVal Lmyconn As SqlConnection) As DataTable
-        Dim ds, dsin As DataTable
-        Dim mass, sql As String
+        Dim dsin As DataTable
+        Dim mass As String
         dsin = New DataTable
         ' The name is escaped twice inside object_id: "]" is doubled for the bracket and then "'"
         ' is doubled for the string literal. For example, a'b]c becomes
@@ -305,11 +305,9 @@ Partial Public Class Form1
                "LTRIM (RTRIM([program_name])), RTRIM (loginame), RTRIM (uz_Nazwisko+' '+uz_Imie), hostprocess" + If(Grupuj, "", ", SPID")
 
 
-        sql = mass
         ' Any failure of the read yields Nothing instead of a partial table.
-        If Not sql_Select(Lmyconn, True, dsin, sql, "Błąd wykonania odczytu danych połączeń", Nothing, 1500, Nothing) Then dsin = Nothing
-        ds = dsin
-        Return ds
+        If Not sql_Select(Lmyconn, True, dsin, mass, "Błąd wykonania odczytu danych połączeń", Nothing, 1500, Nothing) Then dsin = Nothing
+        Return dsin
     End Function
 
     Private Sub bt_kto_polaczony_gt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_kto_polaczony_gt.Click
