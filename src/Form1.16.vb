@@ -330,9 +330,7 @@ Partial Public Class Form1
     ''' Zero-padded year-month-day that does not depend on the current culture.
     ''' </summary>
     Private Function dateconvtxt(ByVal p_in As Date) As String
-        Dim out As String
-        out = p_in.Year.ToString("0000").Trim + "-" + p_in.Month.ToString("00").Trim + "-" + p_in.Day.ToString("00").Trim
-        Return out
+        Return p_in.Year.ToString("0000").Trim + "-" + p_in.Month.ToString("00").Trim + "-" + p_in.Day.ToString("00").Trim
     End Function
 
     Private Function reload_user_mappings() As Boolean
