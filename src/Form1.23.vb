@@ -48,12 +48,10 @@ Partial Public Class Form1
     End Sub
 
     Friend Shared Function SQLQueryGTProgram() As String
-        Dim tst1 As String
-
         ' Returns a fragment for a grouped SELECT. MAX() keeps it valid as an aggregate. When
         ' ss_apid is NULL or 0, the last three hostname characters pick the Sfera name, and
         ' anything else gives an empty string.
-        tst1 = "CASE MAX(ISNULL(ss_apid, 0)) " & NewLine(1) &
+        Return "CASE MAX(ISNULL(ss_apid, 0)) " & NewLine(1) &
        vbTab & "WHEN 0 THEN CASE RIGHT (RTRIM (hostname),3) " & NewLine(1) &
        "                  WHEN '%31' THEN 'Sfera dla Subiekta GT' " & NewLine(1) &
        "                  WHEN '%32' THEN 'Sfera dla Gratyfikanta GT' " & NewLine(1) &
@@ -79,7 +77,6 @@ Partial Public Class Form1
        vbTab & "WHEN 2147483647 THEN 'Navireo' " & NewLine(1) &
        vbTab & "ELSE 'Inna (kod ' + CONVERT(varchar(3),MAX(ISNULL(ss_apid, 0))) + ')' " & NewLine(1) &
        "END AS [Program GT] "
-        SQLQueryGTProgram = tst1
     End Function
 
     Private Sub bt_lic_sgt_Click(sender As Object, e As EventArgs) Handles bt_lic_sgt.Click
