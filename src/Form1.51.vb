@@ -8,7 +8,6 @@ Partial Public Class Form1
     ''' Returns True only when no item failed and the import was not cancelled.
     ''' </summary>
     Private Function IKT_Zapisz_StanySfera(ByVal oSGT As InsERT.Subiekt, ByVal oNav As InsERT.Navireo, ByVal CzyNavireo As Boolean, ByVal Stany As List(Of CImportStany), ByVal DataPw As DateTime) As Boolean
-        Dim ret As Boolean = False
         Dim CzyBlad As Boolean = False
         Dim Towar As InsERT.Towar
         Dim oSDok As InsERT.SuDokument
@@ -136,8 +135,7 @@ Partial Public Class Form1
             LogResult("Błąd zapisu dokumentu PW. Opis błędu:  " + ex.Message + NewLine(1))
             CzyBlad = True
         End Try
-        ret = Not CzyBlad
-        Return ret
+        Return Not CzyBlad
     End Function
 
     'sprawdz czy jest pozycja w mapowaniach
