@@ -433,15 +433,13 @@ Partial Public Class Form1
 
     Private Function DeleteBAKFile(ByVal mcSQL As System.Data.SqlClient.SqlConnection, ByVal PthDir As String) As Boolean
         Dim sSql As String
-        Dim bSQLres As Boolean
 
         ' The path is embedded as a string literal with single quotes doubled. The call passes the
         ' file path, the 'bak' extension and the current time to xp_delete_file.
         sSql = "Declare" & vbTab & "@FlPth  varchar(255) = '" & PthDir.Replace("'", "''") & "';" + NewLine(1)
         sSql += "declare @DeleteDate datetime = getdate(); exec master.sys.xp_delete_file 0, @FlPth, 'bak', @DeleteDate, 0"
 
-        bSQLres = sql_Exec(mcSQL, True, sSql, "Błąd skasowania tymczasowego pliku backupu" & PthDir, Nothing, Nothing, 1500)
-        Return bSQLres
+        Return sql_Exec(mcSQL, True, sSql, "Błąd skasowania tymczasowego pliku backupu" & PthDir, Nothing, Nothing, 1500)
     End Function
 
     ''' <summary>
@@ -533,7 +531,6 @@ Partial Public Class Form1
     End Function
     Private Function DeleteFMTFile(ByVal mcSQL As System.Data.SqlClient.SqlConnection, ByVal PthDir As String) As Boolean
         Dim sSql As String
-        Dim bSQLres As Boolean
 
         sSql = "Declare" & vbTab & "@FlPth  varchar(255) = '" & Path.Combine(PthDir, "CynoZaBackupFMT.fmt").Replace("'", "''") & "';" + NewLine(1)
         sSql += "declare @hresult int = 0;" + NewLine(1)
@@ -556,13 +553,11 @@ Partial Public Class Form1
         sSql += vbTab & " raiserror('Nie udało sie skasowac pliku tymczasowego', 17, 1);" + NewLine(1)
         sSql += "end catch" + NewLine(1)
 
-        bSQLres = SQLOLEAPExec(mcSQL, sSql, "Błąd kasowania pomocniczego pliku w katalogu SQL Servera. Możliwe, że brak uprawnień do zapisu w katalogu tymczasowym: " & PthDir)
-        Return bSQLres
+        Return SQLOLEAPExec(mcSQL, sSql, "Błąd kasowania pomocniczego pliku w katalogu SQL Servera. Możliwe, że brak uprawnień do zapisu w katalogu tymczasowym: " & PthDir)
     End Function
 
     Private Function CreateFMTFile(ByVal mcSQL As System.Data.SqlClient.SqlConnection, ByVal PthDir As String) As Boolean
         Dim sSql As String
-        Dim bSQLres As Boolean
 
         sSql = "Declare" & vbTab & "@FlPth  varchar(255) = '" & Path.Combine(PthDir, "CynoZaBackupFMT.fmt").Replace("'", "''") & "';" + NewLine(1)
         ' Text of a non-XML bcp format file, version 10.0, with one field: SQLBINARY, prefix
@@ -600,8 +595,7 @@ Partial Public Class Form1
         sSql += vbTab & " raiserror('Nie udało sie stworzyc pliku tymczasowego', 17, 1);" + NewLine(1)
         sSql += "end catch" + NewLine(1)
 
-        bSQLres = SQLOLEAPExec(mcSQL, sSql, "Błąd tworzenia pomocniczego pliku w katalogu SQL Servera. Możliwe, że brak uprawnień do zapisu w katalogu tymczasowym: " & PthDir)
-        Return bSQLres
+        Return SQLOLEAPExec(mcSQL, sSql, "Błąd tworzenia pomocniczego pliku w katalogu SQL Servera. Możliwe, że brak uprawnień do zapisu w katalogu tymczasowym: " & PthDir)
     End Function
 
     ''' <summary>
