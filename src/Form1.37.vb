@@ -14,8 +14,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Function DopiszSkladnikiPlacowe(ByVal mySQLConn As System.Data.SqlClient.SqlConnection ,  ByRef sqlda1 As SqlCommand ,  ByVal PodmiotSrc As String,  ByVal PodmiotDst As String,  ByVal operacja As String,  ByVal trans As SqlTransaction ) As String
-        Dim wynik      As String
-
         Dim p_fields   As String = sql_ListaPolDoSQLa(mySQLConn, "plb_Skladnik", trans)
         Dim pspa_fields As String = sql_ListaPolDoSQLa(mySQLConn, "plb_SkladnikAbsencja", trans)
         Dim spd_fields As String = sql_ListaPolDoSQLa(mySQLConn, "plb_SkladnikDefinicja", trans)
@@ -106,12 +104,10 @@ Partial Public Class Form1
         ' The whole tree is sent as one batch on the caller's command and transaction. An error
         ' throws before the OK text is built, so a returned string means the batch completed.
         sqlda1.ExecuteNonQuery()
-        wynik = "   " & operacja & "....OK" & NewLine(1)
-        Return wynik
+        Return "   " & operacja & "....OK" & NewLine(1)
     End Function
 
     Private Function DopiszTresciDokumentow(ByVal mySQLConn As System.Data.SqlClient.SqlConnection ,  ByRef sqlda1 As SqlCommand ,  ByVal PodmiotSrc As String,  ByVal PodmiotDst As String,  ByVal operacja As String,  ByVal trans As SqlTransaction) As String
-        Dim wynik As String
         Dim p_fields As String = sql_ListaPolDoSQLa(mySQLConn, "sl_GratTrescDok", trans)
         Dim mysql As String
 
@@ -139,8 +135,7 @@ Partial Public Class Form1
 
         sqlda1.CommandText = mysql
         sqlda1.ExecuteNonQuery()
-        wynik = "   " & operacja & "....OK" & NewLine(1)
-        Return wynik
+        Return "   " & operacja & "....OK" & NewLine(1)
     End Function
 
 
