@@ -1257,7 +1257,7 @@ PodlOdbZakooncz:
                     CRAXDRT.CRLinkJoinType.crJTEqual, CRAXDRT.CRLinkLookUpType.crLookupParallelTables)
                 Else
                     sWynik = "<b><r>BŁĄD:</r></b> Nie udało się dodać tabeli dok__dokument lub nie znaleziono odpowienich pól."
-                    GoTo pdsfs
+                    GoTo Koniec
                 End If
 
                 'Podlączenie tabeli ksef_NumerKSeF_RALSAZA dla drukowania numerów KSeF
@@ -1267,7 +1267,7 @@ PodlOdbZakooncz:
 
                 Else
                     sWynik = "<b><r>BŁĄD:</r></b> Nie udało się dodać tabeli ksef_NumerKSeF lub nie znaleziono odpowienich pól."
-                    GoTo pdsfs
+                    GoTo Koniec
                 End If
 
                 'Podłączenie tabeli ksef_doNumerKSeF_RALSAZA dla drukowania numerów dok.podstawowego dla korekty
@@ -1278,7 +1278,7 @@ PodlOdbZakooncz:
 
                     Else
                         sWynik = "<b><r>BŁĄD:</r></b> Nie udało się dodać tabeli ksef_NumerKSeF dla korygowanego dokumentu lub nie znaleziono odpowienich pól."
-                        GoTo pdsfs
+                        GoTo Koniec
                     End If
                 End If
 
@@ -1379,7 +1379,7 @@ PodlOdbZakooncz:
         Catch e As Exception
             sWynik = "<b><r>BŁĄD</r></b> dodania pola Numer KSeF. Opis błędu: " & e.Message
         End Try
-pdsfs:
+Koniec:
         Return sWynik
     End Function
     ''' <summary>
