@@ -298,16 +298,16 @@ Partial Public Class Form1
                             ' przenoszenie pliku z katalogu tymczasowego SQL do docelowego katalogu
                             Dim DestFileStream As FileStream = Nothing
                             Dim DestFileCreated As Boolean = False
-                            Dim AfliSz As Long
+                            Dim RozmiarKopii As Long
                             SdataReader = Nothing
                             SDA = Nothing
 
                             Try
-                                AfliSz = -1
+                                RozmiarKopii = -1
                                 ' If the header cannot be read, the size stays -1 and the progress
                                 ' bar just shows 100.
-                                If sql_Select_Value(dbConn, True, AfliSz, "restore headeronly from disk = N'" + ffrom.Replace("'", "''") + "'", "BackupSize", Nothing, Nothing, 1500, Nothing) = False Then
-                                    AfliSz = -1
+                                If sql_Select_Value(dbConn, True, RozmiarKopii, "restore headeronly from disk = N'" + ffrom.Replace("'", "''") + "'", "BackupSize", Nothing, Nothing, 1500, Nothing) = False Then
+                                    RozmiarKopii = -1
                                 End If
 
                                 st_label.Text = "Kopiowanie pliku"
@@ -341,7 +341,7 @@ Partial Public Class Form1
                                     ' Percent of the size reported by RESTORE HEADERONLY. For
                                     ' example, 512000 of 1024000 bytes gives 50. An unknown size
                                     ' (-1), a zero size or an overshoot all show 100.
-                                    ProgressBar.Value = If(CDbl(TotalBytesCopied) / AfliSz > 1 OrElse AfliSz < 0, 100, Int(CDbl(TotalBytesCopied) / AfliSz * 100))
+                                    ProgressBar.Value = If(CDbl(TotalBytesCopied) / RozmiarKopii > 1 OrElse RozmiarKopii < 0, 100, Int(CDbl(TotalBytesCopied) / RozmiarKopii * 100))
                                 Loop
 
                             Catch ex As Exception
