@@ -43,7 +43,7 @@ Partial Public Class Form1
         Dim TwStVAT, TwJM As String
         Dim TwSp As Decimal
         Dim stermodp As Integer = 0
-        Dim ZaPaUaWT As Boolean = True
+        Dim KontynuujImport As Boolean = True
         Dim wersja_GT As Integer
         Dim PlikEPP, blad As String
         PlikEPP = ""
@@ -260,16 +260,16 @@ Partial Public Class Form1
                 dialog_epp.RestoreDirectory = True
                 dialog_epp.OverwritePrompt = True
                 dialog_epp.Title = "Wybierz plik EDI++ *.epp"
-                ' Cancelling the dialog clears ZaPaUaWT, which skips the import, but the
+                ' Cancelling the dialog clears KontynuujImport, which skips the import, but the
                 ' connection is still closed below.
                 If dialog_epp.ShowDialog() = DialogResult.OK Then
                     PlikEPP = dialog_epp.FileName
                 Else
-                    ZaPaUaWT = False
+                    KontynuujImport = False
                 End If
                 dialog_epp.Dispose()
             End If
-            If ZaPaUaWT Then
+            If KontynuujImport Then
                 _cancelState = Nothing
                 bgwLogResult = New BackgroundWorker
                 bgwLogResult.WorkerSupportsCancellation = True
@@ -337,7 +337,7 @@ Partial Public Class Form1
             End Try
             SqlConnection.ClearAllPools()
             ProgressBar.Visible = False
-            If ZaPaUaWT Then
+            If KontynuujImport Then
                 ProgressBar.Value = 100
                 LogProcent(100)
                 LogPrzyciski()
