@@ -194,14 +194,14 @@ Partial Public Class Form1
 
         Dim SqlBaza As String = cmb_db_SqlBaza.Text
 
-        Dim TakSqlSub1 As String
+        Dim SqlPolaczenia As String
 
         ' The column aliases are looked up by name when the grid is formatted below. Renaming one
         ' here without updating them skips the whole formatting block.
-        TakSqlSub1 = "SELECT MAX (S.login_time) as 'Czas ostatniego połączenia', count (*) as 'Ilość połączeń', RTRIM (S.hostname) as 'Nazwa komputera', RTRIM (S.program_name) as 'Nazwa programu',RTRIM (S.nt_username) as 'Nazwa użytkownika', RTRIM (S.loginame) as 'Login SQL', RTRIM (D.client_net_address) as [Adres IP] "
-        TakSqlSub1 = TakSqlSub1 & "FROM master.dbo.sysprocesses S INNER JOIN sys.dm_exec_connections D ON S.spid = D.session_id "
-        TakSqlSub1 = TakSqlSub1 & "WHERE dbid=db_id(" & str2sqlQuot(SqlBaza, False) & ") "
-        TakSqlSub1 = TakSqlSub1 & "GROUP BY RTRIM (S.hostname), RTRIM (S.program_name), RTRIM (S.nt_username), RTRIM (S.loginame), RTRIM (D.client_net_address)"
+        SqlPolaczenia = "SELECT MAX (S.login_time) as 'Czas ostatniego połączenia', count (*) as 'Ilość połączeń', RTRIM (S.hostname) as 'Nazwa komputera', RTRIM (S.program_name) as 'Nazwa programu',RTRIM (S.nt_username) as 'Nazwa użytkownika', RTRIM (S.loginame) as 'Login SQL', RTRIM (D.client_net_address) as [Adres IP] "
+        SqlPolaczenia = SqlPolaczenia & "FROM master.dbo.sysprocesses S INNER JOIN sys.dm_exec_connections D ON S.spid = D.session_id "
+        SqlPolaczenia = SqlPolaczenia & "WHERE dbid=db_id(" & str2sqlQuot(SqlBaza, False) & ") "
+        SqlPolaczenia = SqlPolaczenia & "GROUP BY RTRIM (S.hostname), RTRIM (S.program_name), RTRIM (S.nt_username), RTRIM (S.loginame), RTRIM (D.client_net_address)"
 
         ' Clearing the pools closes this application's idle pooled connections, so they do not
         ' show up in the connection list.
@@ -209,7 +209,7 @@ Partial Public Class Form1
 
         DVgrid_log.ContextMenuStrip = CMnuKillSQL
 
-        Dim cZba As Boolean = sql_wykonaj_baza(RodzajRaportowaniaZakonczenia.Brak, RodzajBlokadyBazy.BrakBlokadyBazy, True, db_usage, "master", SqlBaza, TakSqlSub1, "", "", False, False, False, False)
+        Dim cZba As Boolean = sql_wykonaj_baza(RodzajRaportowaniaZakonczenia.Brak, RodzajBlokadyBazy.BrakBlokadyBazy, True, db_usage, "master", SqlBaza, SqlPolaczenia, "", "", False, False, False, False)
 
         If DVgrid_log.Columns.Count > 0 Then
             ' A missing column throws here, and the exception leaves the remaining columns at
