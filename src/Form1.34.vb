@@ -340,28 +340,28 @@ Partial Public Class Form1
     ''' </summary>
     Private Function SprawdzBazyTabele(ByVal mySqlCon As SqlConnection, ByVal Baza1 As String, ByVal Baza2 As String, ByVal Tabele As String(), Optional ByVal trans As SqlClient.SqlTransaction = Nothing) As Boolean
         Dim Retval As Boolean = True
-        Dim iR1 As New DataTable
-        Dim iR2 As New DataTable
+        Dim dtKolumny1 As New DataTable
+        Dim dtKolumny2 As New DataTable
 
-        Dim bXX As Boolean
-        Dim sXX As String
+        Dim bKolumnaJest As Boolean
+        Dim sNazwaKolumny As String
 
         For Each TB In Tabele
             ' WHERE 1=0 returns the columns without rows. A missing table returns a single column
             ' named brak. If the table is missing in both databases, both sides return brak and
             ' they match.
-            If sql_Select(mySqlCon, True, iR1, "if exists (select * from [" & Baza1 & "].dbo.sysobjects where id = object_id('[" & Baza1 & "].[dbo].[" & TB & "]') and xtype = 'U') SELECT * FROM [" & Baza1 & "].dbo.[" & TB & "] WHERE 1=0 else SELECT 'BRAK' As brak", "", trans) Then
-                If sql_Select(mySqlCon, True, iR2, "if exists (select * from [" & Baza2 & "].dbo.sysobjects where id = object_id('[" & Baza2 & "].[dbo].[" & TB & "]') and xtype = 'U') SELECT * FROM [" & Baza2 & "].dbo.[" & TB & "] WHERE 1=0 else SELECT 'BRAK' As brak", "", trans) Then
-                    If iR1.Columns.Count = iR2.Columns.Count Then
-                        For Each DC1 As DataColumn In iR1.Columns
-                            bXX = False
-                            sXX = DC1.ColumnName
-                            For Each DC2 As DataColumn In iR2.Columns
+            If sql_Select(mySqlCon, True, dtKolumny1, "if exists (select * from [" & Baza1 & "].dbo.sysobjects where id = object_id('[" & Baza1 & "].[dbo].[" & TB & "]') and xtype = 'U') SELECT * FROM [" & Baza1 & "].dbo.[" & TB & "] WHERE 1=0 else SELECT 'BRAK' As brak", "", trans) Then
+                If sql_Select(mySqlCon, True, dtKolumny2, "if exists (select * from [" & Baza2 & "].dbo.sysobjects where id = object_id('[" & Baza2 & "].[dbo].[" & TB & "]') and xtype = 'U') SELECT * FROM [" & Baza2 & "].dbo.[" & TB & "] WHERE 1=0 else SELECT 'BRAK' As brak", "", trans) Then
+                    If dtKolumny1.Columns.Count = dtKolumny2.Columns.Count Then
+                        For Each DC1 As DataColumn In dtKolumny1.Columns
+                            bKolumnaJest = False
+                            sNazwaKolumny = DC1.ColumnName
+                            For Each DC2 As DataColumn In dtKolumny2.Columns
                                 ' String.Compare without options is case-sensitive, so names that
                                 ' differ only in case count as different.
-                                If String.Compare(DC2.ColumnName, sXX) = 0 Then bXX = True : Exit For
+                                If String.Compare(DC2.ColumnName, sNazwaKolumny) = 0 Then bKolumnaJest = True : Exit For
                             Next
-                            If Not bXX Then
+                            If Not bKolumnaJest Then
                                 Retval = False : Exit For
                             End If
                         Next
