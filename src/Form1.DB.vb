@@ -246,7 +246,7 @@ Partial Public Class Form1
     ''' extended properties or no orphaned InsCrystal user, and -1 when the TRY block failed or the
     ''' query returned nothing.
     ''' </summary>
-    Private Function MapowanieInsCrystal(ByVal myconn As SqlClient.SqlConnection, ByVal DbBaza As String, ByRef InsInsCrystal As Boolean) As Integer
+    Private Function MapowanieInsCrystal(ByVal myconn As SqlClient.SqlConnection, ByVal DbBaza As String, ByRef IsInsCrystal As Boolean) As Integer
         Dim Res As Integer = -1
         Dim dtTmp As New DataTable
 
@@ -266,7 +266,7 @@ Partial Public Class Form1
         ' CREATE LOGIN is added only when the caller reports no such login and the version is one
         ' of those listed. Otherwise only ALTER USER runs, and that falls into CATCH when the
         ' login is missing.
-        If Not InsInsCrystal AndAlso Convert.ToDouble(WersjaSQL) >= 10.5 Then
+        If Not IsInsCrystal AndAlso Convert.ToDouble(WersjaSQL) >= 10.5 Then
             ' Decimal cases match exactly, so 10.5 must equal 10.5D.
             Select Case WersjaSQL
                 Case 10.5D
