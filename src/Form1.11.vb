@@ -26,7 +26,7 @@ Partial Public Class Form1
         Dim iId As Integer, iCnt As Integer
         Dim sqlConn As SqlClient.SqlConnection
 
-        Dim przeladowaniacrystala As Boolean = False
+        Dim IsInsCrystal As Boolean = False
         ' Application.DoEvents runs inside the loop below, so a second click can reach this
         ' handler while a run is in progress. This flag makes that click return at once.
         If WTrakcieOperacji Then
@@ -108,7 +108,7 @@ Partial Public Class Form1
         WTrakcieOperacji = True
         Try
             If sqlConn.State <> ConnectionState.Open Then sqlConn.Open()
-            przeladowaniacrystala = CheckInsCrystal(sqlConn)
+            IsInsCrystal = CheckInsCrystal(sqlConn)
         Catch ex As Exception
             blad("Bład otwarcia połączenia z SQL", ex, Nothing, Nothing)
             ' An empty array makes the loop run zero times. The cleanup after the loop still
@@ -206,7 +206,7 @@ Partial Public Class Form1
 
                         ' A result of -1 adds the error text, 1 adds the OK text, and any other
                         ' value adds neither. All three cases then go on to user mapping.
-                        Dim Rescript As Integer = MapowanieInsCrystal(sqlConn, nSQLBaza, przeladowaniacrystala)
+                        Dim Rescript As Integer = MapowanieInsCrystal(sqlConn, nSQLBaza, IsInsCrystal)
                         If Rescript <> -1 Then
                             If Rescript <> 1 Then
                                 GoTo exi
