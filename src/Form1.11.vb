@@ -206,9 +206,9 @@ Partial Public Class Form1
 
                         ' A result of -1 adds the error text, 1 adds the OK text, and any other
                         ' value adds neither. All three cases then go on to user mapping.
-                        Dim Rescript As Integer = MapowanieInsCrystal(sqlConn, nSQLBaza, IsInsCrystal)
-                        If Rescript <> -1 Then
-                            If Rescript <> 1 Then
+                        Dim WynikMapowania As Integer = MapowanieInsCrystal(sqlConn, nSQLBaza, IsInsCrystal)
+                        If WynikMapowania <> -1 Then
+                            If WynikMapowania <> 1 Then
                                 GoTo exi
                             Else
                                 GoTo MapowanieBD
