@@ -31,7 +31,7 @@ Partial Public Class Form1
         ' DT starts far in the future and becomes the earliest FSData or MagData. If no row has a
         ' date, the lock warning appears only for a lock on or after that starting date.
         Dim PM As Integer = -1, DT As Date = New Date(2099, 12, 31)
-        Dim DTsk As Boolean = False
+        Dim SaZaksiegowane As Boolean = False
 
         For Each r As DataRow In DTSMPoz.Rows
             If PM < r("Poziom") Then
@@ -51,11 +51,11 @@ Partial Public Class Form1
             End If
 
             If Not IsDBNull(r("Ksie")) AndAlso CBool(r("Ksie")) Then
-                DTsk = True
+                SaZaksiegowane = True
             End If
         Next
 
-        If DTsk Then
+        If SaZaksiegowane Then
             MeTopMost(Me)
             If MsgBox("Istnieją dokumenty zaksięgowane. Modyfikacja skutku magazynowego może nie być możliwa." & NewLine(1) & NewLine(1) & "Czy kontynuować ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Dokumenty zaksięgowane") = MsgBoxResult.No Then
                 LogResult(NewLine(1) & "Przerwano...." & NewLine(1))
@@ -234,7 +234,7 @@ Partial Public Class Form1
         LogResult("Wykonanie skutku magazynowego dla dokumentów: " & NewLine(1))
 
         Dim PM As Integer = -1, DT As Date = New Date(2099, 12, 31)
-        Dim DTsk As Boolean = False
+        Dim SaZaksiegowane As Boolean = False
 
         For Each r As DataRow In DTSMPoz.Rows
             If PM < r("Poziom") Then
@@ -254,11 +254,11 @@ Partial Public Class Form1
             End If
 
             If Not IsDBNull(r("Ksie")) AndAlso CBool(r("Ksie")) Then
-                DTsk = True
+                SaZaksiegowane = True
             End If
         Next
 
-        If DTsk Then
+        If SaZaksiegowane Then
             If MsgBox("Istnieją dokumenty zaksięgowane. Modyfikacja skutku magazynowego może nie być możliwa." & NewLine(1) & "Czy kontynuować ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Dokumenty zaksięgowane") = MsgBoxResult.No Then
                 LogResult(NewLine(1) & "Przerwano...." & NewLine(1))
                 SM_StopSfera(myCon, ss, EE, is2000)
