@@ -26,7 +26,7 @@ Partial Public Class Form1
         Dim tab_Uzytkownik As New DataTable
         Dim tab_Kategoria As New DataTable
 
-        Dim Bt_subiekt As SqlConnection
+        Dim SqlConnSubiekt As SqlConnection
         Dim eppConnectionStr As String
         Dim eppInfoTmp As String
         Dim eppDokMan As String
@@ -174,12 +174,12 @@ Partial Public Class Form1
             ''''''''''''''''''''''''''''''''''''''
             'nawiązywanie połączenia z bazą SQL
             ''''''''''''''''''''''''''''''''''''''
-            Bt_subiekt = NewSqlConn(podmioty.Rows(cmb_pdm4_eppExport.SelectedIndex).Item("pd_licEmail").ToString.Trim, -1)
+            SqlConnSubiekt = NewSqlConn(podmioty.Rows(cmb_pdm4_eppExport.SelectedIndex).Item("pd_licEmail").ToString.Trim, -1)
 
             ' This first connection is only used to read categories, flags and the operator.
             ' It is closed at 239 and replaced later.
             Try
-                If Bt_subiekt.State <> ConnectionState.Open Then Bt_subiekt.Open()
+                If SqlConnSubiekt.State <> ConnectionState.Open Then SqlConnSubiekt.Open()
             Catch ex As Exception
                 Call blad("Błąd otwarcia połączenia do SQL", Nothing, Nothing, Nothing)
                 Exit Sub
@@ -201,11 +201,11 @@ Partial Public Class Form1
 
             ' Categories are loaded once and matched by name for every row at 1248, so
             ' categories added during the import are not found.
-            If sql_Select(Bt_subiekt, True, tab_Kategoria, "SELECT kat_id, kat_nazwa FROM dbo.sl_Kategoria", "Błąd wczytania kategorii dokumentów", Nothing, 1500, Nothing) = False Then
+            If sql_Select(SqlConnSubiekt, True, tab_Kategoria, "SELECT kat_id, kat_nazwa FROM dbo.sl_Kategoria", "Błąd wczytania kategorii dokumentów", Nothing, 1500, Nothing) = False Then
                 tab1.Dispose()
                 tabKlineta.Dispose()
                 Try
-                    Bt_subiekt.Close()
+                    SqlConnSubiekt.Close()
                 Catch ex As Exception
                 End Try
                 Call tipshowtbc(bt_wczytaj_Rozrach, "Błąd..", True)
@@ -213,11 +213,11 @@ Partial Public Class Form1
             End If
 
 
-            If sql_Select(Bt_subiekt, True, tab_Flagi, "SELECT flg_Id, flg_Numer, flg_Text FROM dbo.fl__Flagi WHERE flg_IdGrupy=1", "Błąd wczytania flag rozrachunków", Nothing, 1500, Nothing) = False Then
+            If sql_Select(SqlConnSubiekt, True, tab_Flagi, "SELECT flg_Id, flg_Numer, flg_Text FROM dbo.fl__Flagi WHERE flg_IdGrupy=1", "Błąd wczytania flag rozrachunków", Nothing, 1500, Nothing) = False Then
                 tab1.Dispose()
                 tabKlineta.Dispose()
                 Try
-                    Bt_subiekt.Close()
+                    SqlConnSubiekt.Close()
                 Catch ex As Exception
                 End Try
                 Call tipshowtbc(bt_wczytaj_Rozrach, "Błąd..", True)
@@ -228,7 +228,7 @@ Partial Public Class Form1
             ' TOP 1 with ORDER BY uz_Id picks the active user with the lowest id. Its
             ' surname-and-first-name text and password become the Sfera operator login at 516.
             ' With no active user the import stops.
-            If sql_Select(Bt_subiekt, True, tab_Uzytkownik, "SELECT TOP 1 uz_Id, LTRIM (RTRIM (LTRIM(RTRIM (uz_Nazwisko))+' '+LTRIM (RTRIM (uz_Imie)))) as uz_Login, uz_Haslo FROM dbo.pd_Uzytkownik WHERE uz_Status=1 ORDER BY uz_Id", "Błąd sprawdzania użytkownika do dodania rozrachunków", Nothing, 1500, Nothing) Then
+            If sql_Select(SqlConnSubiekt, True, tab_Uzytkownik, "SELECT TOP 1 uz_Id, LTRIM (RTRIM (LTRIM(RTRIM (uz_Nazwisko))+' '+LTRIM (RTRIM (uz_Imie)))) as uz_Login, uz_Haslo FROM dbo.pd_Uzytkownik WHERE uz_Status=1 ORDER BY uz_Id", "Błąd sprawdzania użytkownika do dodania rozrachunków", Nothing, 1500, Nothing) Then
                 If tab_Uzytkownik.Rows.Count = 1 Then
                     id_uz = CInt(tab_Uzytkownik.Rows(0).Item("uz_Id"))
                     operatorLogin = CStr(tab_Uzytkownik.Rows(0).Item("uz_Login"))
@@ -237,7 +237,7 @@ Partial Public Class Form1
                     tab1.Dispose()
                     tabKlineta.Dispose()
                     Try
-                        Bt_subiekt.Close()
+                        SqlConnSubiekt.Close()
                     Catch ex As Exception
                     End Try
                     Call tipshowtbc(bt_wczytaj_Rozrach, "Błąd..", True)
@@ -247,7 +247,7 @@ Partial Public Class Form1
                 tab1.Dispose()
                 tabKlineta.Dispose()
                 Try
-                    Bt_subiekt.Close()
+                    SqlConnSubiekt.Close()
                 Catch ex As Exception
                 End Try
                 Call tipshowtbc(bt_wczytaj_Rozrach, "Błąd..", True)
@@ -255,7 +255,7 @@ Partial Public Class Form1
             End If
 
             Try
-                Bt_subiekt.Close()
+                SqlConnSubiekt.Close()
             Catch ex As Exception
 
             End Try
@@ -597,10 +597,10 @@ Partial Public Class Form1
                                     End If
                                     Exit Sub
                                 Else
-                                    ' From here on Bt_subiekt is the running program's own
+                                    ' From here on SqlConnSubiekt is the running program's own
                                     ' ADO.NET connection, so the lookups and the
                                     ' odblokuj_zablokuj_kh calls run on that connection.
-                                    Bt_subiekt = DirectCast(subiekt.Baza.PolaczenieAdoNet4_0, System.Data.SqlClient.SqlConnection)
+                                    SqlConnSubiekt = DirectCast(subiekt.Baza.PolaczenieAdoNet4_0, System.Data.SqlClient.SqlConnection)
                                     wersja_gt_id = WersjaGT(subiekt.WersjaTekst)
                                     sferaNazwa2 = subiekt.PodmiotNazwa
                                     set_program_active_sgt(False, subiekt)
@@ -614,7 +614,7 @@ Partial Public Class Form1
                                     End If
                                     Exit Sub
                                 Else
-                                    Bt_subiekt = DirectCast(rewizor.Baza.PolaczenieAdoNet4_0, System.Data.SqlClient.SqlConnection)
+                                    SqlConnSubiekt = DirectCast(rewizor.Baza.PolaczenieAdoNet4_0, System.Data.SqlClient.SqlConnection)
 
                                     ' The two characters starting at position 2 of the Rewizor
                                     ' version are read as a number and multiplied by 100, so
@@ -641,8 +641,8 @@ Partial Public Class Form1
                                 If Not (rewizor Is Nothing) Then
                                     rewizor.Zakoncz()
                                 End If
-                                If Not (Bt_subiekt Is Nothing) Then
-                                    Bt_subiekt.Dispose()
+                                If Not (SqlConnSubiekt Is Nothing) Then
+                                    SqlConnSubiekt.Dispose()
                                 End If
                                 ProgressBar.Visible = False
                                 Exit Sub
@@ -666,8 +666,8 @@ Partial Public Class Form1
                                     If Not (rewizor Is Nothing) Then
                                         rewizor.Zakoncz()
                                     End If
-                                    If Not (Bt_subiekt Is Nothing) Then
-                                        Bt_subiekt.Dispose()
+                                    If Not (SqlConnSubiekt Is Nothing) Then
+                                        SqlConnSubiekt.Dispose()
                                     End If
                                     ProgressBar.Visible = False
                                     Exit Sub
@@ -679,7 +679,7 @@ Partial Public Class Form1
 
                         'blokada wprowadzania dokumentów z okresu zamkniętego dla podmiotu dodawania
 
-                        If sql_Select_Value(Bt_subiekt, True, blokada_db, "SELECT bl_id, bl_BlokadaSubiekt FROM dbo.pd_Blokada WHERE bl_id=1", "bl_BlokadaSubiekt", "Błąd odczytu daty blokady", Nothing, 1500, Nothing) Then
+                        If sql_Select_Value(SqlConnSubiekt, True, blokada_db, "SELECT bl_id, bl_BlokadaSubiekt FROM dbo.pd_Blokada WHERE bl_id=1", "bl_BlokadaSubiekt", "Błąd odczytu daty blokady", Nothing, 1500, Nothing) Then
                             If Not IsDBNull(blokada_db) _
                                 AndAlso blokada_db > New DateTime(1980, 1, 1) AndAlso _
                                 MsgBox("Uwaga !!! Jest ustawiona w Subiekcie GT blokada okresu do dnia: " & dt2str(blokada_db, Daty2StrEnum.Dt2StrPolska) & NewLine(1) _
@@ -692,8 +692,8 @@ Partial Public Class Form1
                                     If Not (rewizor Is Nothing) Then
                                         rewizor.Zakoncz()
                                     End If
-                                    If Not (Bt_subiekt Is Nothing) Then
-                                        Bt_subiekt.Dispose()
+                                    If Not (SqlConnSubiekt Is Nothing) Then
+                                        SqlConnSubiekt.Dispose()
                                     End If
                                     ProgressBar.Visible = False
                                     Exit Sub
@@ -716,9 +716,9 @@ Partial Public Class Form1
                         ' Clearing the pools makes the Open below create a new physical
                         ' connection instead of reusing the one closed at 239.
                         SqlConnection.ClearAllPools()
-                        Bt_subiekt = NewSqlConn(podmioty.Rows(cmb_pdm4_eppExport.SelectedIndex).Item("pd_licEmail").ToString.Trim, 0)
+                        SqlConnSubiekt = NewSqlConn(podmioty.Rows(cmb_pdm4_eppExport.SelectedIndex).Item("pd_licEmail").ToString.Trim, 0)
                         Try
-                            If Bt_subiekt.State <> ConnectionState.Open Then Bt_subiekt.Open()
+                            If SqlConnSubiekt.State <> ConnectionState.Open Then SqlConnSubiekt.Open()
                         Catch ex As Exception
                             Call blad("Błąd otwarcia połączenia do SQL", Nothing, Nothing, Nothing)
                             Exit Sub
@@ -726,7 +726,7 @@ Partial Public Class Form1
 
                         ' Direct writes are refused while pracuje_subiekt reports the database
                         ' in use.
-                        If pracuje_subiekt(Bt_subiekt, podmioty.Rows(cmb_pdm4_eppExport.SelectedIndex).Item("pd_licEmail"), True) = True Then
+                        If pracuje_subiekt(SqlConnSubiekt, podmioty.Rows(cmb_pdm4_eppExport.SelectedIndex).Item("pd_licEmail"), True) = True Then
                             Call tipshowtbc(bt_wczytaj_Rozrach, "Baza jest w użyciu", True)
                             Exit Sub
                         End If
@@ -812,7 +812,7 @@ Partial Public Class Form1
                             id_kh = -1
                             ' A failed query counts the same as no match. id_kh is reset first
                             ' so a value left from the previous row cannot pass.
-                            If sql_Select_Value(Bt_subiekt, True, id_kh, "SELECT kh_id FROM dbo.kh__Kontrahent LEFT JOIN dbo.adr__Ewid ON (adr_IdObiektu=kh_id AND adr_TypAdresu=1) WHERE " & tmpStrD, "kh_id", "Błąd odczytu danych z bazy SQL.", Nothing, 1500, Nothing) = False OrElse id_kh < 0 Then
+                            If sql_Select_Value(SqlConnSubiekt, True, id_kh, "SELECT kh_id FROM dbo.kh__Kontrahent LEFT JOIN dbo.adr__Ewid ON (adr_IdObiektu=kh_id AND adr_TypAdresu=1) WHERE " & tmpStrD, "kh_id", "Błąd odczytu danych z bazy SQL.", Nothing, 1500, Nothing) = False OrElse id_kh < 0 Then
                                 eppConnectionStr = eppConnectionStr & "Brak właściwego kontrahenta: " & rr_symbol & ", " & rr_nazwa & "  NIP: " & rr_nip & NewLine(1)
                                 off1 = False
                             End If
@@ -848,8 +848,8 @@ Partial Public Class Form1
                                     rewizor.Zakoncz()
                                 End If
                             End If
-                            If Not (Bt_subiekt Is Nothing) Then
-                                Bt_subiekt.Dispose()
+                            If Not (SqlConnSubiekt Is Nothing) Then
+                                SqlConnSubiekt.Dispose()
                             End If
                         Catch ex As Exception
                         End Try
@@ -1211,7 +1211,7 @@ Partial Public Class Form1
                                     ' A failed query clears the rows, so the row is logged at
                                     ' 1331 as having no counterparty instead of stopping the
                                     ' import.
-                                    If sql_Select(Bt_subiekt, True, tabKlineta, "SELECT kh_id FROM dbo.kh__Kontrahent LEFT JOIN dbo.adr__Ewid ON (adr_IdObiektu=kh_id AND adr_TypAdresu=1) WHERE " & tmpStrD, "Błąd wyszukania danych kontrahenta: " & rr_nazwa & "(" & tzz & ")", Nothing, 1500, Nothing) = False Then
+                                    If sql_Select(SqlConnSubiekt, True, tabKlineta, "SELECT kh_id FROM dbo.kh__Kontrahent LEFT JOIN dbo.adr__Ewid ON (adr_IdObiektu=kh_id AND adr_TypAdresu=1) WHERE " & tmpStrD, "Błąd wyszukania danych kontrahenta: " & rr_nazwa & "(" & tzz & ")", Nothing, 1500, Nothing) = False Then
                                         tabKlineta.Rows.Clear()
                                     End If
                                 Else
@@ -1279,7 +1279,7 @@ Partial Public Class Form1
                                                         ' inside quotes in the SQL text. Only the first
                                                         ' match is offered. No leaves id_kh at -1, so a new
                                                         ' one-off counterparty is created.
-                                                        If sql_Select(Bt_subiekt, True, tabNip, "SELECT kh_id, kh_symbol, adr_nazwa, adr_nip FROM dbo.kh__Kontrahent LEFT JOIN adr__ewid ON (kh_id=adr_IdObiektu and adr_TypAdresu=1) WHERE kh_jednorazowy=0 and replace (replace (adr_nip,' ',''),'-','')='" & tzz & "'", "Błąd sprawdzania NIPu", Nothing, 1500, Nothing) = True AndAlso tabNip.Rows.Count > 0 Then
+                                                        If sql_Select(SqlConnSubiekt, True, tabNip, "SELECT kh_id, kh_symbol, adr_nazwa, adr_nip FROM dbo.kh__Kontrahent LEFT JOIN adr__ewid ON (kh_id=adr_IdObiektu and adr_TypAdresu=1) WHERE kh_jednorazowy=0 and replace (replace (adr_nip,' ',''),'-','')='" & tzz & "'", "Błąd sprawdzania NIPu", Nothing, 1500, Nothing) = True AndAlso tabNip.Rows.Count > 0 Then
                                                             If MsgBox("Istnieje już kontrahent o takim samym NIP jak dodawany kontrahent jednorazowy" & NewLine(1) & _
                                                                    "Nazwa Kontrahenta jednorazowego: " & rr_nazwa & NewLine(1) & _
                                                                    "NIP Kontrahetna jednorazowego: " & rr_nip & NewLine(1) & vbNewLine & _
@@ -1343,14 +1343,14 @@ Partial Public Class Form1
                                                         ' The counterparty is unlocked for the entry. The
                                                         ' returned flag tells 1295 to lock it again after
                                                         ' saving.
-                                                        _subrew = odblokuj_zablokuj_kh(Bt_subiekt, id_kh, False)
+                                                        _subrew = odblokuj_zablokuj_kh(SqlConnSubiekt, id_kh, False)
                                                         finman.ObiektPowiazanyWstaw(InsERT.DokFinObiektTypEnum.gtaDokFinObiektKontrahent, id_kh)
                                                     End If
                                                 Else
                                                     ' When several counterparties match, the first row
                                                     ' returned is used.
                                                     id_kh = CInt(tabKlineta.Rows(0).Item("kh_id"))
-                                                    _subrew = odblokuj_zablokuj_kh(Bt_subiekt, id_kh, False)
+                                                    _subrew = odblokuj_zablokuj_kh(SqlConnSubiekt, id_kh, False)
                                                     finman.ObiektPowiazanyWstaw(InsERT.DokFinObiektTypEnum.gtaDokFinObiektKontrahent, id_kh)
                                                 End If
 
@@ -1473,7 +1473,7 @@ Partial Public Class Form1
                                                 End If
 
                                                 If _subrew Then
-                                                    odblokuj_zablokuj_kh(Bt_subiekt, id_kh, True)
+                                                    odblokuj_zablokuj_kh(SqlConnSubiekt, id_kh, True)
                                                 End If
 
                                                 'wygenerowano rozrachunek
@@ -1509,7 +1509,7 @@ Partial Public Class Form1
                                             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                                             'Wstawianie rozrachunków bez użycia SFERY GT
                                             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-                                            DodajWpisRozrachunkiBezSfery(Bt_subiekt, _eppTypRozrachunku, rr_symbol, actual_data_sys, actual_data_dokum, rr_dokument, rr_waluta, kwota_pierwotna, kwota_pozostala, _eppOdsetkiTyp, _eppOdsetkiSTopa, _eppStatusRozrach, _eppSkorygowany, _eppTermin, idx_val, _eppWalutaKurs, rr_nip, rr_nazwa, rr_jednorazowy, rr_nazwaPelna, rr_miasto, rr_kodPocztowy, rr_adres, rr_telefon, _eppWalutaJedn, _eppKwotaVatPierwotna, _eppKwotaVatPozostala, rr_mpp, rr_kategoria, rr_flaga, actver_Strukt, i_actverss, txx, tab_Flagi, tab_Kategoria, id_uz, operatorLogin, tabKlineta)
+                                            DodajWpisRozrachunkiBezSfery(SqlConnSubiekt, _eppTypRozrachunku, rr_symbol, actual_data_sys, actual_data_dokum, rr_dokument, rr_waluta, kwota_pierwotna, kwota_pozostala, _eppOdsetkiTyp, _eppOdsetkiSTopa, _eppStatusRozrach, _eppSkorygowany, _eppTermin, idx_val, _eppWalutaKurs, rr_nip, rr_nazwa, rr_jednorazowy, rr_nazwaPelna, rr_miasto, rr_kodPocztowy, rr_adres, rr_telefon, _eppWalutaJedn, _eppKwotaVatPierwotna, _eppKwotaVatPozostala, rr_mpp, rr_kategoria, rr_flaga, actver_Strukt, i_actverss, txx, tab_Flagi, tab_Kategoria, id_uz, operatorLogin, tabKlineta)
 
                                         End If
                                     End If
@@ -1555,11 +1555,11 @@ Partial Public Class Form1
                     End If
 
                     Try
-                        ' In Sfera mode Bt_subiekt is the program's connection, and it is
+                        ' In Sfera mode SqlConnSubiekt is the program's connection, and it is
                         ' closed here only after Zakoncz.
-                        If Not (Bt_subiekt Is Nothing) Then Bt_subiekt.Close()
-                        If Not (Bt_subiekt Is Nothing) Then
-                            Bt_subiekt.Dispose()
+                        If Not (SqlConnSubiekt Is Nothing) Then SqlConnSubiekt.Close()
+                        If Not (SqlConnSubiekt Is Nothing) Then
+                            SqlConnSubiekt.Dispose()
                         End If
                         SqlConnection.ClearAllPools()
                     Catch ex As Exception
