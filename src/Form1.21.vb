@@ -629,7 +629,7 @@ Partial Public Class Form1
     ''' Blocks either command item from staying checked. Together with SelectedIndexChanged, this
     ''' keeps them out of CheckedItems once a command has run.
     ''' </summary>
-    Private Sub cmb_pdm_wzorce_dst_list_SelectedValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles cmb_CpWz_pdm_dst_list.ItemCheck
+    Private Sub cmb_pdm_wzorce_dst_list_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles cmb_CpWz_pdm_dst_list.ItemCheck
         If (e.Index >= cmb_CpWz_pdm_dst_list.Items.Count - 2 And e.Index <= cmb_CpWz_pdm_dst_list.Items.Count - 1) And e.NewValue = CheckState.Checked Then
             e.NewValue = CheckState.Unchecked
         End If

@@ -224,11 +224,11 @@ Partial Public Class Form1
         If e.KeyCode = System.Windows.Forms.Keys.F4 Then bt_wzpopraw_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub grid_wzorce_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grid_WzorceDomyslne.CellDoubleClick
+    Private Sub grid_wzorce_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grid_WzorceDomyslne.CellDoubleClick
         bt_wzpopraw_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub Form1_PreviewKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Form1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Alt+1 to Alt+9 open tabs 0 to 8, and Alt+0 opens tab 9, so tbc must have at least ten
         ' tabs.
         If e.Alt AndAlso e.KeyCode = Keys.D1 Then e.SuppressKeyPress = False : tbc.SelectTab(0)

@@ -79,7 +79,7 @@ Partial Public Class Form1
         Next
     End Sub
 
-    Private Sub lk_crx_zaznacz_bazy_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lk_crx_zaznacz_wzorce.LinkClicked
+    Private Sub lk_crx_zaznacz_wzorce_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lk_crx_zaznacz_wzorce.LinkClicked
         Dim L As LinkLabel = sender
         ' The menu opens just below the link.
         CMnu_crx_Zaznacz.Show(L, 0, L.Height)

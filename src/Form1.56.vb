@@ -322,7 +322,7 @@ Partial Public Class Form1
     ''' Choosing a condition field (IdPolaGT above 1999) clears any earlier condition, so an old
     ''' filter is not carried over to the new field.
     ''' </summary>
-    Private Sub cmb_ikt_PoleDB_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_ikt_PoleGT.SelectedIndexChanged
+    Private Sub cmb_ikt_PoleGT_CzyscWarunek(sender As Object, e As EventArgs) Handles cmb_ikt_PoleGT.SelectedIndexChanged
         If cmb_ikt_PoleGT.SelectedIndex >= 0 AndAlso IKT_StDefPola(cmb_ikt_PoleGT.SelectedIndex).IdPolaGT > 1999 Then
             tx_ikt_warunek.Text = ""
         End If
