@@ -21,7 +21,7 @@ Public Class fm_ZamkniencieSQLProc
   Private Sub lk_Odswiez_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lk_Odswiez.LinkClicked
     ListaPolaczen()
   End Sub
-  Private Sub Form1_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+  Private Sub fm_ZamkniencieSQLProc_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
     If e.KeyCode = Keys.F5 Then lk_Odswiez_LinkClicked(Nothing, Nothing)
   End Sub
   ''' <summary>
@@ -91,7 +91,7 @@ Public Class fm_ZamkniencieSQLProc
     tx_DbName.Text = SQLDbName
   End Sub
 
-  Private Sub SycButtons(sender As Object, e As System.EventArgs) Handles Timer1.Tick
+  Private Sub Timer1_Tick(sender As Object, e As System.EventArgs) Handles Timer1.Tick
     If TimerSec = 0 Then
       ' -1 parks the countdown until ListaPolaczen sets it back to 20. Without a connection it
       ' stays -1, so auto refresh stops.
