@@ -441,7 +441,7 @@ Public Class GT_WyborKontaRewizor
         End If
     End Sub
 
-    Private Sub fm_WyborPozycjiDodanie_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub GT_WyborKontaRewizor_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F8 Then
             If PanelF8.Visible Then
                 bt_F8_Zamknij_Click(Nothing, Nothing)
@@ -456,13 +456,13 @@ Public Class GT_WyborKontaRewizor
         End If
     End Sub
 
-    Private Sub tx_F8_Click(sender As Object, e As EventArgs) Handles bt_F8_Czysc.Click
+    Private Sub bt_F8_Czysc_Click(sender As Object, e As EventArgs) Handles bt_F8_Czysc.Click
         tx_F8.Text = ""
         UstawFiltr()
 
     End Sub
 
-    Private Sub tx_F8_TextChanged(sender As Object, e As KeyEventArgs) Handles tx_F8.KeyDown
+    Private Sub tx_F8_KeyDown(sender As Object, e As KeyEventArgs) Handles tx_F8.KeyDown
 
         If e.KeyCode = Keys.Enter Then
             ' Suppressing the key stops Enter and Esc from reaching the text box after they are
