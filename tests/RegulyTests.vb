@@ -1,4 +1,4 @@
-Public Class SlipsTests
+Public Class RegulyTests
     Private Shared Function Wywolaj(obj As Object, nazwa As String, ParamArray args() As Object) As Object
         Return obj.GetType().GetMethod(nazwa, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(obj, args)
     End Function
