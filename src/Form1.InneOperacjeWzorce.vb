@@ -115,7 +115,7 @@ Partial Public Class Form1
     Private Sub ch_cpy_Grat_SkladPlac_CheckedChanged(sender As Object, e As EventArgs) Handles ch_cpy_Grat_SkladPlac.CheckedChanged
         lk_cpy_Grat_SkladPlac.Enabled = ch_cpy_Grat_SkladPlac.Checked
         lk_cpy_Grat_SkladPlac2.Enabled = ch_cpy_Grat_SkladPlac.Checked
-        ' Zestawy płacowe wymagają składników (Form1.34:110).
+        ' Zestawy płacowe wymagają składników (Form1.KopiowanieDanych:110).
         If Not ch_cpy_Grat_SkladPlac.Checked Then ch_cpy_Grat_ZestPlac.Checked = False
     End Sub
 
@@ -126,7 +126,7 @@ Partial Public Class Form1
 
     Private Sub ch_cpy_Rew_AnalCpy_CheckedChanged(sender As Object, e As EventArgs) Handles ch_cpy_Rew_AnalCpy.CheckedChanged
         lk_cpy_Rew_AnalCpy.Enabled = ch_cpy_Rew_AnalCpy.Checked
-        ' The copy (Form1.35) reads the picker, not the box.
+        ' The copy (Form1.CpyKopiujDane) reads the picker, not the box.
         If Not ch_cpy_Rew_AnalCpy.Checked AndAlso opc_cpy_anal_wyb.Zainicjowany Then opc_cpy_anal_wyb.ZaznaczID(-1, False)
     End Sub
 #End Region

@@ -278,7 +278,7 @@ Partial Public Class Form1
     End Sub
 #End Region
 
-    ' Form1.45 woła Left(s, n) jak funkcję VB, a w formularzu Left to właściwość Control.Left.
+    ' Form1.IktZapiszStanyFirmy woła Left(s, n) jak funkcję VB, a w formularzu Left to właściwość Control.Left.
     Private Shadows Function Left(s As String, n As Integer) As String
         Return Strings.Left(s, n)
     End Function

@@ -39,7 +39,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Sets GT to the server and login of the main SQL connection and the database of conn. Navireo first asks for
     ''' its operator (fm_SferaUser); the other programs log in the active user with the lowest uz_Id, as the
-    ''' import of settlements does (Form1.13). Nothing when cancelled or failed.
+    ''' import of settlements does (Form1.WczytajRozrachunki). Nothing when cancelled or failed.
     ''' </summary>
     Private Function StartSferaGT(ByVal conn As SqlConnection, ByRef oGT As InsERT.GT, ByVal Produkt As InsERT.ProduktEnum, ByVal CzyNavireo As Boolean, ByVal Tytul As String, ByVal Pytanie As String) As Object
         oGT = New InsERT.GT

@@ -183,7 +183,7 @@ Partial Public Class Form1
         MsgBox(String.Join(NewLine(1), SqlResultTable.Rows.Cast(Of DataRow).Select(Function(r) r("Wiadomość").ToString)), MsgBoxStyle.Information, "CynoZa")
     End Sub
 
-    ' Nagłówek i przycisk idą za wyborem, jak w ustaw_pelne_grid (Form1.6).
+    ' Nagłówek i przycisk idą za wyborem, jak w ustaw_pelne_grid (Form1.Logowanie).
     Private Sub rb_UK_CheckedChanged(sender As Object, e As EventArgs) Handles rb_UK_odlacz.CheckedChanged, rb_UK_usun.CheckedChanged
         bt_UK_UsunOdlacz.Text = If(rb_UK_odlacz.Checked, "&Odłącz bazy", "&Usuń bazy")
         If bZalogowano Then grid_sql.Columns("Zaznacz").HeaderText = If(rb_UK_odlacz.Checked, "Odłącz", "Usuń")
@@ -317,7 +317,7 @@ Partial Public Class Form1
 #End Region
 
 #Region "Resetowanie Licencji"
-    ' Lista rozwijana jak w Form1.33: pozycja i to wiersz i podmioty, ostatnie 7 pozycji to polecenia.
+    ' Lista rozwijana jak w Form1.KopiowanieDanychOpcje: pozycja i to wiersz i podmioty, ostatnie 7 pozycji to polecenia.
     Private Sub cmb_pdm2_wybrano()
         cmb_pdm2_lb.Text = "Wybrano: " & cmb_pdm2_list.CheckedItems.Count.ToString
         If Not cmb_pdm2_list.Visible Then Exit Sub

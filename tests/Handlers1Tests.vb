@@ -16,7 +16,7 @@ Public Class Handlers1Tests
         Return String.Join(",", l.CheckedIndices.Cast(Of Integer))
     End Function
 
-    ' Resetowanie Licencji: pozycja i to wiersz i podmiotów, po nich 7 poleceń (Form1.6:215-221)
+    ' Resetowanie Licencji: pozycja i to wiersz i podmiotów, po nich 7 poleceń (Form1.Logowanie:215-221)
     <Fact>
     Public Sub Licencje_PoleceniaListyIPodglad()
         Using f As New Form1

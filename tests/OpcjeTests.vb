@@ -20,7 +20,7 @@ Public Class OpcjeTests
         Assert.Equal(1, wywolania)
     End Sub
 
-    ' Form1.5 (poziom zgodności): Czysc i Dodaj z własnym id; id bez pozycji nie wybiera nic
+    ' Form1.ListaPodmiotow (poziom zgodności): Czysc i Dodaj z własnym id; id bez pozycji nie wybiera nic
     <Fact>
     Public Sub ComboMenuBox_WlasneIdICzysc()
         Dim box As New ComboMenuBox
@@ -47,7 +47,7 @@ Public Class OpcjeTests
         Return dt
     End Function
 
-    ' Form1.33/34/35: ZaznaczID(-1) zaznacza wszystko z "Wszystkie"; odznaczenie pozycji przez użytkownika daje filtr IN (...)
+    ' Form1.KopiowanieDanychOpcje, KopiowanieDanych i CpyKopiujDane: ZaznaczID(-1) zaznacza wszystko z "Wszystkie"; odznaczenie pozycji przez użytkownika daje filtr IN (...)
     <Fact>
     Public Sub WyborOpcji_WszystkieIOdznaczenie()
         Dim lk As New LinkLabel, opc As New Wybor_Opcji, klik As Integer
@@ -69,7 +69,7 @@ Public Class OpcjeTests
         Assert.Equal(New Integer() {1, 3}, nowy.ZaznaczoneID)
     End Sub
 
-    ' Form1.33 (płace): ZaznaczID(-2) zaznacza tylko "Wszystkie" - kopiowane jest wszystko; zdjęcie go zostawia pusty wybór
+    ' Form1.KopiowanieDanychOpcje (płace): ZaznaczID(-2) zaznacza tylko "Wszystkie" - kopiowane jest wszystko; zdjęcie go zostawia pusty wybór
     <Fact>
     Public Sub WyborOpcji_TylkoDowolny()
         Dim lk As New LinkLabel, opc As New Wybor_Opcji
@@ -83,7 +83,7 @@ Public Class OpcjeTests
         Assert.Equal("Wybierz Składniki", lk.Text)
     End Sub
 
-    ' Form1.34/38/42: lista bez Init nie ma wyboru, Zakoncz jest bezpieczne; id 0 jest zwykłą pozycją (bity ProgramyGT)
+    ' Form1.KopiowanieDanych, SkutekMagSfera i SqlBazyOpcje: lista bez Init nie ma wyboru, Zakoncz jest bezpieczne; id 0 jest zwykłą pozycją (bity ProgramyGT)
     <Fact>
     Public Sub WyborOpcji_BezInitIIdZero()
         Dim pusty As New Wybor_Opcji
@@ -97,7 +97,7 @@ Public Class OpcjeTests
         Assert.False(prg.IsDowolneChecked)
     End Sub
 
-    ' Form1.3 (WersjeGT): lista pokazuje tekst wersji, nie parę tekst/wartość
+    ' Form1.WersjeGT: lista pokazuje tekst wersji, nie parę tekst/wartość
     <Fact>
     Public Sub ComboBoxData_PokazujeTekst()
         Dim cmb As New ComboBox

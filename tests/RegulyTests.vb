@@ -3,7 +3,7 @@ Public Class RegulyTests
         Return obj.GetType().GetMethod(nazwa, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(obj, args)
     End Function
 
-    ' Form1.44 SprawdzCzySaZdjecia: zdjęcia to pola 3001 i 3002 (jak w 46 i 50), 3000 nie
+    ' Form1.IktWyslijDane SprawdzCzySaZdjecia: zdjęcia to pola 3001 i 3002 (jak w Form1.IktEdycjaMapowan i Form1.IktZapiszTowary), 3000 nie
     <Fact>
     Public Sub SprawdzCzySaZdjecia_Pola3001i3002()
         Using f As New Form1
@@ -56,7 +56,7 @@ Public Class RegulyTests
         Assert.Equal(1, r.Database.Tables.Count)
     End Sub
 
-    ' CrxZmienNaglowekStopka: wysokość przychodzi w 0,01 cm (Form1.41), 250 to 2,5 cm = 1417 twipów
+    ' CrxZmienNaglowekStopka: wysokość przychodzi w 0,01 cm (Form1.CrxModyfikacje), 250 to 2,5 cm = 1417 twipów
     <Fact>
     Public Sub CrxStopka_WysokoscWSetnychCm()
         Dim r As CRAXDRT.Report = New CRAXDRT.Application().NewReport()
