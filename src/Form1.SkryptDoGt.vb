@@ -4,7 +4,6 @@ Imports System.Data.OleDb
 Imports System.Math
 Imports System.DirectoryServices
 Imports System.ComponentModel
-Imports System.Text.RegularExpressions
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -99,11 +98,8 @@ Partial Public Class Form1
                     ' per-database work is done by AktualizacjaInsIdent.
                     SkryptSQLWlasny = "SELCET @@VERSION"
                 End If
-                ' Batches split on a line that holds only GO. For example, "A" & vbCrLf & "GO" &
-                ' vbCrLf & "B" gives "A" & vbCrLf and vbCrLf & "B". Chr(245) is the split marker,
-                ' so it must not appear in the script text.
-                tmptxt1 = Regex.Replace(SkryptSQLWlasny, "(?<=\r\n)GO(?=[ \t]*(\r\n|$))", Chr(245).ToString)
-                Sciezki = tmptxt1.Split(Chr(245))
+                ' Batches split on a line that holds only GO, as in the scripts file.
+                Sciezki = Skrypty_SQL.PodzielNaPaczki(SkryptSQLWlasny)
             Else
                 skrypt = SQLSkryptyTabele.znajdz_wersje_skryptu(oryginalna, -1, SQLSkryptyTabele.tbl_wlasne_skrypty(cmb_skrypt.SelectedIndex).id)
                 If skrypt.Trim.Length > 0 Then
@@ -198,8 +194,7 @@ Partial Public Class Form1
                     Else
                         If cmb_skrypt.SelectedIndex = cmb_skrypt.Items.Count - 1 Or bIdentSkip Then
                             'jeżeli wlasny skrypt
-                            tmptxt1 = Regex.Replace(SkryptSQLWlasny, "(?<=\r\n)GO(?=[ \t]*(\r\n|$))", Chr(245).ToString)
-                            Sciezki = tmptxt1.Split(Chr(245))
+                            Sciezki = Skrypty_SQL.PodzielNaPaczki(SkryptSQLWlasny)
                             For tmpwersjagt = 0 To Sciezki.Length - 1
                                 Sciezki(tmpwersjagt) = Sciezki(tmpwersjagt).Trim
                             Next

@@ -43,6 +43,13 @@ Public Class Skrypty_SQL
     Public Function CzytajSkrpytSQL(ByVal nazwa As String, ByVal b As Boolean) As String()
         Dim w = xSkrypty.<Skrypt>.Elements.FirstOrDefault(Function(x) x.@nazwa = nazwa)
         If w Is Nothing Then Return {}
-        Return Regex.Split(w.Value, "^\s*GO\s*$", RegexOptions.Multiline)
+        Return PodzielNaPaczki(w.Value)
+    End Function
+
+    ''' <summary>
+    ''' The batches of a script text, split on the lines holding only GO.
+    ''' </summary>
+    Public Shared Function PodzielNaPaczki(ByVal tekst As String) As String()
+        Return Regex.Split(tekst, "^\s*GO\s*$", RegexOptions.Multiline)
     End Function
 End Class
