@@ -125,13 +125,9 @@ Public Class trigger
                 Exit Sub
             End If
             Dim dSave As New SaveFileDialog
-            Try
-                ' The dialog starts in the program's folder; if that fails, at C:\. The default
-                ' name and folder match the file trigger_Load looks for.
-                dSave.InitialDirectory = Application.StartupPath
-            Catch ex As Exception
-                dSave.InitialDirectory = "C:\"
-            End Try
+            ' The dialog starts in the program's folder. The default name and folder match the file
+            ' trigger_Load looks for.
+            dSave.InitialDirectory = Application.StartupPath
             dSave.Filter = "Pliki Domyślnych obiektów GT (*.trc)|*.trc|Wszystkie pliki (*.*)|*.*"
             dSave.FilterIndex = 1
             dSave.RestoreDirectory = True
@@ -841,18 +837,12 @@ Public Class trigger
             lcount += 1
         Next
 
+        Dim zatwierdzono As Boolean = True
         Try
             trans.Commit()
         Catch ex As Exception
             Wspolne_RALSAZA.blad("Blad zatwierdzania transakcji", ex, Nothing, Nothing)
-            Cursor = Cursors.Default
-            Cnn.Close()
-            Cnn.Dispose()
-            SqlClient.SqlConnection.ClearAllPools()
-            pg1.Visible = False
-            Refresh()
-            Application.DoEvents()
-            Exit Sub
+            zatwierdzono = False
         End Try
 
         pg1.Value = 100
@@ -863,6 +853,8 @@ Public Class trigger
         pg1.Visible = False
         Refresh()
         Application.DoEvents()
+        ' A failed commit leaves before the list is reloaded and the register is written.
+        If Not zatwierdzono Then Exit Sub
 
         load_data()
         Application.DoEvents()
