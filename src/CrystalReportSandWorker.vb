@@ -233,7 +233,7 @@ Public Class CrystalReportSandWorker
                             ' opened. Only that saved file is read back for the database update.
                             ReportObject.SaveAs(flZawartoscZwolnijPamiec, CRAXDRT.CRReportFileFormat.cr80FileFormat)
                         End If
-                        ReportObject.DiscardSavedData()
+                        If ReportObject IsNot Nothing Then ReportObject.DiscardSavedData()
                     Catch e As Exception 'Jeżeli zwrócił kod błędu
                         sPowod = "<b><r>BŁĄD</r></b> Zapisu pliku tymczasowego Crystal Reports. Opis błedu: " + e.Message
                         bcz_OtwarcieRaportuError = True
@@ -1669,6 +1669,13 @@ Koniec:
                 bZmodyfikowano = True
                 crx_Sec.Delete("SecMechanizmJPKVAT")
             End If
+            ' The section's parameters go too, or CrxDorobJPK_VAT finds them and adds nothing.
+            For i2 = CrxR.ParameterFields.Count To 1 Step -1
+                If CrxR.ParameterFields.Item(i2).ParameterFieldName = "DrukujJPKVAT" OrElse CrxR.ParameterFields.Item(i2).ParameterFieldName = "OznaczeniaJPKVAT" Then
+                    bZmodyfikowano = True
+                    CrxR.ParameterFields.Delete(i2)
+                End If
+            Next
         Catch ex As Exception
             Return "Błąd sprawdzania istnienia sekcji JPK_VAT. Opis błędu: " & ex.Message
         End Try

@@ -6,9 +6,9 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Returns 0 when no errors were found, 1 when CHECKDB itself failed, 2 when constraint
-    ''' violations were counted, and 5 when DBPrzerwijProces stopped the run. With zbiorcza = True
-    ''' nothing is written to DtSQLRes for display; only the grid's own table gets a CHECKDB summary
-    ''' line.
+    ''' violations were counted or the constraint check failed, and 5 when DBPrzerwijProces
+    ''' stopped the run. With zbiorcza = True nothing is written to DtSQLRes for display; only the
+    ''' grid's own table gets a CHECKDB summary line.
     ''' </summary>
     Private Function dbcc_check(baza As String, Optional zbiorcza As Boolean = False) As Byte
         Dim sq, dbccs As DataTable
@@ -191,7 +191,8 @@ Partial Public Class Form1
                     CW1 = DtSQLRes.NewRow()
                     CW1.Item("MessageText") = "  Błąd sprawdzania " + ex.Message
                     DtSQLRes.Rows.Add(CW1)
-
+                    ' A failed check counts as an error, so it is not reported as a clean result.
+                    cntrl_total = cntrl_total + 1
                 End Try
 
                 If cntrl_total = 0 Then

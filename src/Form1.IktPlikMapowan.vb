@@ -81,11 +81,9 @@ Partial Public Class Form1
                         xEl.AppendChild(xDoc.CreateElement("ID")).AppendChild(xDoc.CreateTextNode(dr("ID").ToString))
                         xEl.AppendChild(xDoc.CreateElement("PoleGT")).AppendChild(xDoc.CreateTextNode(dr("IdPolaGT").ToString))
                         xEl.AppendChild(xDoc.CreateElement("PoleDB")).AppendChild(xDoc.CreateTextNode(dr("PoleDB").ToString))
-                        ' A parameter is written only for function fields (ids above 3000) and
-                        ' only when it is non-empty. The loader requires the element for those
-                        ' ids, so an entry above 3000 with an empty parameter will not be read
-                        ' back.
-                        If dr("IdPolaGT") > 3000 AndAlso Not String.IsNullOrEmpty(dr("Parametr")) Then
+                        ' A parameter is written only for function fields (ids above 3000), also
+                        ' when it is empty, because the loader requires the element for those ids.
+                        If dr("IdPolaGT") > 3000 Then
                             xEl.AppendChild(xDoc.CreateElement("Parametr")).AppendChild(xDoc.CreateTextNode(dr("Parametr").ToString))
                         End If
                     Next

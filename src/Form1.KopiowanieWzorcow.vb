@@ -415,12 +415,12 @@ Partial Public Class Form1
                 End If
                 ' All header, template, file and linked-template inserts for this target share
                 ' sqlTrn, so a failure anywhere undoes them together. Other targets are not
-                ' affected. Errors from the rollback or from logging are ignored.
+                ' affected. The error is logged first; errors from the rollback are ignored.
                 If Not bOK Then
                     Try
-                        If sqlTrn IsNot Nothing Then sqlTrn.Rollback()
                         strRap = strRap & ".........BŁĄD." & sBlad & NewLine(1)
                         LogResult(".........BŁĄD." & sBlad & NewLine(1))
+                        If sqlTrn IsNot Nothing Then sqlTrn.Rollback()
                     Catch ex As Exception
 
                     End Try
@@ -431,7 +431,14 @@ Partial Public Class Form1
                         strRap = strRap & ".........OK" & NewLine(1)
                         LogResult(".........OK" & NewLine(1))
                     Catch ex As Exception
-
+                        ' A failed commit is reported like any other error for this target.
+                        sBlad = "Błąd zatwierdzenia zmian" & NewLine(1) & "     Opis: " & ex.Message
+                        strRap = strRap & ".........BŁĄD." & sBlad & NewLine(1)
+                        LogResult(".........BŁĄD." & sBlad & NewLine(1))
+                        Try
+                            sqlTrn.Rollback()
+                        Catch exRb As Exception
+                        End Try
                     End Try
                 End If
                 If Not cmd Is Nothing Then

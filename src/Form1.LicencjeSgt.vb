@@ -109,6 +109,7 @@ Partial Public Class Form1
         SqlConnection.ClearAllPools()
 
         connX = NewSqlConn("master", 0)
+        If connX Is Nothing Then Exit Sub
         nm_bazy = podmioty.Rows(cmb_pdm5_TestDane.SelectedIndex).Item("pd_licEmail").ToString.Trim
         nm_ident = nm_bazy.Replace("]", "]]")
 
@@ -159,9 +160,9 @@ Partial Public Class Form1
         Me.Cursor = Cursors.Default
 
         grid_test.DataSource = DTGridTest
-        ' prgid must stay in the SELECT. It is hidden here and read by the counting loop below,
-        ' and without it both lines fail.
-        grid_test.Columns("prgid").Visible = False
+        ' prgid must stay in the SELECT. It is hidden here and read by the counting loop below.
+        ' A batch that skipped the SELECT returns no columns and no rows.
+        If DTGridTest.Columns.Contains("prgid") Then grid_test.Columns("prgid").Visible = False
 
         connX.Close()
         connX.Dispose()

@@ -17,6 +17,7 @@ Partial Public Class Form1
     Private Function DB_ReindexStat(baza As String, UpdateStat As Boolean, zbiorcza As Boolean) As Boolean
         Dim dttable As New DataTable
         Dim conn As SqlConnection = NewSqlConn(baza, -1)
+        If conn Is Nothing Then Return False
         SqlConnection.ClearAllPools()
 
         ' Batch runs skip the in-use check and the confirmation prompt.

@@ -231,6 +231,7 @@ Partial Public Class Form1
             DVgrid_log.DataSource = Nothing
             Dim dbCon As SqlClient.SqlConnection
             dbCon = NewSqlConn(BazaSQL, -1)
+            If dbCon Is Nothing Then Exit Sub
             ' This drops idle pooled connections, so earlier sessions from this program do not
             ' stay attached to the database.
             SqlClient.SqlConnection.ClearAllPools()

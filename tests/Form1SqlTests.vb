@@ -34,6 +34,15 @@ Public Class Form1SqlTests
         End Try
     End Sub
 
+    ' Formularz po zalogowaniu, którego połączenia od razu się nie udają (nazwa serwera dłuższa niż 128 znaków)
+    Private Shared Function BezSerwera() As Form1
+        Dim f As New Form1
+        f.tx_SqlSrv.Text = New String("x"c, 129)
+        f.bZalogowanoSQL = True
+        GetType(Form1).GetField("bZalogowano", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, True)
+        Return f
+    End Function
+
     <Fact>
     Public Sub DtWynikSQLClear_ZKolumnamiDajeWiadomoscIBlad_BezKolumnPusta()
         Dim f As New Form1
@@ -169,9 +178,7 @@ Public Class Form1SqlTests
     <Fact>
     Public Sub Restore_NazwaInnaWielkoscLiter_PytaONadpisanie()
         NaWatkuSTA(Sub()
-                       Dim f As New Form1, tytuly As New List(Of String)
-                       f.tx_SqlSrv.Text = New String("x"c, 129)
-                       f.bZalogowanoSQL = True
+                       Dim f As Form1 = BezSerwera(), tytuly As New List(Of String)
                        f.bazy.Columns.Add("name") : f.bazy.Rows.Add("Firma")
                        f.tx_db_nazwa_bazy.Text = "firma"
                        ZamykajOkna(f, Sub()
@@ -184,13 +191,29 @@ Public Class Form1SqlTests
                    End Sub)
     End Sub
 
+    ' Kompaktowanie i reindeksacja jednej bazy, zajęte licencje: połączenie, którego nie da się otworzyć, kończy się komunikatem błędu bez wyjątku
+    <Fact>
+    Public Sub ShrinkReindexLicencje_BazaNieOtwieraSie_KoniecZKomunikatem()
+        NaWatkuSTA(Sub()
+                       Dim f As Form1 = BezSerwera(), tytuly As New List(Of String)
+                       f.podmioty.Columns.Add("pd_licEmail") : f.podmioty.Rows.Add("Firma")
+                       f.cmb_db_SqlBaza.Items.Add("Firma") : f.cmb_pdm5_TestDane.Items.Add("Firma")
+                       ZamykajOkna(f, Sub() f.cmb_db_SqlBaza.SelectedIndex = 0)
+                       ZamykajOkna(f, Sub() f.cmb_pdm5_TestDane.SelectedIndex = 0)
+                       For Each przycisk In {"bt_shrink_Click", "db_reindex_Click", "bt_lic_sgt_Click"}
+                           tytuly.Clear()
+                           ZamykajOkna(f, Sub() GetType(Form1).GetMethod(przycisk, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty}), tytuly)
+                           Assert.NotEmpty(tytuly)
+                       Next
+                       Assert.False(GetType(Form1).GetField("WTrakcieOperacji", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                   End Sub)
+    End Sub
+
     ' Kopiowanie danych: nieudany odczyt list nowej firmy źródłowej nie zostawia wyboru z poprzedniej
     <Fact>
     Public Sub KopiowanieZmianaZrodla_BladOdczytuCzysciWybor()
         NaWatkuSTA(Sub()
-                       Dim f As New Form1
-                       f.tx_SqlSrv.Text = New String("x"c, 129)
-                       GetType(Form1).GetField("bZalogowano", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, True)
+                       Dim f As Form1 = BezSerwera()
                        For Each c In {"pd_Wersja", "pd_licEmail"} : f.podmioty.Columns.Add(c) : Next
                        For Each c In {"pd_TypKsiegowosci", "pd_TypKadr"} : f.podmioty.Columns.Add(c, GetType(Integer)) : Next
                        f.podmioty.Rows.Add("1.8700", "Firma", 3, 1)

@@ -56,6 +56,16 @@ Public Class RegulyTests
         Assert.Equal(1, r.Database.Tables.Count)
     End Sub
 
+    ' CrxUsunJPK_VAT (od 6400) usuwa sekcję znaczników razem z jej parametrami, więc CrxDorobJPK_VAT dodaje je ponownie
+    <Fact>
+    Public Sub CrxJpkVat_PoUsunieciuDodajeOdNowa()
+        Dim w As New CrystalReportSandWorker, r As CRAXDRT.Report = New CRAXDRT.Application().NewReport()
+        For i As Integer = 1 To 2
+            Assert.Equal("", Wywolaj(w, "CrxDorobJPK_VAT", r, "", "db", 6400, "", True, False, 0))
+            Assert.Equal("", Wywolaj(w, "CrxUsunJPK_VAT", r, 6400))
+        Next
+    End Sub
+
     ' CrxZmienNaglowekStopka: wysokość przychodzi w 0,01 cm (Form1.CrxModyfikacje), 250 to 2,5 cm = 1417 twipów
     <Fact>
     Public Sub CrxStopka_WysokoscWSetnychCm()
